@@ -24,10 +24,10 @@ namespace Belsara.Utilitys
             this.ClientSize = new Size(360, 130);
 
             _promptLabel.SetBounds(12, 12, 250, 70);
-            _okButton.SetBounds(272, 10, 76, 24);
+            _okButton.SetBounds(272, 10, 76, 25);
             _okButton.Text = "OK";
             _okButton.DialogResult = DialogResult.OK;
-            _cancelButton.SetBounds(272, 40, 76, 24);
+            _cancelButton.SetBounds(272, 40, 76, 25);
             _cancelButton.Text = "キャンセル";
             _cancelButton.DialogResult = DialogResult.Cancel;
             _responseTextBox.SetBounds(12, 96, 336, 20);
