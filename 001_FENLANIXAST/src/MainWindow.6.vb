@@ -187,7 +187,7 @@ Partial Public Class MainWindow
 
                     If Me._root.ActiveDocument.CheckEvaluationItemSelected(EvaluationItemTypeKeys.火災2_7) Then
                         '2-7の状態
-                        For Each g As Group In Me._root.ActiveDocument(WorkPageKeys.住戸_火災_耐火等級).Groups
+                        For Each g As Belsara.DocumentObjects.Group In Me._root.ActiveDocument(WorkPageKeys.住戸_火災_耐火等級).Groups
                             ' Each 2-7 group must hold 済 or 該当 for slot 1, and likewise for slot
                             ' 2. One group missing either pair sets seikaiFlag, which is never
                             ' reset.
@@ -342,7 +342,7 @@ Partial Public Class MainWindow
                         ' 該当リストとグループ側の住宸の対応をとる
                         Dim inputedlist As New List(Of DiagramRoom)
                         Dim inputedcount As Integer = 0
-                        For Each g As Group In doc.Groups
+                        For Each g As Belsara.DocumentObjects.Group In doc.Groups
                             For Each room As DiagramRoom In g.UnitList
                                 If efflist.Contains(room) Then
                                     ' A room may sit in more than one group; it is counted once so

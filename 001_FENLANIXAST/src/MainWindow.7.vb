@@ -249,7 +249,7 @@ Partial Public Class MainWindow
 
         If doc IsNot Nothing AndAlso doc.Groups IsNot Nothing Then
             Try
-                For Each grp As Group In doc.Groups
+                For Each grp As Belsara.DocumentObjects.Group In doc.Groups
                     ' Only groups marked as modification design go back to new design. Groups
                     ' with any other status are left as they are.
                     If grp.Status = GroupCreationTypeKeys.変更設計 Then

@@ -1,0 +1,20 @@
+Imports FENLANIX.AST
+Imports System.ComponentModel
+Imports Belsara.DocumentObjects
+Imports Belsara.FixedDataObjects
+Imports Belsara.CommandObjects
+Imports Belsara.VirtualExcel
+Imports Belsara.ExcelLateBinding
+Imports Belsara.BaseCollections
+Imports Belsara.PrintDocumentObjects
+Imports Belsara.UserControlObjects
+
+Namespace Global.Belsara.DialogObjects
+
+Public Class CreateApplicationDocumentDialog
+    Inherits Belsara.DialogObjects.DialogBase
+    Public Sub New(root As Root)
+    End Sub
+End Class
+
+End Namespace

@@ -1,0 +1,20 @@
+Imports FENLANIX.AST
+Imports System.ComponentModel
+Imports Belsara.FixedDataObjects
+Imports Belsara.CommandObjects
+Imports Belsara.VirtualExcel
+Imports Belsara.ExcelLateBinding
+Imports Belsara.BaseCollections
+Imports Belsara.PrintDocumentObjects
+Imports Belsara.DialogObjects
+Imports Belsara.UserControlObjects
+
+Namespace Global.Belsara.DocumentObjects
+
+Public Enum DocumentApplicationConstructionOutlineKeys
+    工事着手年月日
+    工事完了予定年月日
+    住戸範囲区分
+End Enum
+
+End Namespace

@@ -1,0 +1,20 @@
+Imports FENLANIX.AST
+Imports System.ComponentModel
+Imports Belsara.FixedDataObjects
+Imports Belsara.CommandObjects
+Imports Belsara.VirtualExcel
+Imports Belsara.ExcelLateBinding
+Imports Belsara.BaseCollections
+Imports Belsara.PrintDocumentObjects
+Imports Belsara.DialogObjects
+Imports Belsara.UserControlObjects
+
+Namespace Global.Belsara.DocumentObjects
+
+Public Class GroupModifyReasonCollection
+    Public Function Add() As GroupModifyReason
+        Return Nothing
+    End Function
+End Class
+
+End Namespace

@@ -1,0 +1,21 @@
+Imports FENLANIX.AST
+Imports System.ComponentModel
+Imports Belsara.FixedDataObjects
+Imports Belsara.CommandObjects
+Imports Belsara.VirtualExcel
+Imports Belsara.ExcelLateBinding
+Imports Belsara.BaseCollections
+Imports Belsara.PrintDocumentObjects
+Imports Belsara.DialogObjects
+Imports Belsara.UserControlObjects
+
+Namespace Global.Belsara.DocumentObjects
+
+Public Enum ProjectFileModeKeys
+    変更
+    変更建設
+    新規
+    建設
+End Enum
+
+End Namespace

@@ -1,0 +1,26 @@
+Imports FENLANIX.AST
+Imports System.ComponentModel
+Imports Belsara.FixedDataObjects
+Imports Belsara.CommandObjects
+Imports Belsara.VirtualExcel
+Imports Belsara.ExcelLateBinding
+Imports Belsara.BaseCollections
+Imports Belsara.PrintDocumentObjects
+Imports Belsara.DialogObjects
+Imports Belsara.UserControlObjects
+
+Namespace Global.Belsara.DocumentObjects
+
+Public Enum TimingOfApplicationKeys
+    [None] = 0
+    After220401 = 3
+    Before220219 = 1
+    After220220 = 2
+    After221001 = 4
+    After230401 = 5
+    After251201 = 6
+    After260401 = 7
+    ストック_3
+End Enum
+
+End Namespace

@@ -1,0 +1,22 @@
+Imports FENLANIX.AST
+Imports System.ComponentModel
+Imports Belsara.FixedDataObjects
+Imports Belsara.CommandObjects
+Imports Belsara.VirtualExcel
+Imports Belsara.ExcelLateBinding
+Imports Belsara.BaseCollections
+Imports Belsara.PrintDocumentObjects
+Imports Belsara.DialogObjects
+Imports Belsara.UserControlObjects
+
+Namespace Global.Belsara.DocumentObjects
+
+Public Class WorkPageContainerCollection
+    Public ReadOnly Default Property Item(key As WorkPageContainerKeys) As WorkPageContainer
+        Get
+            Return Nothing
+        End Get
+    End Property
+End Class
+
+End Namespace

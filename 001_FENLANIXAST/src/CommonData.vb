@@ -1,0 +1,15 @@
+Imports System.ComponentModel
+Imports Belsara.DocumentObjects
+Imports Belsara.FixedDataObjects
+Imports Belsara.CommandObjects
+Imports Belsara.VirtualExcel
+Imports Belsara.ExcelLateBinding
+Imports Belsara.BaseCollections
+Imports Belsara.PrintDocumentObjects
+Imports Belsara.DialogObjects
+Imports Belsara.UserControlObjects
+
+Public Class CommonData
+    Public Sub Save()
+    End Sub
+End Class

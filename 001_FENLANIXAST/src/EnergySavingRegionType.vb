@@ -1,0 +1,16 @@
+Imports System.ComponentModel
+Imports Belsara.DocumentObjects
+Imports Belsara.FixedDataObjects
+Imports Belsara.CommandObjects
+Imports Belsara.VirtualExcel
+Imports Belsara.ExcelLateBinding
+Imports Belsara.BaseCollections
+Imports Belsara.PrintDocumentObjects
+Imports Belsara.DialogObjects
+Imports Belsara.UserControlObjects
+
+Public Class EnergySavingRegionType
+    Public Enum Keys
+        [None] = 0
+    End Enum
+End Class

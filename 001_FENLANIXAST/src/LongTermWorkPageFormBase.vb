@@ -1,0 +1,16 @@
+Imports System.ComponentModel
+Imports Belsara.DocumentObjects
+Imports Belsara.FixedDataObjects
+Imports Belsara.CommandObjects
+Imports Belsara.VirtualExcel
+Imports Belsara.ExcelLateBinding
+Imports Belsara.BaseCollections
+Imports Belsara.PrintDocumentObjects
+Imports Belsara.DialogObjects
+Imports Belsara.UserControlObjects
+
+Public Class LongTermWorkPageFormBase
+    Inherits WorkPageFormBase
+    Public Sub New()
+    End Sub
+End Class

@@ -1,0 +1,17 @@
+Imports System.ComponentModel
+Imports Belsara.DocumentObjects
+Imports Belsara.FixedDataObjects
+Imports Belsara.CommandObjects
+Imports Belsara.VirtualExcel
+Imports Belsara.ExcelLateBinding
+Imports Belsara.BaseCollections
+Imports Belsara.PrintDocumentObjects
+Imports Belsara.DialogObjects
+Imports Belsara.UserControlObjects
+
+Public Class OutputXmlDocument
+    Public Sub New(root As Root)
+    End Sub
+    Public Sub outputXmlFile(fileName As String)
+    End Sub
+End Class

@@ -1,0 +1,18 @@
+Imports System.ComponentModel
+Imports Belsara.DocumentObjects
+Imports Belsara.FixedDataObjects
+Imports Belsara.CommandObjects
+Imports Belsara.VirtualExcel
+Imports Belsara.ExcelLateBinding
+Imports Belsara.BaseCollections
+Imports Belsara.PrintDocumentObjects
+Imports Belsara.DialogObjects
+Imports Belsara.UserControlObjects
+
+Public Class TemporaryFile
+    Public ReadOnly Property FullPath As String
+        Get
+            Return Nothing
+        End Get
+    End Property
+End Class

@@ -1,0 +1,21 @@
+Imports System.ComponentModel
+Imports Belsara.DocumentObjects
+Imports Belsara.FixedDataObjects
+Imports Belsara.CommandObjects
+Imports Belsara.VirtualExcel
+Imports Belsara.ExcelLateBinding
+Imports Belsara.BaseCollections
+Imports Belsara.PrintDocumentObjects
+Imports Belsara.DialogObjects
+Imports Belsara.UserControlObjects
+
+Public Class TemporaryFileCollection
+    Public ReadOnly Property Count As Integer
+        Get
+            Return Nothing
+        End Get
+    End Property
+    Public Function ItemAt(index As Integer) As TemporaryFile
+        Return Nothing
+    End Function
+End Class

@@ -1,0 +1,7 @@
+Namespace ExcelCreator
+
+Public Class XlsxCellPos
+    Public Property RowHeight As Double
+End Class
+
+End Namespace
