@@ -1,14 +1,6 @@
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
+''' <summary>
+''' 住戸構成図の階です。
+''' </summary>
 Public Class DiagramFloor
-    Public Property Text As String
+    Public Property Text As String = ""
 End Class

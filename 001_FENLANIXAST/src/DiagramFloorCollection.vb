@@ -1,18 +1,18 @@
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
 Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
 
+''' <summary>
+''' 住戸構成図の階の一覧です（下の階から順）。
+''' </summary>
 Public Class DiagramFloorCollection
-    Public ReadOnly Property Count As Integer
-        Get
-            Return Nothing
-        End Get
-    End Property
+    Inherits ObjectCollectionBase(Of DiagramFloor)
+
+    Public Function Add(text As String) As DiagramFloor
+        Dim floor As New DiagramFloor With {.Text = text}
+        Me._items.Add(floor)
+        Return floor
+    End Function
+
+    Friend Sub Clear()
+        Me._items.Clear()
+    End Sub
 End Class

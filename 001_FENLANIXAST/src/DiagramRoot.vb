@@ -1,28 +1,20 @@
-Imports System.ComponentModel
 Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
 
+''' <summary>
+''' 住戸構成図（階と住戸）です。
+''' </summary>
 Public Class DiagramRoot
+
+    Public Sub New(document As Document)
+        Me.Document = document
+    End Sub
+
     Public ReadOnly Property Document As Document
-        Get
-            Return Nothing
-        End Get
-    End Property
-    Public ReadOnly Property Rooms As DiagramRoomCollection
-        Get
-            Return Nothing
-        End Get
-    End Property
-    Public ReadOnly Property Floors As DiagramFloorCollection
-        Get
-            Return Nothing
-        End Get
-    End Property
+    Public ReadOnly Property Rooms As New DiagramRoomCollection()
+    Public ReadOnly Property Floors As New DiagramFloorCollection()
+
+    Friend Sub Clear()
+        Me.Rooms.Clear()
+        Me.Floors.Clear()
+    End Sub
 End Class

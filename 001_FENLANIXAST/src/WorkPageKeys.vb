@@ -1,14 +1,3 @@
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Public Enum WorkPageKeys
     [None] = 0
     申請書_変更概要
@@ -17,8 +6,7 @@ Public Enum WorkPageKeys
     申請書_申請する工事の概要
     住戸構成図
     申請書_液状化
-    結果確認
-    住棟_構造
+    住棟_構造 = 8
     住棟_火災_耐火等級
     住棟_劣化の軽減
     住棟_維持管理
@@ -50,4 +38,5 @@ Public Enum WorkPageKeys
     長期_高齢者
     長期_省エネ
     長期_劣化の軽減
+    結果確認 = 700
 End Enum

@@ -1,17 +1,21 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.BaseCollections
 
+''' <summary>
+''' 固定キーと項目の組です。表示名は項目の ToString です。
+''' </summary>
 Public Class DataFixedKeyObjectItem(Of TItem, TKey)
+
+    Public Sub New(key As TKey, item As TItem)
+        Me.Key = key
+        Me.Item = item
+    End Sub
+
+    Public ReadOnly Property Key As TKey
+    Public ReadOnly Property Item As TItem
+
+    Public Overrides Function ToString() As String
+        Return Me.Item.ToString()
+    End Function
 End Class
 
 End Namespace

@@ -1,32 +1,24 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.DocumentObjects
 
+''' <summary>
+''' 物件の属性です。
+''' </summary>
 Public Class DocumentProperties
-    Public Property ProjectFileMode As ProjectFileModeKeys
-    Public Property TimingOfApplication As TimingOfApplicationKeys
+    Public Property ProjectFileMode As ProjectFileModeKeys = ProjectFileModeKeys.新規
+    Public Property TimingOfApplication As TimingOfApplicationKeys = TimingOfApplicationKeys.None
     Public Property Evaluated As Boolean
-    Public Property SubjectName As String
-    Public Property ReceiptNumber As String
+    Public Property SubjectName As String = ""
+    Public Property ReceiptNumber As String = ""
     Public Property ReceiptDate As Date
-    Public Property ApplyDate As String
+    Public Property ApplyDate As String = ""
     Public Property CheckCount As Integer
     Public Property ModifyCount As Integer
     Public Property ModifyConstrunctionCount As Integer
     Public Property RoomDecided As Boolean
     Public Property InputLivingAreaReport4 As Boolean
     Public Property ConstructionApplicationReportImported As Boolean
-    Public Property SubmissionCode As String
-    Public Property VersionOfLastSaved As String
+    Public Property SubmissionCode As String = ""
+    Public Property VersionOfLastSaved As String = ""
 End Class
 
 End Namespace

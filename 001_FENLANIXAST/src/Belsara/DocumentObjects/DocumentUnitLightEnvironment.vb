@@ -1,18 +1,13 @@
 Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
 
 Namespace Global.Belsara.DocumentObjects
 
 Public Class DocumentUnitLightEnvironment
     Inherits GroupDocumentBase
+
+    Public Sub New(document As Document)
+        MyBase.New(document, WorkPageKeys.住戸_光視環境)
+    End Sub
 End Class
 
 End Namespace

@@ -1,19 +1,8 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.DocumentObjects
 
 Public Enum DocumentUnitLightEnvironmentKeys
-    居室面積
-    Offset
+    居室面積 = 100
+    Offset = 1
 End Enum
 
 End Namespace

@@ -1,19 +1,12 @@
 Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
 
 Namespace Global.Belsara.DocumentObjects
 
 Public Class DocumentUnitThermalInsulation
     Inherits GroupDocumentBase
+
     Public Sub New(document As Document)
+        MyBase.New(document, WorkPageKeys.住戸_温熱環境_断熱性能)
     End Sub
 End Class
 

@@ -1,25 +1,14 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.DocumentObjects
 
 Public Enum DocumentUnitThermalPrimaryEnergyKeys
-    等級
-    地域区分
-    認定書等_活用
+    等級 = 1
+    地域区分 = 5
+    認定書等_活用 = 10
     認定書等_活用_住宅部分
-    適用する基準_性能基準
+    適用する基準_性能基準 = 200
     適用する基準_一次エネルギー消費量_表示
     適用する基準_一次エネルギー消費量_値
-    基準1_面積_床面積合計_Web
+    基準1_面積_床面積合計_Web = 220
     基準1_面積_主居室面積_Web
     基準1_面積_その他居室_Web
     基準1_外皮_性能基準
@@ -37,8 +26,8 @@ Public Enum DocumentUnitThermalPrimaryEnergyKeys
     基準1_照明_照明設備_Web
     基準1_発電_太陽光発電の採用_Web
     基準1_発電_コージェネレーション_Web
-    適用する基準_仕様基準
-    基準2_外皮_適用する基準_性能基準
+    適用する基準_仕様基準 = 210
+    基準2_外皮_適用する基準_性能基準 = 240
     基準2_外皮_適用する基準_仕様基準
     基準2_暖冷房_暖房方式_ダクト式セントラル空調機
     基準2_暖冷房_暖房方式_温水暖房用パネルラジエター_石油
@@ -52,7 +41,7 @@ Public Enum DocumentUnitThermalPrimaryEnergyKeys
     基準2_給湯_給湯熱源機_石油
     基準2_給湯_給湯熱源機_ガス
     基準2_照明_照明設備
-    認定書等_製造者認証
+    認定書等_製造者認証 = 12
     認定書等_型式認定
     認定書等_特認
     認定書等_認定番号

@@ -1,16 +1,8 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.DocumentObjects
 
+''' <summary>
+''' 性能表示項目の選択状態です。
+''' </summary>
 Public Class EvaluationItemSelectedState
     Public Property Selected As Boolean
 End Class

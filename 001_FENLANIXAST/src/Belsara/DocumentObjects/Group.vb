@@ -1,52 +1,67 @@
 Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
 
 Namespace Global.Belsara.DocumentObjects
 
+''' <summary>
+''' 同じ設計内容を持つ住戸のグループです。
+''' </summary>
 Public Class Group
+
+    Private ReadOnly _owner As GroupDocumentBase
+
+    Friend Sub New(owner As GroupDocumentBase, key As Integer, number As Integer)
+        Me._owner = owner
+        Me.Key = key
+        Me.Number = number
+    End Sub
+
     Public ReadOnly Property Key As Integer
-        Get
-            Return Nothing
-        End Get
-    End Property
     Public ReadOnly Property Number As Integer
-        Get
-            Return Nothing
-        End Get
-    End Property
+    Public ReadOnly Property DataDictionary As New Dictionary(Of Integer, String)
+    Public ReadOnly Property UnitList As New List(Of DiagramRoom)
+    Public Property Editable As Boolean = True
+    Public Property Status As GroupCreationTypeKeys = GroupCreationTypeKeys.新規設計
+    Public ReadOnly Property ModifyReasons As New GroupModifyReasonCollection()
+    Friend ReadOnly Property Descriptions As New Dictionary(Of DescriptionGroupKeys, Dictionary(Of DescriptionItemKeys, Object))
+
+    ''' <summary>グループのある物件</summary>
     Public ReadOnly Property Document As Document
         Get
-            Return Nothing
+            Return Me._owner.Document
         End Get
     End Property
-    Public ReadOnly Property DataDictionary As Dictionary(Of Integer, String)
-        Get
-            Return Nothing
-        End Get
-    End Property
-    Public ReadOnly Property UnitList As List(Of DiagramRoom)
-        Get
-            Return Nothing
-        End Get
-    End Property
-    Public Property Editable As Boolean
-    Public Property Status As GroupCreationTypeKeys
-    Public ReadOnly Property ModifyReasons As GroupModifyReasonCollection
-        Get
-            Return Nothing
-        End Get
-    End Property
+
+    ''' <summary>このグループをページの選択中のグループにします。</summary>
     Public Sub Activate()
+        Me._owner.ActiveGroup = Me
     End Sub
+
+    ''' <summary>
+    ''' source の内容を写します。住戸はこのグループの物件の住戸構成図から同じ Key の住戸を探して登録します。
+    ''' </summary>
     Public Sub Import(source As Group)
+        Me.DataDictionary.Clear()
+        For Each pair In source.DataDictionary
+            Me.DataDictionary.Add(pair.Key, pair.Value)
+        Next
+        Me.Descriptions.Clear()
+        For Each pair In source.Descriptions
+            Me.Descriptions.Add(pair.Key, New Dictionary(Of DescriptionItemKeys, Object)(pair.Value))
+        Next
+        Me.UnitList.Clear()
+        For Each room As DiagramRoom In source.UnitList
+            Dim target As DiagramRoom = Me.Document.DiagramRoot.Rooms(room.Key)
+            If target IsNot Nothing Then Me.UnitList.Add(target)
+        Next
+        Me.Editable = source.Editable
+        Me.Status = source.Status
+        Me.ModifyReasons.Clear()
+        For Each reason As GroupModifyReason In source.ModifyReasons
+            With Me.ModifyReasons.Add()
+                .ModifyReason = reason.ModifyReason
+                .OtherText = reason.OtherText
+            End With
+        Next
     End Sub
 End Class
 

@@ -1,36 +1,68 @@
 Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
 
 Namespace Global.Belsara.DocumentObjects
 
+''' <summary>
+''' 住戸をグループに分けて入力するページです。値の読み出しは選択中のグループ（ActiveGroup）から、
+''' 書き込みは登録先のグループ（DestGroup、無ければ ActiveGroup）へ行います。
+''' グループが選択されていなければページ自身のデータです。
+''' </summary>
 Public Class GroupDocumentBase
     Inherits DocumentBase
+
+    Public Sub New(document As Document, displayItemKey As WorkPageKeys)
+        MyBase.New(document)
+        Me.DisplayItemKey = displayItemKey
+        Me.Groups = New GroupCollection(Me)
+    End Sub
+
     Public Property ActiveGroup As Group
     Public Property DestGroup As Group
-    Public Function FindRoom(room As DiagramRoom) As Group
-        Return Nothing
-    End Function
+    ''' <summary>このページの WorkPageKeys</summary>
     Public ReadOnly Property DisplayItemKey As WorkPageKeys
-        Get
-            Return Nothing
-        End Get
-    End Property
     Public ReadOnly Property Groups As GroupCollection
+
+    Friend ReadOnly Property Document As Document
         Get
-            Return Nothing
+            Return Me._document
         End Get
     End Property
-    Public Function BaseGetBoolValue(key As Integer) As Boolean
-        Return Nothing
+
+    Public Overrides ReadOnly Property DataDictionary As Dictionary(Of Integer, String)
+        Get
+            If Me.ActiveGroup IsNot Nothing Then Return Me.ActiveGroup.DataDictionary
+            Return MyBase.DataDictionary
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property WriteDictionary As Dictionary(Of Integer, String)
+        Get
+            If Me.DestGroup IsNot Nothing Then Return Me.DestGroup.DataDictionary
+            Return Me.DataDictionary
+        End Get
+    End Property
+
+    Default Public Overrides ReadOnly Property Item(key As DescriptionGroupKeys) As Dictionary(Of DescriptionItemKeys, Object)
+        Get
+            Dim target As Group = If(Me.DestGroup, Me.ActiveGroup)
+            If target Is Nothing Then Return MyBase.Item(key)
+            Return GetDescription(target.Descriptions, key)
+        End Get
+    End Property
+
+    ''' <summary>room を含むグループを返します。無ければ Nothing です。</summary>
+    Public Function FindRoom(room As DiagramRoom) As Group
+        Return Me.Groups.FirstOrDefault(Function(g) g.UnitList.Contains(room))
     End Function
+
+    Public Function BaseGetBoolValue(key As Integer) As Boolean
+        Return Me.GetBoolValue(key)
+    End Function
+
+    Public Overrides Sub Clear()
+        MyBase.Clear()
+        Me.Groups.Clear()
+    End Sub
 End Class
 
 End Namespace

@@ -1,19 +1,11 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.DocumentObjects
 
+''' <summary>
+''' グループの設計内容を変更した理由です。
+''' </summary>
 Public Class GroupModifyReason
     Public Property ModifyReason As GroupModifyReasonKeys
-    Public Property OtherText As String
+    Public Property OtherText As String = ""
 End Class
 
 End Namespace

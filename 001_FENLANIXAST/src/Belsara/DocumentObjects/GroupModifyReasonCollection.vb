@@ -1,20 +1,19 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
 Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
 
 Namespace Global.Belsara.DocumentObjects
 
 Public Class GroupModifyReasonCollection
+    Inherits ObjectCollectionBase(Of GroupModifyReason)
+
     Public Function Add() As GroupModifyReason
-        Return Nothing
+        Dim reason As New GroupModifyReason()
+        Me._items.Add(reason)
+        Return reason
     End Function
+
+    Friend Sub Clear()
+        Me._items.Clear()
+    End Sub
 End Class
 
 End Namespace

@@ -1,21 +1,10 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.DocumentObjects
 
 Public Enum ModifyRoomRangeKeys
-    全住戸
-    一部住戸
-    [False]
-    [True]
+    全住戸 = 1
+    一部住戸 = 2
+    [False] = 全住戸
+    [True] = 一部住戸
 End Enum
 
 End Namespace

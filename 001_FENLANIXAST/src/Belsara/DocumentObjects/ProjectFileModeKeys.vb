@@ -1,21 +1,10 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.DocumentObjects
 
 Public Enum ProjectFileModeKeys
-    変更
-    変更建設
-    新規
-    建設
+    新規 = 0
+    変更 = 1
+    建設 = 2
+    変更建設 = 3
 End Enum
 
 End Namespace

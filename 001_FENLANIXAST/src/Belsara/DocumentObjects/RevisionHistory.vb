@@ -1,16 +1,8 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.DocumentObjects
 
+''' <summary>
+''' 物件の修正履歴（受付番号入力、チェック完了、評価済みなど）の1件です。
+''' </summary>
 Public Class RevisionHistory
     Public Property Type As RevisionHistoryTypeKeys
     Public Property DateProperty As Date

@@ -1,24 +1,21 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
 Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
 
 Namespace Global.Belsara.DocumentObjects
 
+''' <summary>
+''' 修正履歴です。古いものから順に並びます。
+''' </summary>
 Public Class RevisionHistoryCollection
-    Public ReadOnly Property Count As Integer
-        Get
-            Return Nothing
-        End Get
-    End Property
+    Inherits ObjectCollectionBase(Of RevisionHistory)
+
     Public Function ItemAt(index As Integer) As RevisionHistory
-        Return Nothing
+        Return Me._items(index)
+    End Function
+
+    Public Function Add() As RevisionHistory
+        Dim history As New RevisionHistory()
+        Me._items.Add(history)
+        Return history
     End Function
 End Class
 

@@ -1,14 +1,3 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.DocumentObjects
 
 Public Enum TimingOfApplicationKeys
@@ -20,7 +9,7 @@ Public Enum TimingOfApplicationKeys
     After230401 = 5
     After251201 = 6
     After260401 = 7
-    ストック_3
+    ストック_3 = 8
 End Enum
 
 End Namespace

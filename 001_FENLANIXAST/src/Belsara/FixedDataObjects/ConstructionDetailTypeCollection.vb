@@ -1,20 +1,16 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
 Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
 
 Namespace Global.Belsara.FixedDataObjects
 
+''' <summary>
+''' 構造の種別の一覧です。申請書には一覧内の位置（0から）が格納されます。
+''' </summary>
 Public Class ConstructionDetailTypeCollection
-    Public Function GetEnumerator() As IEnumerator(Of DataFixedKeyObjectItem(Of ConstructionDetailTypes, ConstructionDetailTypeKeys))
-        Return Nothing
-    End Function
+    Inherits ObjectCollectionBase(Of DataFixedKeyObjectItem(Of ConstructionDetailTypes, ConstructionDetailTypeKeys))
+
+    Friend Sub New()
+        Me._items.Add(New DataFixedKeyObjectItem(Of ConstructionDetailTypes, ConstructionDetailTypeKeys)(ConstructionDetailTypeKeys.木造, New ConstructionDetailTypes("木造", ConstructionTypeKeys.木造)))
+    End Sub
 End Class
 
 End Namespace

@@ -1,27 +1,17 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.FixedDataObjects
 
+''' <summary>
+''' 作業ページの表示名（Text）と見出し（Note）です。
+''' </summary>
 Public Class DisplayItemType
+
+    Public Sub New(text As String, note As String)
+        Me.Text = text
+        Me.Note = note
+    End Sub
+
     Public ReadOnly Property Text As String
-        Get
-            Return Nothing
-        End Get
-    End Property
     Public ReadOnly Property Note As String
-        Get
-            Return Nothing
-        End Get
-    End Property
 End Class
 
 End Namespace

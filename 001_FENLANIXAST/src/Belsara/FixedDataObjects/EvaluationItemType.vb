@@ -1,16 +1,8 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.FixedDataObjects
 
+''' <summary>
+''' 性能表示項目の固定情報です。MustSelect は申請予定時期によって切り替わります（選択必須）。
+''' </summary>
 Public Class EvaluationItemType
     Public Property MustSelect As Boolean
 End Class

@@ -1,20 +1,21 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.FixedDataObjects
 
+''' <summary>
+''' 性能表示項目ごとの固定情報です。
+''' </summary>
 Public Class EvaluationItemTypeCollection
+
+    Private ReadOnly _items As New Dictionary(Of EvaluationItemTypeKeys, EvaluationItemType)
+
+    Friend Sub New()
+        For Each key As EvaluationItemTypeKeys In [Enum].GetValues(GetType(EvaluationItemTypeKeys))
+            Me._items(key) = New EvaluationItemType()
+        Next
+    End Sub
+
     Public ReadOnly Default Property Item(key As EvaluationItemTypeKeys) As EvaluationItemType
         Get
-            Return Nothing
+            Return Me._items(key)
         End Get
     End Property
 End Class
