@@ -17,6 +17,7 @@ Public Class Document
     Private ReadOnly _applicationLiquefaction As DocumentApplicationLiquefaction
     Private _fileStream As FileStream
     Private _fileReadOnly As Boolean
+    Private _filePath As String = ""
     Private _savedImage As Byte()
 
     Friend Sub New(owner As Documents)
@@ -96,7 +97,16 @@ Public Class Document
         End Get
     End Property
 
-    Public Property FilePath As String = ""
+    ''' <summary>物件ファイルのパス（新規の物件は ""）。別のパスにすると読み取り専用でなくなります。</summary>
+    Public Property FilePath As String
+        Get
+            Return Me._filePath
+        End Get
+        Set(value As String)
+            If value <> Me._filePath Then Me._fileReadOnly = False
+            Me._filePath = value
+        End Set
+    End Property
 
     ''' <summary>読み取り専用で開いたかどうか</summary>
     Public ReadOnly Property FileReadOnly As Boolean
@@ -274,8 +284,8 @@ Public Class Document
         End Try
         Me.UnLockDocumentFile()
         Me._fileStream = stream
-        Me._fileReadOnly = (stream Is Nothing)
         Me.FilePath = fileName
+        Me._fileReadOnly = (stream Is Nothing)
         Me._savedImage = ProjectFile.ToBytes(Me)
     End Sub
 

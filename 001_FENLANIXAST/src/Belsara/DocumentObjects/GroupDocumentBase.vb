@@ -5,7 +5,8 @@ Namespace Global.Belsara.DocumentObjects
 ''' <summary>
 ''' 住戸をグループに分けて入力するページです。値の読み出しは選択中のグループ（ActiveGroup）から、
 ''' 書き込みは登録先のグループ（DestGroup、無ければ ActiveGroup）へ行います。
-''' グループが選択されていなければページ自身のデータです。
+''' グループが選択されていなければページ自身のデータです。DestGroup は登録（StorePage）の間だけ設定します。
+''' 記載図書（Item）は DestGroup があればそのグループ、無ければ ActiveGroup のものです。
 ''' </summary>
 Public Class GroupDocumentBase
     Inherits DocumentBase
