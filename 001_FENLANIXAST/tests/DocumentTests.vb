@@ -56,7 +56,7 @@ Public Class DocumentTests
 
         Dim reopened As Document = documents.Add()
         reopened.Open(first)
-        Assert.False(reopened.IsModified())
+        Assert.False(reopened.Modified)
         reopened.FilePath = second
         reopened.Save()
         reopened.Close()

@@ -304,13 +304,14 @@ Public Class Document
         Me._fileStream.Flush(True)
         Me._fileReadOnly = False
         Me._savedImage = image
-        If Me._owner IsNot Nothing Then Me._owner.AddFileAccessHistry(Me.FilePath)
     End Sub
 
     ''' <summary>保存した後（開いた後）に変更されたかどうか</summary>
-    Public Function IsModified() As Boolean
-        Return Not ProjectFile.ToBytes(Me).SequenceEqual(Me._savedImage)
-    End Function
+    Public ReadOnly Property Modified As Boolean
+        Get
+            Return Not ProjectFile.ToBytes(Me).SequenceEqual(Me._savedImage)
+        End Get
+    End Property
 
     ''' <summary>
     ''' 物件を閉じます。ファイルのロックを解きます。deactivate が True でこの物件がアクティブな場合は、アクティブな物件を無しにします。

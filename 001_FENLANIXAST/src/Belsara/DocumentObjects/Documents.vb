@@ -8,7 +8,7 @@ Namespace Global.Belsara.DocumentObjects
 Public Class Documents
 
     ''' <summary>最近使ったファイルの最大数</summary>
-    Public Const MaxFileAccessHistrys As Integer = 8
+    Public Const MaxFileAccessHistrys As Integer = 4
 
     Private ReadOnly _items As New List(Of Document)
     Private _activeItem As Document
@@ -26,7 +26,7 @@ Public Class Documents
     Public Event FileAccessHistryChanged As EventHandler
     Public Event ActiveItemChanged As EventHandler
 
-    ''' <summary>アクティブな物件です。ファイルのある物件をアクティブにすると最近使ったファイルの先頭に入ります。</summary>
+    ''' <summary>アクティブな物件です。</summary>
     Public Property ActiveItem As Document
         Get
             Return Me._activeItem
@@ -34,7 +34,6 @@ Public Class Documents
         Set(value As Document)
             If value Is Me._activeItem Then Return
             Me._activeItem = value
-            If value IsNot Nothing AndAlso value.FilePath <> "" Then Me.AddFileAccessHistry(value.FilePath)
             RaiseEvent ActiveItemChanged(Me, EventArgs.Empty)
         End Set
     End Property
@@ -51,9 +50,9 @@ Public Class Documents
         Me._items.Remove(document)
     End Sub
 
-    ''' <summary>path を最近使ったファイルの先頭に入れます。</summary>
-    Friend Sub AddFileAccessHistry(path As String)
-        Me.FileAccessHistrys.Remove(path)
+    ''' <summary>path を最近使ったファイルの先頭に入れます（開いたとき、保存したときに呼びます）。</summary>
+    Public Sub AddFileAccessHistry(path As String)
+        Me.FileAccessHistrys.RemoveAll(Function(p) String.Equals(p, path, StringComparison.OrdinalIgnoreCase))
         Me.FileAccessHistrys.Insert(0, path)
         If Me.FileAccessHistrys.Count > MaxFileAccessHistrys Then Me.FileAccessHistrys.RemoveRange(MaxFileAccessHistrys, Me.FileAccessHistrys.Count - MaxFileAccessHistrys)
         RaiseEvent FileAccessHistryChanged(Me, EventArgs.Empty)

@@ -20,6 +20,8 @@ Public Class Group
     Public ReadOnly Property DataDictionary As New Dictionary(Of Integer, String)
     Public ReadOnly Property UnitList As New List(Of DiagramRoom)
     Public Property Editable As Boolean = True
+    ''' <summary>グループの概要（登録時に入力する）</summary>
+    Public Property Summary As String = ""
     Public Property Status As GroupCreationTypeKeys = GroupCreationTypeKeys.新規設計
     Public ReadOnly Property ModifyReasons As New GroupModifyReasonCollection()
     Friend ReadOnly Property Descriptions As New Dictionary(Of DescriptionGroupKeys, Dictionary(Of DescriptionItemKeys, Object))
@@ -54,6 +56,7 @@ Public Class Group
             If target IsNot Nothing Then Me.UnitList.Add(target)
         Next
         Me.Editable = source.Editable
+        Me.Summary = source.Summary
         Me.Status = source.Status
         Me.ModifyReasons.Clear()
         For Each reason As GroupModifyReason In source.ModifyReasons
