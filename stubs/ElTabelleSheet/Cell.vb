@@ -1,12 +1,13 @@
 ' Stand-in for the GrapeCity ElTabelleSheet grid, written from its callers in this program.
 Namespace GrapeCity.Win.ElTabelleSheet
     ''' <summary>
-    ''' One cell: its value, the text its editor makes of it, and its own settings. Setting a value
-    ''' from code raises no event; only the user's edits do (see Sheet).
+    ''' One cell: its value, the text its editor makes of it, and its own settings. Setting the value
+    ''' raises the sheet's ValueChanging and ValueChanged, as the user's edits do (see Sheet).
     ''' </summary>
     Public Class Cell
         Private ReadOnly _sheet As Sheet
         Private ReadOnly _column As Column
+        Private ReadOnly _row As Row
         Private _value As Object
         Private _enabled As Boolean
         Private _lock As Boolean
@@ -16,9 +17,10 @@ Namespace GrapeCity.Win.ElTabelleSheet
         Private _editor As Editors.Editor
         Private _border As BorderLine
 
-        Friend Sub New(sheet As Sheet, column As Column)
+        Friend Sub New(sheet As Sheet, column As Column, row As Row)
             _sheet = sheet
             _column = column
+            _row = row
             Me.Reset()
         End Sub
 
@@ -41,9 +43,19 @@ Namespace GrapeCity.Win.ElTabelleSheet
                 Return _value
             End Get
             Set(value As Object)
-                _value = value
-                _sheet.CellChanged()
+                _sheet.ChangeValue(Me, value, Nothing)
             End Set
+        End Property
+
+        Friend Sub StoreValue(value As Object)
+            _value = value
+            _sheet.CellChanged()
+        End Sub
+
+        Friend ReadOnly Property Position As Position
+            Get
+                Return New Position(_row.Cells.IndexOf(Me), _sheet.Rows.List.IndexOf(_row))
+            End Get
         End Property
 
         ''' <summary>The value as the cell's editor shows it; never Nothing. Setting it stores the value the editor reads from it.</summary>

@@ -8,7 +8,7 @@ Namespace GrapeCity.Win.ElTabelleSheet
         Friend Sub New(sheet As Sheet)
             Me.Height = sheet.DefaultRowHeight
             For Each column As Column In sheet.Columns.List
-                Me.Cells.Add(New Cell(sheet, column))
+                Me.Cells.Add(New Cell(sheet, column, Me))
             Next
         End Sub
 

@@ -6,10 +6,10 @@ Namespace GrapeCity.Win.ElTabelleSheet
     ''' Tab when ProcessTabKey, Enter, Home/End, PageUp/PageDown), edits a text cell in place (typing,
     ''' F2 or a double click; Enter or Tab takes the text, Esc drops it), toggles a check box (click,
     ''' Space), picks a combo item (click on the active cell or its button, F4) and empties cells
-    ''' (Delete). Each such change of a value raises ValueChanging (cancellable, Value replaceable),
-    ''' then ValueChanged, and for check boxes CellNotify(ValueChanged), for combo items
-    ''' CellNotify(ClickComboBox). Values set from code raise nothing. The Cell... properties act on the
-    ''' cells named by the last CellRange or CellPosition.
+    ''' (Delete). Each change of a value, the user's or from code (the pages guard their own writes
+    ''' against it), raises ValueChanging (cancellable, Value replaceable), then ValueChanged; the user's
+    ''' check box changes add CellNotify(ValueChanged), combo items CellNotify(ClickComboBox). The Cell...
+    ''' properties act on the cells named by the last CellRange or CellPosition.
     ''' </summary>
     Public Class Sheet
         Inherits Control
@@ -133,7 +133,7 @@ Namespace GrapeCity.Win.ElTabelleSheet
                     Dim column As New Column(Me)
                     _columns.List.Add(column)
                     For Each row As Row In _rows.List
-                        row.Cells.Add(New Cell(Me, column))
+                        row.Cells.Add(New Cell(Me, column, row))
                     Next
                 Loop
                 If _columns.List.Count > value Then
@@ -659,30 +659,24 @@ Namespace GrapeCity.Win.ElTabelleSheet
             Me.Focus()
             If _rows.Count = 0 OrElse _columns.List.Count = 0 OrElse e.Button <> MouseButtons.Left Then Return
             Dim hit As Position = Me.HitTest(e.Location)
-            Dim wasActive As Position = _active
-            Dim last As New Position(_columns.List.Count - 1, _rows.Count - 1)
+            If hit.Column >= _columns.List.Count OrElse hit.Row >= _rows.Count Then Return
             Dim shift As Boolean = (Control.ModifierKeys And Keys.Shift) <> 0
-            If hit.Column < 0 AndAlso hit.Row < 0 Then
-                Me.MoveTo(0, 0, False)
-                Me.MoveTo(last.Column, last.Row, True)
-            ElseIf hit.Row < 0 AndAlso hit.Column < _columns.List.Count Then
-                If Not shift Then Me.MoveTo(hit.Column, 0, False)
-                Me.MoveTo(hit.Column, last.Row, True)
-                _dragging = DragMode.Columns
-            ElseIf hit.Column < 0 AndAlso hit.Row < _rows.Count Then
-                If Not shift Then Me.MoveTo(0, hit.Row, False)
-                Me.MoveTo(last.Column, hit.Row, True)
-                _dragging = DragMode.Rows
-            ElseIf hit.Column < _columns.List.Count AndAlso hit.Row < _rows.Count Then
-                Me.MoveTo(hit.Column, hit.Row, shift)
-                _dragging = DragMode.Cells
-                If shift Then Return
-                Dim cell As Cell = Me.ActiveCell
-                If TypeOf cell.Editor Is Editors.CheckBoxEditor Then
-                    Me.ToggleCheckBox()
-                ElseIf TypeOf cell.Editor Is Editors.ComboEditor AndAlso (wasActive.Equals(_active) OrElse e.X >= Me.CellBounds(hit.Column, hit.Row).Right - ComboButtonWidth) Then
-                    Me.ShowComboList()
-                End If
+            If hit.Column < 0 OrElse hit.Row < 0 Then
+                ' A header: its whole column or row (the corner: everything), without scrolling.
+                If Not shift OrElse (hit.Column < 0 AndAlso hit.Row < 0) Then _active = New Position(Math.Max(hit.Column, 0), Math.Max(hit.Row, 0))
+                _selectionEnd = New Position(If(hit.Column < 0, _columns.List.Count - 1, hit.Column), If(hit.Row < 0, _rows.Count - 1, hit.Row))
+                _dragging = If(hit.Row >= 0, DragMode.Rows, If(hit.Column >= 0, DragMode.Columns, DragMode.None))
+                Me.Invalidate()
+                Return
+            End If
+            Dim wasActive As Position = _active
+            Me.MoveTo(hit.Column, hit.Row, shift)
+            _dragging = DragMode.Cells
+            If shift Then Return
+            If TypeOf Me.ActiveCell.Editor Is Editors.CheckBoxEditor Then
+                Me.ToggleCheckBox()
+            ElseIf TypeOf Me.ActiveCell.Editor Is Editors.ComboEditor AndAlso (wasActive.Equals(_active) OrElse e.X >= Me.CellBounds(hit.Column, hit.Row).Right - ComboButtonWidth) Then
+                Me.ShowComboList()
             End If
         End Sub
 
@@ -690,11 +684,14 @@ Namespace GrapeCity.Win.ElTabelleSheet
             MyBase.OnMouseMove(e)
             If _dragging = DragMode.None OrElse e.Button <> MouseButtons.Left Then Return
             Dim hit As Position = Me.HitTest(e.Location)
+            Dim column As Integer = Math.Max(Math.Min(hit.Column, _columns.List.Count - 1), 0)
+            Dim row As Integer = Math.Max(Math.Min(hit.Row, _rows.Count - 1), 0)
             Select Case _dragging
-                Case DragMode.Cells : Me.MoveTo(hit.Column, hit.Row, True)
-                Case DragMode.Columns : Me.MoveTo(hit.Column, _rows.Count - 1, True)
-                Case DragMode.Rows : Me.MoveTo(_columns.List.Count - 1, hit.Row, True)
+                Case DragMode.Cells : Me.MoveTo(column, row, True)
+                Case DragMode.Columns : _selectionEnd = New Position(column, _selectionEnd.Row)
+                Case DragMode.Rows : _selectionEnd = New Position(_selectionEnd.Column, row)
             End Select
+            Me.Invalidate()
         End Sub
 
         Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
@@ -823,21 +820,15 @@ Namespace GrapeCity.Win.ElTabelleSheet
             If commit Then
                 Dim cell As Cell = Me(_editPosition.Column, _editPosition.Row)
                 Dim value As Object = Nothing
-                If Not cell.Editor.TryGetEditValue(control, value) Then
-                    Media.SystemSounds.Beep.Play()
-                    Return False
-                End If
+                If Not cell.Editor.TryGetEditValue(control, value) Then Return False
                 If cell.Editor.ToText(value) <> cell.Text Then
                     _committing = True
                     Dim e As New ValueChangingEventArgs(_editPosition, value, cell.Value)
                     RaiseEvent ValueChanging(Me, e)
                     _committing = False
-                    If e.Cancel Then
-                        Media.SystemSounds.Beep.Play()
-                        Return False
-                    End If
+                    If e.Cancel Then Return False
                     Me.CloseEditor(control)
-                    Me.FinishChange(_editPosition, e.Value, Nothing)
+                    Me.FinishChange(cell, _editPosition, e.Value, Nothing)
                     Return True
                 End If
             End If
@@ -869,27 +860,31 @@ Namespace GrapeCity.Win.ElTabelleSheet
             If Not Me.EndEdit(True) Then Me.EndEdit(False)
         End Sub
 
-        ''' <summary>A change the user made: ValueChanging, then the value, ValueChanged and the cell's notice.</summary>
-        Private Function ChangeValue(position As Position, value As Object, notice As CellNotifyEvents?) As Boolean
-            Dim e As New ValueChangingEventArgs(position, value, Me(position.Column, position.Row).Value)
+        ''' <summary>
+        ''' Every change of a cell's value, from code or by the user: ValueChanging (a handler may cancel or
+        ''' replace the value), then the value, ValueChanged and, for the user's check box and combo box
+        ''' changes, CellNotify. Nothing is raised when the value stays the same.
+        ''' </summary>
+        Friend Function ChangeValue(cell As Cell, value As Object, notice As CellNotifyEvents?) As Boolean
+            If Object.Equals(cell.Value, value) Then Return True
+            Dim position As Position = cell.Position
+            Dim e As New ValueChangingEventArgs(position, value, cell.Value)
             RaiseEvent ValueChanging(Me, e)
             If e.Cancel Then Return False
-            Me.FinishChange(position, e.Value, notice)
+            Me.FinishChange(cell, position, e.Value, notice)
             Return True
         End Function
 
-        Private Sub FinishChange(position As Position, value As Object, notice As CellNotifyEvents?)
-            Dim cell As Cell = Me(position.Column, position.Row)
-            cell.Value = value
+        Private Sub FinishChange(cell As Cell, position As Position, value As Object, notice As CellNotifyEvents?)
+            cell.StoreValue(value)
             RaiseEvent ValueChanged(Me, New ValueChangedEventArgs(position))
-            If Not notice.HasValue AndAlso TypeOf cell.Editor Is Editors.CheckBoxEditor Then notice = CellNotifyEvents.ValueChanged
             If notice.HasValue Then RaiseEvent CellNotify(Me, New CellNotifyEventArgs(notice.Value, position))
         End Sub
 
         Private Sub ToggleCheckBox()
             Dim cell As Cell = Me.ActiveCell
             If cell Is Nothing OrElse Not cell.Editable OrElse Not Me.Enabled OrElse Not TypeOf cell.Editor Is Editors.CheckBoxEditor Then Return
-            Me.ChangeValue(_active, Not Editors.CheckBoxEditor.IsChecked(cell.Value), Nothing)
+            Me.ChangeValue(cell, Not Editors.CheckBoxEditor.IsChecked(cell.Value), CellNotifyEvents.ValueChanged)
         End Sub
 
         ''' <summary>Drops the item list of a combo box cell below it; choosing an item changes the value.</summary>
@@ -908,7 +903,7 @@ Namespace GrapeCity.Win.ElTabelleSheet
             list.MinimumSize = New Size(bounds.Width, 0)
             AddHandler list.ItemClicked, Sub(sender, e)
                                              list.Close()
-                                             Me.ChangeValue(position, e.ClickedItem.Tag, CellNotifyEvents.ClickComboBox)
+                                             Me.ChangeValue(cell, e.ClickedItem.Tag, CellNotifyEvents.ClickComboBox)
                                          End Sub
             AddHandler list.Closed, Sub(sender, e) Me.BeginInvoke(New MethodInvoker(AddressOf list.Dispose))
             list.Show(Me, New Point(bounds.Left, bounds.Bottom))
@@ -921,7 +916,7 @@ Namespace GrapeCity.Win.ElTabelleSheet
                 For column As Integer = selection.Left To selection.Right - 1
                     Dim cell As Cell = Me(column, row)
                     If cell.Editable AndAlso Me.ColumnWidth(column) > 0 AndAlso cell.Value IsNot Nothing Then
-                        Me.ChangeValue(New Position(column, row), Nothing, Nothing)
+                        Me.ChangeValue(cell, Nothing, If(TypeOf cell.Editor Is Editors.CheckBoxEditor, CellNotifyEvents.ValueChanged, New CellNotifyEvents?()))
                     End If
                 Next
             Next
