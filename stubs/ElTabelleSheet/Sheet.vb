@@ -895,16 +895,13 @@ Namespace GrapeCity.Win.ElTabelleSheet
             If combo Is Nothing Then Return
             Dim position As Position = _active
             Dim bounds As Rectangle = Me.CellBounds(position.Column, position.Row)
-            Dim list As New ContextMenuStrip() With {.ShowImageMargin = False, .ShowCheckMargin = True}
+            Dim list As New ContextMenuStrip() With {.ShowImageMargin = False, .ShowCheckMargin = True, .MinimumSize = New Size(bounds.Width, 0)}
             For Each entry As KeyValuePair(Of Object, String) In combo.Items
-                Dim menuItem As New ToolStripMenuItem(entry.Value) With {.Tag = entry.Key, .Checked = entry.Value = cell.Text AndAlso cell.Value IsNot Nothing}
+                Dim value As Object = entry.Key
+                Dim menuItem As New ToolStripMenuItem(entry.Value) With {.Checked = entry.Value = cell.Text AndAlso cell.Value IsNot Nothing}
+                AddHandler menuItem.Click, Sub(sender, e) Me.ChangeValue(cell, value, CellNotifyEvents.ClickComboBox)
                 list.Items.Add(menuItem)
             Next
-            list.MinimumSize = New Size(bounds.Width, 0)
-            AddHandler list.ItemClicked, Sub(sender, e)
-                                             list.Close()
-                                             Me.ChangeValue(cell, e.ClickedItem.Tag, CellNotifyEvents.ClickComboBox)
-                                         End Sub
             AddHandler list.Closed, Sub(sender, e) Me.BeginInvoke(New MethodInvoker(AddressOf list.Dispose))
             list.Show(Me, New Point(bounds.Left, bounds.Bottom))
         End Sub
