@@ -144,6 +144,12 @@ Namespace GrapeCity.Win.ElTabelleSheet
             _sheet.CellChanged()
         End Sub
 
+        ''' <summary>Sets the text as the user's input would (a paste): False, with nothing changed, where the cell can't be edited or its editor refuses the text.</summary>
+        Public Function TrySetText(text As String) As Boolean
+            If Not Me.Editable OrElse Not _sheet.Enabled OrElse Not _editor.Accepts(text) Then Return False
+            Return _sheet.ChangeValue(Me, _editor.ToValue(text), Nothing)
+        End Function
+
         ''' <summary>True when the user may change the value.</summary>
         Friend ReadOnly Property Editable As Boolean
             Get

@@ -5,10 +5,10 @@ Namespace GrapeCity.Win.ElTabelleSheet
     ''' before its start holds no cells (the callers build Range(..., -1) for an empty sheet).
     ''' </summary>
     Public Structure Range
-        Friend ReadOnly Column1 As Integer
-        Friend ReadOnly Row1 As Integer
-        Friend ReadOnly Column2 As Integer
-        Friend ReadOnly Row2 As Integer
+        Public ReadOnly Column1 As Integer
+        Public ReadOnly Row1 As Integer
+        Public ReadOnly Column2 As Integer
+        Public ReadOnly Row2 As Integer
         Friend ReadOnly Style As RangeStyle
 
         Public Sub New(column1 As Integer, row1 As Integer, column2 As Integer, row2 As Integer)

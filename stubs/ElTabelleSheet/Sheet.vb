@@ -311,6 +311,25 @@ Namespace GrapeCity.Win.ElTabelleSheet
             End Set
         End Property
 
+        ''' <summary>The selected block, from its top-left to its bottom-right cell; setting it makes its first cell active.</summary>
+        Public Property SelectedRange As Range
+            Get
+                Dim bounds As Rectangle = Me.SelectionBounds()
+                Return New Range(bounds.Left, bounds.Top, bounds.Right - 1, bounds.Bottom - 1)
+            End Get
+            Set(value As Range)
+                Me.MoveTo(value.Column1, value.Row1, False)
+                If _active.Column <> value.Column1 OrElse _active.Row <> value.Row1 Then Return
+                _selectionEnd = New Position(Math.Min(value.Column2, _columns.List.Count - 1), Math.Min(value.Row2, _rows.Count - 1))
+                Me.Invalidate()
+            End Set
+        End Property
+
+        ''' <summary>Opens the in-place editor on the active cell as F2 does; False where the cell can't be edited in place.</summary>
+        Public Function StartEdit() As Boolean
+            Return Me.BeginEdit(Nothing)
+        End Function
+
         Public ReadOnly Property ActiveCell As Cell
             Get
                 If _active.Row >= _rows.Count OrElse _active.Column >= _columns.List.Count Then Return Nothing

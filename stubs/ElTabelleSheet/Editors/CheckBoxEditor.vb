@@ -13,6 +13,11 @@ Namespace GrapeCity.Win.ElTabelleSheet.Editors
             Return If(Boolean.TryParse(text, result), CObj(result), Nothing)
         End Function
 
+        Friend Overrides Function Accepts(text As String) As Boolean
+            Dim result As Boolean
+            Return Boolean.TryParse(text, result)
+        End Function
+
         Friend Overrides Function CreateEditControl(text As String) As Control
             Return Nothing
         End Function

@@ -19,6 +19,10 @@ Namespace GrapeCity.Win.ElTabelleSheet.Editors
             Return Me.Items.Where(Function(item) item.Value = text).Select(Function(item) item.Key).FirstOrDefault()
         End Function
 
+        Friend Overrides Function Accepts(text As String) As Boolean
+            Return text = "" OrElse Me.Items.Any(Function(item) item.Value = text)
+        End Function
+
         Friend Overrides Function CreateEditControl(text As String) As Control
             Return Nothing
         End Function

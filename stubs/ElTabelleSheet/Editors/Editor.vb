@@ -18,6 +18,11 @@ Namespace GrapeCity.Win.ElTabelleSheet.Editors
             Return New TextBox() With {.BorderStyle = BorderStyle.None, .Text = text}
         End Function
 
+        ''' <summary>True when a text put into the cell from outside (a paste) fits this editor.</summary>
+        Friend Overridable Function Accepts(text As String) As Boolean
+            Return True
+        End Function
+
         ''' <summary>The value typed into the edit control; False where the input does not fit this editor.</summary>
         Friend Overridable Function TryGetEditValue(control As Control, ByRef value As Object) As Boolean
             value = Me.ToValue(control.Text)

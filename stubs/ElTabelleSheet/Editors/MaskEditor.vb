@@ -20,6 +20,10 @@ Namespace GrapeCity.Win.ElTabelleSheet.Editors
                                                                   .Text = text, .TextMaskFormat = System.Windows.Forms.MaskFormat.ExcludePromptAndLiterals}
         End Function
 
+        Friend Overrides Function Accepts(text As String) As Boolean
+            Return Me.Format Is Nothing OrElse Me.Format.Accepts(Me.Format.Strip(text))
+        End Function
+
         Friend Overrides Function TryGetEditValue(control As Control, ByRef value As Object) As Boolean
             If Me.Format Is Nothing Then Return MyBase.TryGetEditValue(control, value)
             Dim typed As String = control.Text.Replace(" ", "")

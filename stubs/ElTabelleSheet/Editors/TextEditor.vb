@@ -13,6 +13,11 @@ Namespace GrapeCity.Win.ElTabelleSheet.Editors
             Return box
         End Function
 
+        Friend Overrides Function Accepts(text As String) As Boolean
+            Dim number As Double
+            Return (Me.MaxLength = 0 OrElse text.Length <= Me.MaxLength) AndAlso (Not Me.Numeric OrElse text.Trim() = "" OrElse Double.TryParse(text.Trim(), number))
+        End Function
+
         Friend Overrides Function TryGetEditValue(control As Control, ByRef value As Object) As Boolean
             Dim number As Double
             Dim text As String = If(Me.Numeric, control.Text.Trim(), control.Text)
