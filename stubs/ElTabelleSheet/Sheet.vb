@@ -455,7 +455,7 @@ Namespace GrapeCity.Win.ElTabelleSheet
                 bar.Value = 0
                 Return
             End If
-            bar.Maximum = total - 1
+            bar.Maximum = Math.Max(total - 1, 0)
             bar.LargeChange = Math.Max(visible, 1)
             bar.SmallChange = smallChange
             bar.Value = Math.Min(bar.Value, Math.Max(total - visible, 0))
