@@ -408,6 +408,26 @@ Public Class ApplicationContainer
             Return ret
         End If
 
+        '============================================================
+        'データ取得に使用するノード
+        '============================================================
+        nAppNode = docElem.SelectSingleNode(SupportToolNodeName.確認申請書_建築物)
+        Dim nApp As XmlElement = Nothing
+        If nAppNode IsNot Nothing Then
+            nApp = DirectCast(nAppNode, XmlElement)
+            nAppNode = Nothing
+        Else
+            'ノードが見つからない場合
+            docElem = Nothing
+            xdoc = Nothing
+            MessageBox.Show(fileName & vbCrLf & vbCrLf & _
+                "には、申請に関するデータが存在しませんでした。", _
+                Application.ProductName, _
+                MessageBoxButtons.OK, _
+                MessageBoxIcon.Warning)
+            Return ret
+        End If
+
         '変更建設では、構造一部を保存しておく
         Dim kouzou As String = Me._root.ActiveDocument.ApplicationBuilding.GetValue(DocumentApplicationBuildingKeys.構造)
         Dim ippan As String = Me._root.ActiveDocument.ApplicationBuilding.GetValue(DocumentApplicationBuildingKeys.一部)
@@ -428,26 +448,6 @@ Public Class ApplicationContainer
            Me._root.ActiveDocument.Properties.ProjectFileMode = ProjectFileModeKeys.変更建設 Then
             building.SetValue(DocumentApplicationBuildingKeys.構造, kouzou)
             building.SetValue(DocumentApplicationBuildingKeys.一部, ippan)
-        End If
-
-        '============================================================
-        'データ取得に使用するノード
-        '============================================================
-        nAppNode = docElem.SelectSingleNode(SupportToolNodeName.確認申請書_建築物)
-        Dim nApp As XmlElement = Nothing
-        If nAppNode IsNot Nothing Then
-            nApp = DirectCast(nAppNode, XmlElement)
-            nAppNode = Nothing
-        Else
-            'ノードが見つからない場合
-            docElem = Nothing
-            xdoc = Nothing
-            MessageBox.Show(fileName & vbCrLf & vbCrLf & _
-                "には、申請に関するデータが存在しませんでした。", _
-                Application.ProductName, _
-                MessageBoxButtons.OK, _
-                MessageBoxIcon.Warning)
-            Return ret
         End If
 
         '============================================================

@@ -1,14 +1,25 @@
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
+''' <summary>
+''' コンテナのツールバーとページメニューの色。背景はグラデーションのない単色です。
+''' </summary>
 Public Class CustomizedColorTable
     Inherits ProfessionalColorTable
+
+    Public Overrides ReadOnly Property ToolStripGradientBegin As Color
+        Get
+            Return SystemColors.Control
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property ToolStripGradientMiddle As Color
+        Get
+            Return SystemColors.Control
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property ToolStripGradientEnd As Color
+        Get
+            Return SystemColors.Control
+        End Get
+    End Property
+
 End Class

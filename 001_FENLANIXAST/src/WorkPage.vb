@@ -1,21 +1,24 @@
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
+''' <summary>
+''' コンテナに表示する作業ページ。Key はページの WorkPageKeys の値です。
+''' </summary>
 Public Class WorkPage
     Inherits Form
-    Public ReadOnly Property Key As Integer
+
+    Private _key As Integer
+
+    Public Property Key As Integer
         Get
-            Return Nothing
+            Return _key
         End Get
+        Friend Set(ByVal value As Integer)
+            _key = value
+        End Set
     End Property
+
+    ''' <summary>
+    ''' ドキュメントの内容をページに表示します。
+    ''' </summary>
     Public Overridable Sub RefreshPage()
     End Sub
+
 End Class

@@ -1,14 +1,11 @@
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
+''' <summary>
+''' 作業ページのコンテナ。申請書は ApplicationContainer、ほかは ContainerFormBase が収めます。
+''' </summary>
 Public Enum WorkPageContainerKeys
     申請書
+    住棟
+    住戸
+    長期
+    結果確認
+    液状化
 End Enum

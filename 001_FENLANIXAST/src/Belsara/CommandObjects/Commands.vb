@@ -143,9 +143,13 @@ Public Class Commands
             Return GetCommand("Print", Function() New PrintCommand(_root))
         End Get
     End Property
+    ''' <summary>
+    ''' 申請区分（変更の概要）のページ。メインメニューの申請書ボタンの初めのコマンドで、新規・建設では
+    ''' RefreshButtonState が Application_Summary に替えます。
+    ''' </summary>
     Public ReadOnly Property Application_Division As Command
         Get
-            Return GetCommandFromWorkPageKey(WorkPageKeys.申請書_申請者等の概要)
+            Return GetCommandFromWorkPageKey(WorkPageKeys.申請書_変更概要)
         End Get
     End Property
     Public ReadOnly Property Application_Summary As Command

@@ -25,7 +25,11 @@ Public Class WorkPageCommand
         End Get
     End Property
 
+    ''' <summary>
+    ''' ページをそのコンテナに表示します（表示中のページは格納してから離れます）。
+    ''' </summary>
     Public Overrides Sub Click()
+        _root.ActiveDocument.WorkPages.Show(_key)
     End Sub
 
 End Class

@@ -1,29 +1,37 @@
 Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.UserControlObjects
 
 Namespace Global.Belsara.DialogObjects
 
-Public Class DialogBase
-    Inherits Form
-    Public Sub New()
-    End Sub
-    Public Sub New(root As Root)
-    End Sub
-    Protected ReadOnly Property Root As Root
-        Get
-            Return Nothing
-        End Get
-    End Property
-    Protected Sub InitializeForm()
-    End Sub
-End Class
+    ''' <summary>
+    ''' プログラムのダイアログの基底クラス。Root を持ち、大きさをプログラムの設定に残します。
+    ''' </summary>
+    Public Class DialogBase
+        Inherits Form
+
+        Private _root As Root
+
+        ''' <summary>デザイナ用</summary>
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal root As Root)
+            _root = root
+        End Sub
+
+        Protected ReadOnly Property Root As Root
+            Get
+                Return _root
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' InitializeComponent の後に呼びます。前回閉じたときの大きさで開き、閉じるときに大きさを残します。
+        ''' </summary>
+        Protected Sub InitializeForm()
+            Me.Size = _root.AppConfig.GetFormSize(Me)
+            AddHandler Me.FormClosed, Sub() _root.AppConfig.SetFormBounds(Me)
+        End Sub
+
+    End Class
 
 End Namespace

@@ -23,7 +23,7 @@ Public Class Document
     Friend Sub New(owner As Documents)
         Me._owner = owner
         Me.Properties = New DocumentProperties()
-        Me.WorkPages = New WorkPageCollection()
+        Me.WorkPages = New WorkPageCollection(Me)
         Me.DiagramRoot = New DiagramRoot(Me)
         Me.BackupDiagramRoot = New DiagramRoot(Me)
         Me.ModifyRooms = New ModifyRoomCollection(Me)
@@ -317,6 +317,7 @@ Public Class Document
     ''' 物件を閉じます。ファイルのロックを解きます。deactivate が True でこの物件がアクティブな場合は、アクティブな物件を無しにします。
     ''' </summary>
     Public Sub Close(Optional deactivate As Boolean = True)
+        Me.WorkPages.Close()
         Me.UnLockDocumentFile()
         If Me._owner Is Nothing Then Return
         Me._owner.Remove(Me)

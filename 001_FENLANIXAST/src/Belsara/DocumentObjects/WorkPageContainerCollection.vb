@@ -1,22 +1,34 @@
 Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
 
 Namespace Global.Belsara.DocumentObjects
 
-Public Class WorkPageContainerCollection
-    Public ReadOnly Default Property Item(key As WorkPageContainerKeys) As WorkPageContainer
-        Get
-            Return Nothing
-        End Get
-    End Property
-End Class
+    ''' <summary>
+    ''' ドキュメントの作業ページのコンテナ（キーごとにひとつ）
+    ''' </summary>
+    Public Class WorkPageContainerCollection
+
+        Private _document As Document
+        Private _items As New Dictionary(Of WorkPageContainerKeys, WorkPageContainer)
+
+        Public Sub New(ByVal document As Document)
+            _document = document
+        End Sub
+
+        Default Public ReadOnly Property Item(ByVal key As WorkPageContainerKeys) As WorkPageContainer
+            Get
+                If Not _items.ContainsKey(key) Then _items.Add(key, New WorkPageContainer(_document, key))
+                Return _items(key)
+            End Get
+        End Property
+
+        ''' <summary>コンテナのフォームをすべて破棄します。</summary>
+        Friend Sub Close()
+            For Each container As WorkPageContainer In _items.Values
+                container.Close()
+            Next
+            _items.Clear()
+        End Sub
+
+    End Class
 
 End Namespace
