@@ -27,8 +27,8 @@ Public Class ApplicationSeparateSheet
             _grid.Rows(i).HeaderCell.Value = (i + 1).ToString()
         Next
 
-        Dim okButton As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Anchor = AnchorStyles.Right Or AnchorStyles.Top}
-        Dim cancelButton As New Button With {.Text = "キャンセル", .DialogResult = DialogResult.Cancel, .Anchor = AnchorStyles.Right Or AnchorStyles.Top}
+        Dim okButton As New Button With {.Text = "OK", .Size = New Size(80, 25), .DialogResult = DialogResult.OK, .Anchor = AnchorStyles.Right Or AnchorStyles.Top}
+        Dim cancelButton As New Button With {.Text = "キャンセル", .Size = New Size(80, 25), .DialogResult = DialogResult.Cancel, .Anchor = AnchorStyles.Right Or AnchorStyles.Top}
         Dim buttons As New Panel With {.Dock = DockStyle.Bottom, .Height = 40}
         cancelButton.Location = New Point(buttons.Width - cancelButton.Width - 8, 8)
         okButton.Location = New Point(cancelButton.Left - okButton.Width - 6, 8)

@@ -81,7 +81,7 @@ Public Class ContainerFormBase
         End If
 
         _pagesToolStrip.Items.Clear()
-        Dim label As New ToolStripLabel(_containerKey.ToString())
+        Dim label As New ToolStripLabel(_containerKey.ToString().Replace("_", " "))
         label.BackColor = _menuToolStripLabelBackColor
         label.ForeColor = _menuToolStripLabelForeColor
         label.Margin = New Padding(label.Margin.Left, _menuToolStripItemLargeMargin, label.Margin.Right, label.Margin.Bottom)
@@ -120,8 +120,8 @@ Public Class ContainerFormBase
         AddHandler _returnButton.Click, Sub() _root.ActiveDocument.WorkPages.ReturnMainMenu()
         Dim helpButton As New ToolStripButton("操作方法の表示", My.Resources.Help) With {.Alignment = ToolStripItemAlignment.Right}
         AddHandler helpButton.Click, AddressOf Me.HelpToolStripButtonClickEvent
-        Dim toolStrip As New ToolStrip(_returnButton, helpButton) With {.GripStyle = ToolStripGripStyle.Hidden,
-            .Renderer = New CustomizedRenderer(New CustomizedColorTable())}
+        Dim toolStrip As New ToolStrip With {.GripStyle = ToolStripGripStyle.Hidden, .Renderer = New CustomizedRenderer(New CustomizedColorTable())}
+        toolStrip.Items.AddRange({_returnButton, helpButton})
         Me.Controls.Add(_splitContainer)
         Me.Controls.Add(toolStrip)
         ' 幅は表示の後で（ApplicationContainer と同じく前回の幅、なければ 216）

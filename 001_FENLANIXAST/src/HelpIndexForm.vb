@@ -12,7 +12,10 @@ Public Class HelpIndexForm
         Me.ShowInTaskbar = False
         Me.MinimizeBox = False
         Me.Size = New Size(360, 300)
+        Dim closeButton As New Button With {.Text = "閉じる", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.Cancel}
         Me.Controls.Add(_list)
+        Me.Controls.Add(closeButton)
+        Me.CancelButton = closeButton
     End Sub
 
     ''' <summary>項目を加えます。text が空のときはトピック名を表示します。</summary>

@@ -35,8 +35,8 @@ Public Class IssueNumberDialog
         AddHandler _grid.DefaultValuesNeeded, Sub(sender, e) If _rooms.Count > 0 Then e.Row.Cells(1).Value = _rooms(0).DeliveryNumber_High
         _grid.AllowUserToAddRows = (document.ApplicationChangeOutline.GetIntValue(DocumentApplicationChangeOutlineKeys.住戸範囲区分) = ModifyRoomRangeKeys.一部住戸)
 
-        Dim okButton As New Button With {.Text = "OK", .Anchor = AnchorStyles.Right Or AnchorStyles.Top}
-        Dim cancelButton As New Button With {.Text = "キャンセル", .DialogResult = DialogResult.Cancel, .Anchor = AnchorStyles.Right Or AnchorStyles.Top}
+        Dim okButton As New Button With {.Text = "OK", .Size = New Size(80, 25), .Anchor = AnchorStyles.Right Or AnchorStyles.Top}
+        Dim cancelButton As New Button With {.Text = "キャンセル", .Size = New Size(80, 25), .DialogResult = DialogResult.Cancel, .Anchor = AnchorStyles.Right Or AnchorStyles.Top}
         Dim buttons As New Panel With {.Dock = DockStyle.Bottom, .Height = 40}
         cancelButton.Location = New Point(buttons.Width - cancelButton.Width - 8, 8)
         okButton.Location = New Point(cancelButton.Left - okButton.Width - 6, 8)

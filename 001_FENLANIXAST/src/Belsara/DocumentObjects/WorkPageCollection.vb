@@ -49,20 +49,29 @@ Namespace Global.Belsara.DocumentObjects
         End Function
 
         ''' <summary>
-        ''' ページを収めるコンテナ。住戸のページ（300～470）と長期のページ（480～487）はメインウィンドウの
-        ''' 区分と同じ範囲で振り分けます。
+        ''' ページを収めるコンテナ。メインウィンドウのボタンの区分ごとで、ほかの住戸のページ（300～470）は住戸、
+        ''' 長期のページ（480～487）は長期です。
         ''' </summary>
         Public Shared Function GetContainerKey(ByVal key As WorkPageKeys) As WorkPageContainerKeys
-            Select Case CInt(key)
-                Case 300 To 470 : Return WorkPageContainerKeys.住戸
-                Case 480 To 487 : Return WorkPageContainerKeys.長期
-            End Select
             Select Case key
                 Case WorkPageKeys.住棟_構造, WorkPageKeys.住棟_火災_耐火等級, WorkPageKeys.住棟_劣化の軽減,
                      WorkPageKeys.住棟_維持管理, WorkPageKeys.住棟_更新対策
                     Return WorkPageContainerKeys.住棟
+                Case WorkPageKeys.住戸_火災_感知警報_自住戸, WorkPageKeys.住戸_火災_感知警報_他住戸, WorkPageKeys.住戸_火災_排煙形式,
+                     WorkPageKeys.住戸_火災_平面形状, WorkPageKeys.住戸_火災_脱出対策, WorkPageKeys.住戸_火災_耐火等級
+                    Return WorkPageContainerKeys.住戸_火災
+                Case WorkPageKeys.住戸_温熱環境_断熱性能, WorkPageKeys.住戸_温熱環境_一次エネ, WorkPageKeys.住戸_温熱環境_評価書の表示入力
+                    Return WorkPageContainerKeys.住戸_温熱環境
+                Case WorkPageKeys.住戸_空気_ホルムアルデヒド, WorkPageKeys.住戸_空気_換気 : Return WorkPageContainerKeys.住戸_空気
+                Case WorkPageKeys.住戸_光視環境, WorkPageKeys.住戸_光視_開口部 : Return WorkPageContainerKeys.住戸_光視環境
+                Case WorkPageKeys.住戸_音_重量床, WorkPageKeys.住戸_音_軽量床, WorkPageKeys.住戸_音_界壁, WorkPageKeys.住戸_音_外壁開口部
+                    Return WorkPageContainerKeys.住戸_音
                 Case WorkPageKeys.結果確認 : Return WorkPageContainerKeys.結果確認
                 Case WorkPageKeys.申請書_液状化 : Return WorkPageContainerKeys.液状化
+            End Select
+            Select Case CInt(key)
+                Case 300 To 470 : Return WorkPageContainerKeys.住戸
+                Case 480 To 487 : Return WorkPageContainerKeys.長期
                 Case Else : Return WorkPageContainerKeys.申請書
             End Select
         End Function
