@@ -1,14 +1,8 @@
 Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
 
+''' <summary>
+''' グループ登録確認ダイアログのＯＫボタンのイベントパラメーター。Cancel を True にするとダイアログを閉じず、登録しない。
+''' </summary>
 Public Class GroupConfirmDialog_OkButtonClickEventArgs
     Inherits CancelEventArgs
 End Class
