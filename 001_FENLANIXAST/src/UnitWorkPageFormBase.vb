@@ -226,7 +226,7 @@ Public Class UnitWorkPageFormBase
 
     ''' <summary>記載図書(panel.Tag の DescriptionGroupKeys)をドキュメントから panel の中のコントロール(Tag が DescriptionItemKeys)に表示する</summary>
     Protected Sub LoadDescription(ByVal panel As Control, ByVal document As GroupDocumentBase)
-        Dim values As Dictionary(Of DescriptionItemKeys, Object) = CObj(document)(CType(panel.Tag, DescriptionGroupKeys))
+        Dim values As Dictionary(Of DescriptionItemKeys, Object) = document(CType(panel.Tag, DescriptionGroupKeys))
         _loadingDescription = True
         For Each ctl As Control In GetAllControls(panel)
             If TypeOf ctl.Tag Is DescriptionItemKeys Then
@@ -244,7 +244,7 @@ Public Class UnitWorkPageFormBase
 
     ''' <summary>panel の記載図書をドキュメントに書き込む(チェックは "True"、文字は入力があるものだけ)</summary>
     Protected Sub SaveDescription(ByVal panel As Control, ByVal document As GroupDocumentBase)
-        Dim values As Dictionary(Of DescriptionItemKeys, Object) = CObj(document)(CType(panel.Tag, DescriptionGroupKeys))
+        Dim values As Dictionary(Of DescriptionItemKeys, Object) = document(CType(panel.Tag, DescriptionGroupKeys))
         values.Clear()
         For Each ctl As Control In GetAllControls(panel)
             If TypeOf ctl.Tag Is DescriptionItemKeys Then

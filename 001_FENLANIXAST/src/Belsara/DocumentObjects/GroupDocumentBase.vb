@@ -6,7 +6,7 @@ Namespace Global.Belsara.DocumentObjects
 ''' 住戸をグループに分けて入力するページです。値の読み出しは選択中のグループ（ActiveGroup）から、
 ''' 書き込みは登録先のグループ（DestGroup、無ければ ActiveGroup）へ行います。
 ''' グループが選択されていなければページ自身のデータです。DestGroup は登録（StorePage）の間だけ設定します。
-''' 記載図書（Item）は DestGroup があればそのグループ、無ければ ActiveGroup のものです。
+''' 記載図書（Item）は全グループ共通で、ページ自身のものです（5-2 のページの「記載図書 (全グループ共通)」）。
 ''' </summary>
 Public Class GroupDocumentBase
     Inherits DocumentBase
@@ -40,14 +40,6 @@ Public Class GroupDocumentBase
         Get
             If Me.DestGroup IsNot Nothing Then Return Me.DestGroup.DataDictionary
             Return Me.DataDictionary
-        End Get
-    End Property
-
-    Default Public Overrides ReadOnly Property Item(key As DescriptionGroupKeys) As Dictionary(Of DescriptionItemKeys, Object)
-        Get
-            Dim target As Group = If(Me.DestGroup, Me.ActiveGroup)
-            If target Is Nothing Then Return MyBase.Item(key)
-            Return GetDescription(target.Descriptions, key)
         End Get
     End Property
 
