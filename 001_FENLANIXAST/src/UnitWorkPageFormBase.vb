@@ -50,22 +50,24 @@ Public Class UnitWorkPageFormBase
         _titleLabel = New Label With {.AutoSize = False, .Text = " " & titleText, .BackColor = SystemColors.Highlight, .ForeColor = SystemColors.HighlightText,
                                       .Height = 21, .TextAlign = ContentAlignment.MiddleLeft, .Dock = DockStyle.Top, .Name = "_displayItemHeaderLabelTitle"}
 
-        ' 左: グループ一覧と、登録する住戸を選ぶ住戸一覧
-        Dim listPanel As New Panel With {.Dock = DockStyle.Left, .Width = 240, .Padding = New Padding(ControlMargin)}
-        _groupListView = New ListView With {.View = View.Details, .FullRowSelect = True, .HideSelection = False, .MultiSelect = False, .Dock = DockStyle.Top, .Height = 200}
-        _groupListView.Columns.Add("No.", 35)
-        _groupListView.Columns.Add("概要", 90)
-        _groupListView.Columns.Add("住戸", 100)
-        _unitListBox = New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .IntegralHeight = False}
-        listPanel.Controls.Add(_unitListBox)
-        listPanel.Controls.Add(New Label With {.Text = "住戸 (登録する住戸をチェック)", .Dock = DockStyle.Top, .Height = 22, .TextAlign = ContentAlignment.BottomLeft})
-        listPanel.Controls.Add(_groupListView)
-        listPanel.Controls.Add(New Label With {.Text = "グループ", .Dock = DockStyle.Top, .Height = 16})
+        ' 上: グループ一覧と、登録する住戸を選ぶ住戸一覧
+        Dim listPanel As New Panel With {.Dock = DockStyle.Top, .Height = 150, .Padding = New Padding(ControlMargin, 0, ControlMargin, ControlMargin)}
+        Dim groupBox As New GroupBox With {.Text = "グループ", .Dock = DockStyle.Left, .Width = 360}
+        _groupListView = New ListView With {.View = View.Details, .FullRowSelect = True, .HideSelection = False, .MultiSelect = False, .Dock = DockStyle.Fill, .Name = "_groupListView"}
+        _groupListView.Columns.Add("No.", 40)
+        _groupListView.Columns.Add("概要", 140)
+        _groupListView.Columns.Add("住戸", 160)
+        groupBox.Controls.Add(_groupListView)
+        Dim unitBox As New GroupBox With {.Text = "住戸 (登録する住戸をチェック)", .Dock = DockStyle.Fill}
+        _unitListBox = New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .IntegralHeight = False, .MultiColumn = True, .ColumnWidth = 120, .Name = "_unitListBox"}
+        unitBox.Controls.Add(_unitListBox)
+        listPanel.Controls.Add(unitBox)
+        listPanel.Controls.Add(groupBox)
 
         ' 下: 登録・キャンセル
         Dim buttonPanel As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = ImageButtonHeight + ControlMargin * 2, .Padding = New Padding(ControlMargin, ControlMargin \ 2, FormMarginLeft, 0)}
-        Dim cancelButton As New Button With {.Text = "キャンセル", .Size = New Size(ImageButtonWidth, ImageButtonHeight)}
-        Dim registButton As New Button With {.Text = "登録...", .Size = New Size(ImageButtonWidth, ImageButtonHeight)}
+        Dim cancelButton As New Button With {.Text = "キャンセル", .Size = New Size(ImageButtonWidth, ImageButtonHeight), .Name = "_cancelButton"}
+        Dim registButton As New Button With {.Text = "登録...", .Size = New Size(ImageButtonWidth, ImageButtonHeight), .Name = "_registButton"}
         buttonPanel.Controls.Add(cancelButton)
         buttonPanel.Controls.Add(registButton)
 
@@ -75,11 +77,11 @@ Public Class UnitWorkPageFormBase
         workAreaPanel.Location = New Point(0, 0)
         _descriptionHost = New Panel With {.Dock = DockStyle.Right, .AutoScroll = True, .Visible = False}
 
-        ' ドッキングは後から加えたものが先に決まるので、タイトル、ボタン、一覧、記載図書、入力エリアの順に逆から加える
+        ' ドッキングは後から加えたものが先に決まるので、タイトル、一覧、ボタン、記載図書、入力エリアの順に逆から加える
         Me.Controls.Add(_baseWorkAreaPanel)
         Me.Controls.Add(_descriptionHost)
-        Me.Controls.Add(listPanel)
         Me.Controls.Add(buttonPanel)
+        Me.Controls.Add(listPanel)
         Me.Controls.Add(_titleLabel)
 
         Me.DocumentWorkArea = workAreaPanel
@@ -103,10 +105,10 @@ Public Class UnitWorkPageFormBase
 
     Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
         MyBase.OnVisibleChanged(e)
-        ' 表示するたびにグループ一覧をドキュメントに合わせる
+        ' 表示するたびにグループ一覧をドキュメントに合わせ、表示後(RefreshPage の後)の入力を変更の有無の基準にする
         If Me.Visible AndAlso _groupListView IsNot Nothing AndAlso ActiveUnitDocument IsNot Nothing Then
             RefreshGroupList()
-            SaveControlValues()
+            Me.BeginInvoke(New MethodInvoker(AddressOf SaveControlValues))
         End If
     End Sub
 
