@@ -59,7 +59,7 @@ Public Class UnitWorkPageFormBase
         _groupListView.Columns.Add("住戸", 160)
         groupBox.Controls.Add(_groupListView)
         Dim unitBox As New GroupBox With {.Text = "住戸 (登録する住戸をチェック)", .Dock = DockStyle.Fill}
-        _unitListBox = New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .IntegralHeight = False, .MultiColumn = True, .ColumnWidth = 120, .Name = "_unitListBox"}
+        _unitListBox = New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .IntegralHeight = False, .Name = "_unitListBox"}
         unitBox.Controls.Add(_unitListBox)
         listPanel.Controls.Add(unitBox)
         listPanel.Controls.Add(groupBox)
