@@ -44,6 +44,8 @@ Namespace Global.Belsara.DocumentObjects
         Private Function CreatePage(ByVal key As WorkPageKeys, ByVal containerKey As WorkPageContainerKeys) As WorkPage
             Select Case key
                 Case WorkPageKeys.申請書_変更概要 : Return New ApplicationChangeOutline(Me.Root, containerKey)
+                Case WorkPageKeys.住戸_温熱環境_一次エネ : Return New UnitThermalPrimaryEnergy(Me.Root, containerKey)
+                Case WorkPageKeys.住戸_温熱環境_評価書の表示入力 : Return New UnitThermalEvaluationReport(Me.Root, containerKey)
                 Case Else : Return New WorkPageFormBase(Me.Root, containerKey)
             End Select
         End Function
