@@ -41,16 +41,12 @@ Public Class DocumentBase
     End Property
 
     ''' <summary>記載図書（図書の種類ごとの値）</summary>
-    Default Public Overridable ReadOnly Property Item(key As DescriptionGroupKeys) As Dictionary(Of DescriptionItemKeys, Object)
+    Default Public ReadOnly Property Item(key As DescriptionGroupKeys) As Dictionary(Of DescriptionItemKeys, Object)
         Get
-            Return GetDescription(Me._descriptions, key)
+            If Not Me._descriptions.ContainsKey(key) Then Me._descriptions.Add(key, New Dictionary(Of DescriptionItemKeys, Object))
+            Return Me._descriptions(key)
         End Get
     End Property
-
-    Friend Shared Function GetDescription(descriptions As Dictionary(Of DescriptionGroupKeys, Dictionary(Of DescriptionItemKeys, Object)), key As DescriptionGroupKeys) As Dictionary(Of DescriptionItemKeys, Object)
-        If Not descriptions.ContainsKey(key) Then descriptions.Add(key, New Dictionary(Of DescriptionItemKeys, Object))
-        Return descriptions(key)
-    End Function
 
     ''' <summary>値を返します。無い場合は "" です。</summary>
     Public Function GetValue(key As Integer) As String

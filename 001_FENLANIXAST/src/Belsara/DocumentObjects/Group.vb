@@ -24,7 +24,6 @@ Public Class Group
     Public Property Summary As String = ""
     Public Property Status As GroupCreationTypeKeys = GroupCreationTypeKeys.新規設計
     Public ReadOnly Property ModifyReasons As New GroupModifyReasonCollection()
-    Friend ReadOnly Property Descriptions As New Dictionary(Of DescriptionGroupKeys, Dictionary(Of DescriptionItemKeys, Object))
 
     ''' <summary>グループのある物件</summary>
     Public ReadOnly Property Document As Document
@@ -45,10 +44,6 @@ Public Class Group
         Me.DataDictionary.Clear()
         For Each pair In source.DataDictionary
             Me.DataDictionary.Add(pair.Key, pair.Value)
-        Next
-        Me.Descriptions.Clear()
-        For Each pair In source.Descriptions
-            Me.Descriptions.Add(pair.Key, New Dictionary(Of DescriptionItemKeys, Object)(pair.Value))
         Next
         Me.UnitList.Clear()
         For Each room As DiagramRoom In source.UnitList

@@ -28,7 +28,8 @@ Friend Class ProjectFile
         For Each pair As KeyValuePair(Of String, DocumentBase) In document.SubDocuments
             Dim pageElement As XmlElement = AddElement(root, "Document")
             pageElement.SetAttribute("Name", pair.Key)
-            WriteData(pageElement, pair.Value.BaseDataDictionary, pair.Value.BaseDescriptions)
+            WriteData(pageElement, pair.Value.BaseDataDictionary)
+            WriteDescriptions(pageElement, pair.Value.BaseDescriptions)
             Dim unitPage As GroupDocumentBase = TryCast(pair.Value, GroupDocumentBase)
             If unitPage Is Nothing Then Continue For
             For Each group As Group In unitPage.Groups
@@ -37,7 +38,7 @@ Friend Class ProjectFile
                 groupElement.SetAttribute("Number", group.Number.ToString())
                 WriteAttributes(groupElement, group)
                 groupElement.SetAttribute("Units", String.Join(",", group.UnitList.Select(Function(r) r.Key)))
-                WriteData(groupElement, group.DataDictionary, group.Descriptions)
+                WriteData(groupElement, group.DataDictionary)
                 For Each reason As GroupModifyReason In group.ModifyReasons
                     WriteAttributes(AddElement(groupElement, "ModifyReason"), reason)
                 Next
@@ -74,7 +75,10 @@ Friend Class ProjectFile
         For Each pageElement As XmlElement In root.SelectNodes("Document")
             Dim page As DocumentBase = Nothing
             If Not document.SubDocuments.TryGetValue(pageElement.GetAttribute("Name"), page) Then Continue For
-            ReadData(pageElement, page.BaseDataDictionary, page.BaseDescriptions)
+            ReadData(pageElement, page.BaseDataDictionary)
+            For Each descriptionElement As XmlElement In pageElement.SelectNodes("Description")
+                page(CType([Enum].Parse(GetType(DescriptionGroupKeys), descriptionElement.GetAttribute("Group")), DescriptionGroupKeys))(CType([Enum].Parse(GetType(DescriptionItemKeys), descriptionElement.GetAttribute("Item")), DescriptionItemKeys)) = descriptionElement.InnerText
+            Next
             Dim unitPage As GroupDocumentBase = TryCast(page, GroupDocumentBase)
             If unitPage Is Nothing Then Continue For
             For Each groupElement As XmlElement In pageElement.SelectNodes("Group")
@@ -84,7 +88,7 @@ Friend Class ProjectFile
                     Dim room As DiagramRoom = document.DiagramRoot.Rooms(CInt(key))
                     If room IsNot Nothing Then group.UnitList.Add(room)
                 Next
-                ReadData(groupElement, group.DataDictionary, group.Descriptions)
+                ReadData(groupElement, group.DataDictionary)
                 For Each reasonElement As XmlElement In groupElement.SelectNodes("ModifyReason")
                     ReadAttributes(reasonElement, group.ModifyReasons.Add())
                 Next
@@ -170,12 +174,15 @@ Friend Class ProjectFile
         Next
     End Sub
 
-    Private Shared Sub WriteData(element As XmlElement, data As Dictionary(Of Integer, String), descriptions As Dictionary(Of DescriptionGroupKeys, Dictionary(Of DescriptionItemKeys, Object)))
+    Private Shared Sub WriteData(element As XmlElement, data As Dictionary(Of Integer, String))
         For Each pair In data.OrderBy(Function(d) d.Key)
             Dim dataElement As XmlElement = AddElement(element, "Data")
             dataElement.SetAttribute("Key", pair.Key.ToString())
             dataElement.InnerText = pair.Value
         Next
+    End Sub
+
+    Private Shared Sub WriteDescriptions(element As XmlElement, descriptions As Dictionary(Of DescriptionGroupKeys, Dictionary(Of DescriptionItemKeys, Object)))
         For Each group In descriptions.OrderBy(Function(d) d.Key)
             For Each pair In group.Value.OrderBy(Function(d) d.Key)
                 Dim descriptionElement As XmlElement = AddElement(element, "Description")
@@ -186,14 +193,9 @@ Friend Class ProjectFile
         Next
     End Sub
 
-    Private Shared Sub ReadData(element As XmlElement, data As Dictionary(Of Integer, String), descriptions As Dictionary(Of DescriptionGroupKeys, Dictionary(Of DescriptionItemKeys, Object)))
+    Private Shared Sub ReadData(element As XmlElement, data As Dictionary(Of Integer, String))
         For Each dataElement As XmlElement In element.SelectNodes("Data")
             data(CInt(dataElement.GetAttribute("Key"))) = dataElement.InnerText
-        Next
-        For Each descriptionElement As XmlElement In element.SelectNodes("Description")
-            Dim group As DescriptionGroupKeys = CType([Enum].Parse(GetType(DescriptionGroupKeys), descriptionElement.GetAttribute("Group")), DescriptionGroupKeys)
-            Dim item As DescriptionItemKeys = CType([Enum].Parse(GetType(DescriptionItemKeys), descriptionElement.GetAttribute("Item")), DescriptionItemKeys)
-            DocumentBase.GetDescription(descriptions, group)(item) = descriptionElement.InnerText
         Next
     End Sub
 
