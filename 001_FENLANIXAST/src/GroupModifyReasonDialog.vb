@@ -27,6 +27,7 @@ Public Class GroupModifyReasonDialog
         For Each key As GroupModifyReasonKeys In [Enum].GetValues(GetType(GroupModifyReasonKeys))
             If key <> GroupModifyReasonKeys.None Then _reasonComboBox.Items.Add(key)
         Next
+        _reasonComboBox.Enabled = (_reasonComboBox.Items.Count > 1)
         Dim okButton As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Location = New Point(184, 80), .Size = New Size(75, 25)}
         Dim cancelButton As New Button With {.Text = "キャンセル", .DialogResult = DialogResult.Cancel, .Location = New Point(265, 80), .Size = New Size(75, 25)}
         Me.Controls.Add(okButton)
