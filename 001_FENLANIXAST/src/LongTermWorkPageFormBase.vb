@@ -1,16 +1,11 @@
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
+''' <summary>
+''' 長期使用構造等のページの基本クラス
+''' </summary>
 Public Class LongTermWorkPageFormBase
     Inherits WorkPageFormBase
-    Public Sub New()
+
+    Public Sub New(ByVal root As Root, ByVal containerKeyValue As WorkPageContainerKeys)
+        MyBase.New(root, containerKeyValue)
     End Sub
+
 End Class
