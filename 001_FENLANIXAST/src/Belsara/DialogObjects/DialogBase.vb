@@ -32,6 +32,20 @@ Namespace Global.Belsara.DialogObjects
             AddHandler Me.FormClosed, Sub() _root.AppConfig.SetFormBounds(Me)
         End Sub
 
+        ''' <summary>
+        ''' DialogResult を持つボタンで閉じるときは、Windows と同じく CloseReason を None にします
+        ''' （Mono は UserClosing を渡すので、閉じるボタン・Alt+F4 と区別できなくなるため）。
+        ''' </summary>
+        Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+            If Me.DialogResult = DialogResult.None OrElse e.CloseReason <> CloseReason.UserClosing Then
+                MyBase.OnFormClosing(e)
+                Return
+            End If
+            Dim args As New FormClosingEventArgs(CloseReason.None, e.Cancel)
+            MyBase.OnFormClosing(args)
+            e.Cancel = args.Cancel
+        End Sub
+
     End Class
 
 End Namespace

@@ -46,6 +46,8 @@ Namespace Global.Belsara.DocumentObjects
                 Case WorkPageKeys.申請書_変更概要 : Return New ApplicationChangeOutline(Me.Root, containerKey)
                 Case WorkPageKeys.住戸_温熱環境_一次エネ : Return New UnitThermalPrimaryEnergy(Me.Root, containerKey)
                 Case WorkPageKeys.住戸_温熱環境_評価書の表示入力 : Return New UnitThermalEvaluationReport(Me.Root, containerKey)
+                Case WorkPageKeys.長期_認定申請書_第一号様式 : Return New LongTermApplication(Me.Root, containerKey, PrintDocumentObjects.LongTermApplianceTypes.No1)
+                Case WorkPageKeys.長期_認定申請書_第四号様式 : Return New LongTermApplication(Me.Root, containerKey, PrintDocumentObjects.LongTermApplianceTypes.No4)
                 Case Else : Return New WorkPageFormBase(Me.Root, containerKey)
             End Select
         End Function
