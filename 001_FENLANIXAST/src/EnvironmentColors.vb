@@ -1,14 +1,11 @@
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
+''' <summary>
+''' 画面の環境色
+''' </summary>
 Public Class EnvironmentColors
-    Public Property NonEditCellBack As Color
+
+    ''' <summary>
+    ''' 編集できないセルの背景色
+    ''' </summary>
+    Public Property NonEditCellBack As Color = SystemColors.Control
+
 End Class

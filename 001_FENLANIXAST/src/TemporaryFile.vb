@@ -1,18 +1,18 @@
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.ExcelLateBinding
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
+''' <summary>
+''' 作業用ファイル。プログラムの終了時に削除されます。
+''' </summary>
 Public Class TemporaryFile
+
+    Private _fullPath As String
+
+    Public Sub New(ByVal fullPath As String)
+        _fullPath = fullPath
+    End Sub
+
     Public ReadOnly Property FullPath As String
         Get
-            Return Nothing
+            Return _fullPath
         End Get
     End Property
+
 End Class
