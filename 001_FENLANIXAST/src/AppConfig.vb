@@ -45,9 +45,10 @@ Public Class AppConfig
     End Function
 
     ''' <summary>
-    ''' フォームがどの画面の作業領域にも掛からない場合、最も近い画面の作業領域に収めます。
+    ''' フォームを今の位置に表示するようにします。どの画面の作業領域にも掛からない場合は、最も近い画面の作業領域に収めます。
     ''' </summary>
     Public Sub SetFormPosInScreen(ByVal form As Form)
+        form.StartPosition = FormStartPosition.Manual
         For Each s As Screen In Screen.AllScreens
             If s.WorkingArea.IntersectsWith(form.Bounds) Then
                 Return

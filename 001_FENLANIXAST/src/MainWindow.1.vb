@@ -81,7 +81,7 @@ Partial Public Class MainWindow
         Do While items.IndexOf(accessHistryEndSeparator) - items.IndexOf(accessHistryStartSeparator) > 1
             items.RemoveAt(items.IndexOf(accessHistryStartSeparator) + 1)
         Loop
-        Dim histrys As List(Of String) = _root.CommonData.FileAccessHistrys
+        Dim histrys As List(Of String) = _documents.FileAccessHistrys
         For i As Integer = 0 To histrys.Count - 1
             Dim item As New ToolStripMenuItem("&" & (i + 1) & " " & histrys(i))
             item.Tag = histrys(i)

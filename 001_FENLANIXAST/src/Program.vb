@@ -13,7 +13,8 @@ Public Class Program
         If args.Length > 0 Then
             filePath = args(0)
         End If
-        Application.Run(New MainWindow(root, filePath))
+        root.MainWindow = New MainWindow(root, filePath)
+        Application.Run(root.MainWindow)
     End Sub
 
 End Class

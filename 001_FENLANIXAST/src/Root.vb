@@ -6,7 +6,7 @@ Imports Belsara.CommandObjects
 ''' </summary>
 Public Class Root
 
-    Private _commonData As New CommonData()
+    Private _commonData As CommonData
     Private _temporaryFiles As New TemporaryFileCollection()
     Private _commands As Commands
     Private _documents As Documents
@@ -15,6 +15,7 @@ Public Class Root
     Public Sub New()
         _commands = New Commands(Me)
         _documents = New Documents(Me)
+        _commonData = New CommonData(Me)
     End Sub
 
     ''' <summary>

@@ -20,13 +20,11 @@ Public Class ProgramTests
         Assert.Equal("申請予定時期を選択してください。", window.StatusLabel.Text)
 
         window.Bounds = New Rectangle(30, 40, 700, 500)
-        '終了の確認に「はい」と答えます。
+        '終了の確認に「はい」（メッセージボックスの最初のボタン）と答えます。
         Dim answer As New Timer() With {.Interval = 200}
         AddHandler answer.Tick, Sub()
-                                    For Each f As Form In Application.OpenForms
-                                        For Each b As Button In f.Controls.OfType(Of Button)()
-                                            If b.DialogResult = DialogResult.Yes Then b.PerformClick()
-                                        Next
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x IsNot window).ToList()
+                                        f.Controls.OfType(Of Button)().First().PerformClick()
                                     Next
                                 End Sub
         answer.Start()
@@ -56,7 +54,7 @@ Public Class ProgramTests
         Assert.Equal("", root.ActiveDocument.Properties.SubjectName)
         Assert.True(window.OpenDocument(filePath, False))
         Assert.Equal("試験物件", root.ActiveDocument.Properties.SubjectName)
-        Assert.Equal(filePath, root.CommonData.FileAccessHistrys(0))
+        Assert.Equal(filePath, root.Documents.FileAccessHistrys(0))
 
         window.CloseDocument()
         window.Dispose()
