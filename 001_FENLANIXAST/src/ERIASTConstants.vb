@@ -8,11 +8,41 @@ Public Class ERIASTConstants
     Public Const RankGroupComboBoxItemSpace As Integer = 5
     ''' <summary>等級グループチェックボックスの１列の最大幅</summary>
     Public Const RankGroupComboBoxMaximumSpan As Integer = 80
+    ''' <summary>
+    ''' 文字列を Shift_JIS のバイト数で byteLength 以内に切り詰めます(全角文字は2バイト、文字の途中では切りません)。
+    ''' </summary>
     Public Shared Function ByteCutString(value As String, byteLength As Integer) As String
-        Return Nothing
+        If value Is Nothing Then
+            Return ""
+        End If
+        Dim sjis As System.Text.Encoding = System.Text.Encoding.GetEncoding("shift_jis")
+        Dim length As Integer = value.Length
+        Do While sjis.GetByteCount(value.Substring(0, length)) > byteLength
+            length -= 1
+        Loop
+        Return value.Substring(0, length)
     End Function
+
+    ''' <summary>
+    ''' 文字列を1行 lineByteLength バイト(Shift_JIS)以内の行に折り返し、改行(LF)でつないで返します。
+    ''' 元の改行も行の区切りです。maxLines を超える行は捨てます。lineCount に行数を返します(空文字は0行)。
+    ''' </summary>
     Public Shared Function GetMultilineText(value As String, maxLines As Integer, lineByteLength As Integer, ByRef lineCount As Integer) As String
-        Return Nothing
+        Dim lines As New List(Of String)
+        If Not String.IsNullOrEmpty(value) Then
+            For Each paragraph As String In value.Replace(vbCrLf, vbLf).Split(ChrW(10))
+                Do
+                    Dim line As String = ByteCutString(paragraph, lineByteLength)
+                    lines.Add(line)
+                    paragraph = paragraph.Substring(line.Length)
+                Loop While paragraph.Length > 0
+            Next
+        End If
+        If lines.Count > maxLines Then
+            lines.RemoveRange(maxLines, lines.Count - maxLines)
+        End If
+        lineCount = lines.Count
+        Return String.Join(vbLf, lines)
     End Function
     ''' <summary>温熱環境の地域区分(値は区分の番号)</summary>
     Public Enum ThermalAreaTypeKeys

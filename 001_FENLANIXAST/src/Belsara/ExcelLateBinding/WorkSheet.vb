@@ -1,20 +1,20 @@
-Imports FENLANIX.AST
-Imports System.ComponentModel
-Imports Belsara.DocumentObjects
-Imports Belsara.FixedDataObjects
-Imports Belsara.CommandObjects
-Imports Belsara.VirtualExcel
-Imports Belsara.BaseCollections
-Imports Belsara.PrintDocumentObjects
-Imports Belsara.DialogObjects
-Imports Belsara.UserControlObjects
-
 Namespace Global.Belsara.ExcelLateBinding
 
-Public Class WorkSheet
-    Public Function PageSetup() As PageSetup
-        Return Nothing
-    End Function
-End Class
+    ''' <summary>
+    ''' Excel(CreateObject("Excel.Application") で起動したもの)のワークシートを遅延バインディングで扱います。
+    ''' </summary>
+    Public Class WorkSheet
+        Private ReadOnly _sheet As Object
+
+        ''' <param name="sheet">Excel のワークシート</param>
+        Public Sub New(ByVal sheet As Object)
+            _sheet = sheet
+        End Sub
+
+        ''' <summary>Excel のページ設定(PageSetup)</summary>
+        Public Function PageSetup() As Object
+            Return _sheet.PageSetup
+        End Function
+    End Class
 
 End Namespace
