@@ -32,8 +32,8 @@ Public Class PrintCommand
                 list.Items.Add(book.Name, True)
             Next
             Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = 34}
-            Dim cancelButton As New Button With {.Text = "キャンセル", .DialogResult = DialogResult.Cancel}
-            Dim okButton As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}
+            Dim cancelButton As New Button With {.Text = "キャンセル", .DialogResult = DialogResult.Cancel, .Height = 25}
+            Dim okButton As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Height = 25}
             buttons.Controls.AddRange({cancelButton, okButton})
             f.Controls.AddRange({list, buttons})
             f.AcceptButton = okButton

@@ -12,8 +12,8 @@ Namespace Global.Belsara.DialogObjects
         Private ReadOnly _books As New List(Of PrintDocumentExportBase)
         Private ReadOnly _bookList As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .IntegralHeight = False}
         Private ReadOnly _folderTextBox As New TextBox With {.Width = 280}
-        Private WithEvents _browseButton As New Button With {.Text = "参照..."}
-        Private WithEvents _okButton As New Button With {.Text = "OK"}
+        Private WithEvents _browseButton As New Button With {.Text = "参照...", .Height = 25}
+        Private WithEvents _okButton As New Button With {.Text = "OK", .Height = 25}
 
         Public Sub New(ByVal root As Root)
             MyBase.New(root)
@@ -39,7 +39,7 @@ Namespace Global.Belsara.DialogObjects
             Dim folderPanel As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = 34}
             folderPanel.Controls.AddRange({New Label With {.Text = "出力先", .AutoSize = True, .Padding = New Padding(0, 6, 0, 0)}, _folderTextBox, _browseButton})
             Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = 34}
-            Dim cancel As New Button With {.Text = "キャンセル", .DialogResult = DialogResult.Cancel}
+            Dim cancel As New Button With {.Text = "キャンセル", .DialogResult = DialogResult.Cancel, .Height = 25}
             buttons.Controls.AddRange({cancel, _okButton})
             Me.Controls.AddRange({_bookList, folderPanel, buttons})
             Me.AcceptButton = _okButton
