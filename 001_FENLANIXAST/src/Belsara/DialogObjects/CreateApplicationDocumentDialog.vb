@@ -11,7 +11,7 @@ Namespace Global.Belsara.DialogObjects
 
         Private ReadOnly _books As New List(Of PrintDocumentExportBase)
         Private ReadOnly _bookList As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True, .IntegralHeight = False}
-        Private ReadOnly _folderTextBox As New TextBox With {.Width = 280}
+        Private ReadOnly _folderTextBox As New TextBox With {.Width = 240}
         Private WithEvents _browseButton As New Button With {.Text = "参照...", .Height = 25}
         Private WithEvents _okButton As New Button With {.Text = "OK", .Height = 25}
 
