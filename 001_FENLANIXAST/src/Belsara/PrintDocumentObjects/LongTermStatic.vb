@@ -13,7 +13,7 @@ Namespace Global.Belsara.PrintDocumentObjects
         ''' lastRowNumber を次の行へ進めます。
         ''' </summary>
         Public Shared Sub mountDocument(ByVal exSheet As ExcelSheet, ByVal document As DocumentBase, ByVal groupKey As DescriptionGroupKeys, ByVal itemKey As DescriptionItemKeys, ByVal cellKey As Integer, ByRef lastRowNumber As Integer)
-            Dim items As Object = CObj(document)(groupKey)
+            Dim items As Dictionary(Of DescriptionItemKeys, Object) = document(groupKey)
             If items.ContainsKey(itemKey) AndAlso items(itemKey).ToString = "True" Then
                 exSheet.SetValue(cellKey, lastRowNumber, 0, itemKey.ToString)
                 lastRowNumber += 1
@@ -25,7 +25,7 @@ Namespace Global.Belsara.PrintDocumentObjects
         ''' lastRowNumber を進めます。
         ''' </summary>
         Public Shared Sub mountOtherDocument(ByVal exSheet As ExcelSheet, ByVal document As DocumentBase, ByVal groupKey As DescriptionGroupKeys, ByVal cellKey As Integer, ByRef lastRowNumber As Integer, ByVal otherCount As Integer)
-            Dim items As Object = CObj(document)(groupKey)
+            Dim items As Dictionary(Of DescriptionItemKeys, Object) = document(groupKey)
             For Each itemKey As DescriptionItemKeys In {DescriptionItemKeys.その他, DescriptionItemKeys.その他2, DescriptionItemKeys.その他3}.Take(otherCount)
                 If items.ContainsKey(itemKey) AndAlso items(itemKey).ToString.Trim.Length > 0 Then
                     exSheet.SetValue(cellKey, lastRowNumber, 0, items(itemKey).ToString.Trim)
