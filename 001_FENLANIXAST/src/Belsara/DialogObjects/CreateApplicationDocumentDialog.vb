@@ -22,7 +22,7 @@ Namespace Global.Belsara.DialogObjects
             Me.MaximizeBox = False
             Me.MinimizeBox = False
             Me.ShowInTaskbar = False
-            Me.StartPosition = FormStartPosition.CenterParent
+            Me.StartPosition = FormStartPosition.CenterScreen
             Me.ClientSize = New Size(400, 220)
 
             _books.Add(New PrintDocumentExportOfApplication(root.ActiveDocument))
