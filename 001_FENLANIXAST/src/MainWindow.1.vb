@@ -116,6 +116,28 @@ Partial Public Class MainWindow
         RefreshToolStripItems()
     End Sub
 
+    Private _toolStripItemStates As String
+
+    ''' <summary>
+    ''' 編集コマンドはアクティブなページのシートの選択とフォーカスで実行できるかが変わるので、入力の合間に
+    ''' コマンドの状態を確かめ、変わっていればツールバーとメニューを更新します。
+    ''' </summary>
+    Private Sub MainWindow_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        AddHandler Application.Idle, AddressOf application_Idle
+    End Sub
+
+    Private Sub application_Idle(ByVal sender As Object, ByVal e As EventArgs)
+        If _closed OrElse Me.IsDisposed Then
+            RemoveHandler Application.Idle, AddressOf application_Idle
+            Return
+        End If
+        Dim states As String = String.Concat(toolStripItems.Select(Function(item) If(TypeOf item.Tag Is Belsara.CommandObjects.Command AndAlso DirectCast(item.Tag, Belsara.CommandObjects.Command).Enabled, "1", "0")))
+        If states <> _toolStripItemStates Then
+            _toolStripItemStates = states
+            RefreshToolStripItems()
+        End If
+    End Sub
+
     Public Enum MonitorFlags
         MONITOR_DEFAULTTONULL = 0
         MONITOR_DEFAULTTOPRIMARY = 1

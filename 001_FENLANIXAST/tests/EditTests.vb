@@ -1,6 +1,7 @@
 Imports System.ComponentModel
 Imports System.Windows.Forms
 Imports Belsara.ElTabelle
+Imports FENLANIX.AST
 Imports GrapeCity.Win.ElTabelleSheet
 
 Public Class EditTests
@@ -88,6 +89,60 @@ Public Class EditTests
         Assert.True(EditManager.CanInsertRowPaste(sheet))
         EditManager.InsertRowPaste(sheet)
         Assert.Equal({"c|d", "|", "c|d", "|"}, Enumerable.Range(0, 4).Select(Function(r) RowText(sheet, r)))
+    End Sub
+
+    <Fact>
+    Public Sub EditCommandsActOnlyWhileTheActivePagesSheetHasTheFocus()
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N")))
+        Dim root As New Root()
+        Dim window As New MainWindow(root, "")
+        root.MainWindow = window
+        window.Show()
+        Application.DoEvents()
+        Assert.False(root.Commands.Copy.Enabled)
+        root.ActiveDocument.WorkPages.Show(WorkPageKeys.申請書_液状化)
+        Dim sheet As Sheet = NewSheet("sheet; columns=2; rows=2", "a|b")
+        Dim box As New TextBox()
+        root.ActiveWorkPage.Controls.AddRange({sheet, box})
+        root.ActiveWorkPage.ActiveControl = sheet
+        Assert.True(root.Commands.Copy.Enabled)
+        Assert.True(root.Commands.Clear.Enabled)
+        root.Commands.Clear.Click()
+        Assert.Equal("|b", RowText(sheet, 0))
+        root.ActiveWorkPage.ActiveControl = box
+        Assert.False(root.Commands.Copy.Enabled)
+        Assert.False(root.Commands.Paste.Enabled)
+        window.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub HelpListsTheTopicsRecordedForTheWindowFocusedControlFirst()
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N")))
+        Dim root As New Root()
+        Dim window As New MainWindow(root, "")
+        root.MainWindow = window
+        window.Show()
+        Dim box As New TextBox()
+        window.Controls.Add(box)
+        root.SetHelpTopic(box, HelpTopicIDs.変更の概要)
+        window.ActiveControl = box
+        Application.DoEvents()
+        Dim shown As String() = Nothing
+        Dim reader As New Timer() With {.Interval = 200}
+        AddHandler reader.Tick, Sub()
+                                    Dim help As Form = Application.OpenForms.OfType(Of HelpIndexForm)().FirstOrDefault()
+                                    If help Is Nothing Then Return
+                                    shown = help.Controls.OfType(Of ListBox)().Single().Items.Cast(Of Object)().Select(Function(item) item.ToString()).ToArray()
+                                    help.Close()
+                                End Sub
+        reader.Start()
+        root.Commands.Help.Click()
+        reader.Dispose()
+        Assert.Equal(shown.Distinct().Count(), shown.Length)
+        Assert.Contains(HelpTopicIDs.起動画面_メインメニュー.ToString(), shown)
+        Assert.Contains(HelpTopicIDs.申請書の作成.ToString(), shown)
+        Assert.Equal(HelpTopicIDs.変更の概要.ToString(), shown(0))
+        window.Dispose()
     End Sub
 
 End Class
