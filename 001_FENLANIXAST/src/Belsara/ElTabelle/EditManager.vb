@@ -20,6 +20,16 @@ Public Class EditManager
     Private Const ClipboardFormat As String = "Belsara.ElTabelle.EditManager"
 
     ''' <summary>
+    ''' 最後に読んだ（または載せた）クリップボードの内容。読むと X のイベントが起きて画面のアイドル処理が
+    ''' 繰り返されるので、有効・無効の判定では ClipboardCacheTime のあいだこれを使います。
+    ''' </summary>
+    Private Shared _clipboardLines As String()()
+    Private Shared _clipboardType As AppClipboardSheetDataTypes
+    Private Shared _clipboardWorkType As AppClipboardWorkTypes
+    Private Shared _clipboardReadTime As DateTime
+    Private Shared ReadOnly ClipboardCacheTime As TimeSpan = TimeSpan.FromMilliseconds(300)
+
+    ''' <summary>
     ''' アクティブなページでフォーカスのあるシート。シート以外（セルの編集中を含む）にフォーカスがあるとき、
     ''' シートが使えないとき、ページがないときは Nothing です。
     ''' </summary>
@@ -58,6 +68,10 @@ Public Class EditManager
         data.SetData(DataFormats.UnicodeText, String.Join(vbCrLf, lines))
         data.SetData(ClipboardFormat, type.ToString() & "," & workType.ToString())
         Clipboard.SetDataObject(data, True)
+        _clipboardLines = lines.Select(Function(line) line.Split(ControlChars.Tab)).ToArray()
+        _clipboardType = type
+        _clipboardWorkType = workType
+        _clipboardReadTime = DateTime.UtcNow
     End Sub
 
     ''' <summary>
@@ -66,7 +80,7 @@ Public Class EditManager
     ''' </summary>
     Public Shared Sub Paste(ByVal sheet As Sheet)
         Dim type As AppClipboardSheetDataTypes
-        Dim lines As String()() = GetClipboardLines(type, Nothing)
+        Dim lines As String()() = GetClipboardLines(False, type, Nothing)
         If lines Is Nothing Then Return
         Dim start As Position = GetPasteStart(sheet, type)
         Dim lastColumn As Integer = start.Column
@@ -82,7 +96,7 @@ Public Class EditManager
 
     Public Shared Function CanPaste(ByVal sheet As Sheet) As Boolean
         Dim type As AppClipboardSheetDataTypes
-        If GetClipboardLines(type, Nothing) Is Nothing Then Return False
+        If GetClipboardLines(True, type, Nothing) Is Nothing Then Return False
         Dim start As Position = GetPasteStart(sheet, type)
         Select Case type
             Case AppClipboardSheetDataTypes.Row
@@ -112,14 +126,15 @@ Public Class EditManager
     ''' </summary>
     Public Shared Sub InsertRowPaste(ByVal sheet As Sheet)
         Dim range As Range = sheet.SelectedRange
-        Dim lines As String()() = GetCopiedRows()
+        Dim lines As String()() = GetCopiedRows(False)
+        If lines Is Nothing Then Return
         ShiftRows(sheet, range.Row1, lines.Length)
         sheet.SelectedRange = New Range(0, range.Row1, 0, range.Row1)
         Paste(sheet)
     End Sub
 
     Public Shared Function CanInsertRowPaste(ByVal sheet As Sheet) As Boolean
-        Dim lines As String()() = GetCopiedRows()
+        Dim lines As String()() = GetCopiedRows(True)
         Return lines IsNot Nothing AndAlso CanShiftRows(sheet, sheet.SelectedRange.Row1, lines.Length)
     End Function
 
@@ -200,24 +215,33 @@ Public Class EditManager
 
     ''' <summary>
     ''' クリップボードのテキストを行とセルに分けたもの（なければ Nothing）。ほかのプログラムのテキストは Text・Copy です。
+    ''' cached なら、読んでから ClipboardCacheTime のあいだは前回の内容を返します。
     ''' </summary>
-    Private Shared Function GetClipboardLines(ByRef type As AppClipboardSheetDataTypes, ByRef workType As AppClipboardWorkTypes) As String()()
-        If Not Clipboard.ContainsText() Then Return Nothing
-        Dim kinds As String() = If(TryCast(Clipboard.GetData(ClipboardFormat), String), "Text,Copy").Split(","c)
-        type = DirectCast([Enum].Parse(GetType(AppClipboardSheetDataTypes), kinds(0)), AppClipboardSheetDataTypes)
-        workType = DirectCast([Enum].Parse(GetType(AppClipboardWorkTypes), kinds(1)), AppClipboardWorkTypes)
-        Dim text As String = Clipboard.GetText().Replace(vbCrLf, vbLf).TrimEnd(ControlChars.Lf)
-        Return text.Split(ControlChars.Lf).Select(Function(line) line.Split(ControlChars.Tab)).ToArray()
+    Private Shared Function GetClipboardLines(ByVal cached As Boolean, ByRef type As AppClipboardSheetDataTypes, ByRef workType As AppClipboardWorkTypes) As String()()
+        If Not cached OrElse DateTime.UtcNow - _clipboardReadTime > ClipboardCacheTime Then
+            _clipboardLines = Nothing
+            If Clipboard.ContainsText() Then
+                Dim kinds As String() = If(TryCast(Clipboard.GetData(ClipboardFormat), String), "Text,Copy").Split(","c)
+                _clipboardType = DirectCast([Enum].Parse(GetType(AppClipboardSheetDataTypes), kinds(0)), AppClipboardSheetDataTypes)
+                _clipboardWorkType = DirectCast([Enum].Parse(GetType(AppClipboardWorkTypes), kinds(1)), AppClipboardWorkTypes)
+                Dim text As String = Clipboard.GetText().Replace(vbCrLf, vbLf).TrimEnd(ControlChars.Lf)
+                _clipboardLines = text.Split(ControlChars.Lf).Select(Function(line) line.Split(ControlChars.Tab)).ToArray()
+            End If
+            _clipboardReadTime = DateTime.UtcNow
+        End If
+        type = _clipboardType
+        workType = _clipboardWorkType
+        Return _clipboardLines
     End Function
 
     ''' <summary>
     ''' クリップボードにあるコピーした行（Row・Copy でなければ Nothing）
     ''' </summary>
-    Private Shared Function GetCopiedRows() As String()()
+    Private Shared Function GetCopiedRows(ByVal cached As Boolean) As String()()
         Dim type As AppClipboardSheetDataTypes
         Dim workType As AppClipboardWorkTypes
-        Dim lines As String()() = GetClipboardLines(type, workType)
-        If type <> AppClipboardSheetDataTypes.Row OrElse workType <> AppClipboardWorkTypes.Copy Then Return Nothing
+        Dim lines As String()() = GetClipboardLines(cached, type, workType)
+        If lines Is Nothing OrElse type <> AppClipboardSheetDataTypes.Row OrElse workType <> AppClipboardWorkTypes.Copy Then Return Nothing
         Return lines
     End Function
 
