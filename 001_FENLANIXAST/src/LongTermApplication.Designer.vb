@@ -234,6 +234,8 @@ Partial Class LongTermApplication
         Me.Label123 = NewLabel(_4containerSecondSidePanel, "２．「建築後の住宅の維持保全の方法の概要」欄には、点検の時期及び内容の概要を記入してください。", 34, 620, 46)
         Me.Label122 = NewLabel(_4containerSecondSidePanel, "３．管理者等が定まっていない場合は、第一面の「管理者等の決定の予定時期」欄にその予定時期を記入してください。", 34, 670, 72)
         Me.Label201 = NewLabel(_4containerSecondSidePanel, "", 34, 825, 88)
+        ' 6 行の注意書きを RefreshText が決めた 88 ピクセルに収める
+        Me.Label201.Font = New Font(Me.Font.FontFamily, 7.0!)
         Me.Label201.Visible = False
         Me.Label121 = NewLabel(_4containerSecondSidePanel, "４．記入欄が不足する場合は、別紙に記入して添付してください。", 34, 746, 40)
 
