@@ -180,6 +180,16 @@ Partial Public Class MainWindow
 
         'モードを変更設計申請にする
         _root.ActiveDocument.ConvertModifyDesignDocument()
+        '変更する住戸と交付番号を指定する。中断した場合は元の物件ファイルを開き直す
+        If New ModifyStartupDialog(_root).ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then
+            modifyFilePath = _root.ActiveDocument.FilePath
+            _root.ActiveDocument.Close()
+            OpenDocument(modifyFilePath, False)
+            Exit Sub
+        End If
+        With _root.ActiveDocument.ApplicationChangeOutline
+            .SetValue(DocumentApplicationChangeOutlineKeys.住戸範囲区分, CInt([Enum].Parse(GetType(ModifyRoomRangeKeys), .GetValue(DocumentApplicationChangeOutlineKeys.交付番号区分))).ToString())
+        End With
 
         '現在アクティブなドキュメントを指定したファイルパスに複製
         _root.ActiveDocument.FilePath = modifyFilePath
@@ -294,7 +304,7 @@ Partial Public Class MainWindow
 
 
     '変更履歴
-    Private Sub _revisionHistoryButton_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub _revisionHistoryButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _revisionHistoryButton.Click
 
         If _root.ActiveDocument Is Nothing Then
             Exit Sub

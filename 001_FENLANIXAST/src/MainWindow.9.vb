@@ -324,7 +324,7 @@ Partial Public Class MainWindow
                     If evaluationItemType = Belsara.FixedDataObjects.EvaluationItemTypeKeys.温熱5_1 AndAlso
                     selectTime = Belsara.DocumentObjects.TimingOfApplicationKeys.After230401 AndAlso
                     (rank = 3 Or rank = 2) AndAlso
-                    Integer.TryParse(group.DataDictionary(5), region) Then
+                    group.DataDictionary.ContainsKey(5) AndAlso Integer.TryParse(group.DataDictionary(5), region) Then
                         '等級3、2かつ地域8の場合も削除の対象
                         If region = 8 Then
                             isRemove = True
