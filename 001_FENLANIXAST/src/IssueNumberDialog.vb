@@ -31,8 +31,6 @@ Public Class IssueNumberDialog
                 _grid(0, row).ReadOnly = True
             End If
         Next
-        ' 追加する住戸の交付番号（上）は、ModifyStartupDialog と同じく最初の住戸のものを初期値にします。
-        AddHandler _grid.DefaultValuesNeeded, Sub(sender, e) If _rooms.Count > 0 Then e.Row.Cells(1).Value = _rooms(0).DeliveryNumber_High
         _grid.AllowUserToAddRows = (document.ApplicationChangeOutline.GetIntValue(DocumentApplicationChangeOutlineKeys.住戸範囲区分) = ModifyRoomRangeKeys.一部住戸)
 
         Dim okButton As New Button With {.Text = "OK", .Size = New Size(80, 25), .Anchor = AnchorStyles.Right Or AnchorStyles.Top}
@@ -84,8 +82,10 @@ Public Class IssueNumberDialog
             mr.CurrentRoom = document.DiagramRoot.Rooms.Item(room.Key)
             _rooms.Add(mr)
         Next
+        ' 交付番号（上）の空いた住戸は、ModifyStartupDialog と同じく最初の住戸のものにします。
         For i As Integer = 0 To _rooms.Count - 1
-            _rooms(i).DeliveryNumber_High = Convert.ToString(_grid(1, i).Value).Trim()
+            Dim high As String = Convert.ToString(_grid(1, i).Value).Trim()
+            _rooms(i).DeliveryNumber_High = If(high = "", _rooms(0).DeliveryNumber_High, high)
             _rooms(i).DeliveryNumber_Low = Convert.ToString(_grid(2, i).Value).Trim()
         Next
         document.ModifyRooms.Sort()
