@@ -58,6 +58,7 @@ Partial Public Class MainWindow
     ''' </summary>
     Private Function DocumentCloseValidation() As Boolean
         Dim doc As Document = _documents.ActiveItem
+        If doc IsNot Nothing Then doc.WorkPages.StorePage()
         If doc Is Nothing OrElse Not doc.Modified OrElse doc.Properties.Evaluated Then
             Return True
         End If

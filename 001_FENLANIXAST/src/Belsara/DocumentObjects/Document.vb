@@ -289,8 +289,9 @@ Public Class Document
         Me._savedImage = ProjectFile.ToBytes(Me)
     End Sub
 
-    ''' <summary>FilePath に保存します。パスが変わった場合は新しいファイルをロックします。</summary>
+    ''' <summary>表示中の作業ページを格納して、FilePath に保存します。パスが変わった場合は新しいファイルをロックします。</summary>
     Public Sub Save()
+        Me.WorkPages.StorePage()
         If Me._fileStream Is Nothing OrElse Me._fileStream.Name <> Path.GetFullPath(Me.FilePath) Then
             Dim stream As FileStream = LockFile(Me.FilePath, FileMode.OpenOrCreate)
             Me.UnLockDocumentFile()
