@@ -22,6 +22,22 @@ Partial Public Class MainWindow
                 If isNew Then
                     doc.UnLockDocumentFile()
                     doc.FilePath = ""
+                    '設計のデータだけを引き継ぎ、申請の状態は新しい物件と同じにします。
+                    With doc.Properties
+                        .ProjectFileMode = ProjectFileModeKeys.新規
+                        .Evaluated = False
+                        .ReceiptNumber = ""
+                        .ReceiptDate = Nothing
+                        .ApplyDate = ""
+                        .CheckCount = 0
+                        .ModifyCount = 0
+                        .ModifyConstrunctionCount = 0
+                        .RoomDecided = False
+                        .SubmissionCode = ""
+                    End With
+                    doc.ModifyRooms.Clear()
+                    doc.BackupDiagramRoot.Clear()
+                    doc.RevisionHistories.Clear()
                 Else
                     _root.AppConfig.CurrentFolderPath = IO.Path.GetDirectoryName(filePath)
                     _documents.AddFileAccessHistry(filePath)
@@ -86,7 +102,7 @@ Partial Public Class MainWindow
                              button.Parent.Controls(button.Name.Replace("Button", "Label")).Enabled = enabled
                          End Sub
 
-        Me._menuApplicationButton.Tag = Me._root.Commands.Application_Summary
+        Me._menuApplicationButton.Tag = Me._root.Commands.Application_Division
         setEnabled(Me._menuApplicationButton, True)
         setEnabled(Me._menuDiagramButton, rooms.Count > 0)
         setEnabled(Me._modifyDisplayItemButton, rooms.Count > 0)

@@ -117,7 +117,7 @@ Public Class OutputXmlDocument
             parent = If(parent.SelectSingleNode(names(i)), parent.AppendChild(parent.OwnerDocument.CreateElement(names(i))))
         Next
         Dim element As XmlElement = DirectCast(parent.AppendChild(parent.OwnerDocument.CreateElement(names.Last())), XmlElement)
-        If value IsNot Nothing Then element.InnerText = value
+        If Not String.IsNullOrEmpty(value) Then element.InnerText = value
         Return element
     End Function
 

@@ -8,7 +8,7 @@ Imports Belsara.FixedDataObjects
 Imports FENLANIX.AST
 
 ''' <summary>
-''' メインウィンドウの仕事（申請予定時期、メニューのボタン、変更設計申請、項目選択、修正履歴、申請用 XML）を、
+''' メインウィンドウの仕事（ファイル、申請予定時期、メニューのボタン、変更設計申請、項目選択、修正履歴、申請用 XML）を、
 ''' 物件ファイルを開いたメインウィンドウで確かめます。モーダルのダイアログには Answer で順に答えます。
 ''' </summary>
 Public Class MainWindowTests
@@ -93,6 +93,16 @@ Public Class MainWindowTests
         Return Tuple.Create(Of Func(Of Form, Boolean), Action(Of Form))(Function(f) TypeOf f Is T, Sub(f) act(DirectCast(f, T)))
     End Function
 
+    ''' <summary>ファイルのダイアログ（Mono の DialogForm）のファイル名に filePath を入れて、保存か開くを押します。</summary>
+    Private Shared Function FileDialog(filePath As String) As Tuple(Of Func(Of Form, Boolean), Action(Of Form))
+        Return Tuple.Create(Of Func(Of Form, Boolean), Action(Of Form))(
+            Function(f) f.GetType().Name = "DialogForm",
+            Sub(f)
+                f.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ElementAt(1).Text = filePath
+                f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+            End Sub)
+    End Function
+
     Private Shared Sub Click(form As Form, name As String)
         DirectCast(form.Controls.Find(name, True)(0), Button).PerformClick()
     End Sub
@@ -104,6 +114,56 @@ Public Class MainWindowTests
                    group.UnitList.AddRange(rooms)
                End Sub
     End Function
+
+    <Fact>
+    Public Sub J2_AFailedSaveAsKeepsThePathAndReadOnlyStateTheDocumentHad()
+        Dim holder As Document = New Documents(Nothing).Add(), locked As Document = New Documents(Nothing).Add()
+        holder.FilePath = Path.Combine(Me._folder, "他で開いている." & Document.DefaultFileExtension)
+        holder.Save()
+        locked.FilePath = Path.Combine(Me._folder, "ロック." & Document.DefaultFileExtension)
+        locked.Save()
+        Assert.True(Me._window.OpenDocument(holder.FilePath, False))
+        Dim doc As Document = Me._root.ActiveDocument
+        Assert.True(doc.FileReadOnly)
+        Using Answer(FileDialog(locked.FilePath), Press("OK"), Press("OK"))
+            Member(Of ToolStripMenuItem)("saveAsMenuItem").PerformClick()
+        End Using
+        Assert.Equal({holder.FilePath, "True"}, {doc.FilePath, doc.FileReadOnly.ToString()})
+        Assert.StartsWith(Path.GetFileName(holder.FilePath) & " [読み取り専用]", Me._window.Text)
+        holder.Close()
+        locked.Close()
+    End Sub
+
+    <Fact>
+    Public Sub J2_BrowsNewFromAnEvaluatedModifyFileKeepsTheDesignDataAndStartsAsANewProject()
+        Dim source As Document = Me.OpenProject(Sub(d)
+                                                    d.ConvertModifyDesignDocument()
+                                                    d.ModifyRooms.Add().CurrentRoom = d.DwellingUnits(0)
+                                                    d.RevisionHistories.Add().Type = RevisionHistoryTypeKeys.評価済み
+                                                    With d.Properties
+                                                        .Evaluated = True
+                                                        .ReceiptNumber = "R-1"
+                                                        .ReceiptDate = New Date(2026, 5, 1)
+                                                        .ApplyDate = "2026/05/01"
+                                                        .CheckCount = 2
+                                                        .SubmissionCode = "S-1"
+                                                    End With
+                                                End Sub)
+        Using Answer(FileDialog(source.FilePath))
+            Member(Of ToolStripMenuItem)("browsNewMenuItem").PerformClick()
+        End Using
+        Dim doc As Document = Me._root.ActiveDocument
+        Assert.Equal("", doc.FilePath)
+        With doc.Properties
+            Assert.Equal({"新規", "False", "", "", "0", "0", ""}, {.ProjectFileMode.ToString(), .Evaluated.ToString(), .ReceiptNumber, .ApplyDate, .CheckCount.ToString(), .ModifyCount.ToString(), .SubmissionCode})
+            Assert.Equal(Date.MinValue, .ReceiptDate)
+        End With
+        Assert.Equal({0, 0, 0}, {doc.ModifyRooms.Count, doc.BackupDiagramRoot.Rooms.Count, doc.RevisionHistories.Count})
+        Assert.Equal({"建築 花子", "101,102,103,104", "1"}, {doc.ApplicationSummary.GetValue(DocumentApplicationSummaryKeys.建築主氏名), String.Join(",", doc.DwellingUnits.Select(Function(r) r.Text)), doc.UnitSecurity.Groups.Count.ToString()})
+        Assert.Equal(TimingOfApplicationKeys.After260401, doc.Properties.TimingOfApplication)
+        Assert.True(doc.DwellingUnits.All(Function(r) r.EvaluationItemSelectedStates(EvaluationItemTypeKeys.防犯10_1).Selected))
+        Assert.True(Member(Of ToolStripMenuItem)("saveMenuItem").Enabled)
+    End Sub
 
     <Fact>
     Public Sub J3_AnEarlierPeriodAsksAndThenClearsTheGradesItDoesNotAllow()
@@ -133,6 +193,28 @@ Public Class MainWindowTests
             Click(Me._window, "_select20230401AfterButton")
         End Using
         Assert.Equal(1, doc.UnitThermalPrimaryEnergy.Groups.Count)
+    End Sub
+
+    <Fact>
+    Public Sub J3_MovingFrom2022To2023SelectsThermalItemsOnUnitsThatSelectOtherItems()
+        Dim doc As Document = Me.OpenProject(Sub(d)
+                                                 d.Properties.TimingOfApplication = TimingOfApplicationKeys.After220401
+                                                 For Each states As EvaluationItemSelectedStateCollection In d.DwellingUnits.Select(Function(r) r.EvaluationItemSelectedStates).Concat({d.EvaluationItemSelectedStates})
+                                                     For Each state As EvaluationItemSelectedState In states.Values
+                                                         state.Selected = False
+                                                     Next
+                                                     states(EvaluationItemTypeKeys.空気6_1).Selected = True
+                                                 Next
+                                             End Sub)
+        Click(Me._window, "_changeRequestTimeButton")
+        Using Answer(Press("Yes"))
+            Click(Me._window, "_select20230401AfterButton")
+        End Using
+        Dim thermal = Function(d As Document) d.DwellingUnits.All(Function(r) r.EvaluationItemSelectedStates(EvaluationItemTypeKeys.温熱5_1).Selected AndAlso r.EvaluationItemSelectedStates(EvaluationItemTypeKeys.温熱5_2).Selected)
+        Assert.True(thermal(doc))
+        Member(Of ToolStripMenuItem)("saveMenuItem").PerformClick()
+        Assert.True(Me._window.OpenDocument(doc.FilePath, False))
+        Assert.True(thermal(Me._root.ActiveDocument))
     End Sub
 
     <Fact>
@@ -272,6 +354,23 @@ Public Class MainWindowTests
         Assert.Equal("1", read("第三面/都市計画区域の内外の別等/都市計画区域区分/市街化調整区域"))
         Assert.Equal("08020", read("第三面/主要用途/区分"))
         Assert.Equal("1", xml.DocumentElement.SelectSingleNode("基本情報/区分").InnerText)
+    End Sub
+
+    <Fact>
+    Public Sub J14_AnEmptyValueIsWrittenAsAnEmptyElement()
+        Me.OpenProject(Sub(d)
+                           d.Properties.ApplyDate = "2026/12/01"
+                           d.ApplicationBuilding.SetValue(DocumentApplicationBuildingKeys.構造, "0")
+                           d.ApplicationSummary.SetValue(DocumentApplicationSummaryKeys.申請者会社名, "")
+                           d.ApplicationSummary.SetValue(DocumentApplicationSummaryKeys.申請者氏名, "甲野 太郎")
+                       End Sub)
+        Dim fileName As String = Path.Combine(Me._folder, "申請.xml")
+        Using Answer(FileDialog(fileName))
+            Click(Me._window, "_outputXMLPublicButton")
+        End Using
+        Dim xml As New XmlDocument() With {.PreserveWhitespace = True}
+        xml.Load(fileName)
+        Assert.Equal({"", "甲野 太郎"}, {xml.SelectSingleNode("//第一面/申請者/会社名").InnerText, xml.SelectSingleNode("//第一面/申請者/氏名").InnerText})
     End Sub
 
 End Class

@@ -63,7 +63,7 @@ Public Class PageTests
         menu.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = text).PerformClick()
     End Sub
 
-    ''' <summary>一部住戸（4 戸のうち 101 と 102）の変更の物件ファイルを開き、変更の概要を表示します。</summary>
+    ''' <summary>一部住戸（4 戸のうち 101 と 102）の変更の物件ファイルを開き、メインメニューの申請情報のボタンで変更の概要を表示します。</summary>
     Private Sub OpenChangeOutline()
         Dim rooms As String = String.Concat({"101", "102", "201", "202"}.Select(Function(t, i) $"<Room Key=""{i + 1}"" Text=""{t}"" Enabled=""True"" />"))
         Dim filePath As String = TempFile(Document.DefaultFileExtension,
@@ -74,7 +74,7 @@ Public Class PageTests
             "<ModifyRoom DeliveryNumber_Low=""00001"" PreviousRoom=""1"" CurrentRoom=""1"" /><ModifyRoom DeliveryNumber_Low=""00002"" PreviousRoom=""2"" CurrentRoom=""2"" />" &
             "</FENLANIXProject>")
         Assert.True(_window.OpenDocument(filePath, False))
-        _root.Commands.Application_Division.Click()
+        DirectCast(_window.Controls.Find("_menuApplicationButton", True)(0), Button).PerformClick()
         Assert.Equal(WorkPageKeys.申請書_変更概要, CType(_root.ActiveWorkPage.Key, WorkPageKeys))
     End Sub
 
@@ -109,6 +109,12 @@ Public Class PageTests
         _root.ActiveDocument.ApplicationSummary.SetValue(DocumentApplicationSummaryKeys.申請者氏名, "入力済み")
         Assert.False(ImportErirct(""))
         Assert.Equal("入力済み", _root.ActiveDocument.ApplicationSummary.GetValue(DocumentApplicationSummaryKeys.申請者氏名))
+    End Sub
+
+    <Fact>
+    Public Sub J5_TheApplicationButtonOfAModifyFileOpensTheChangeOutline()
+        OpenChangeOutline()
+        Assert.Same(_window.WorkPagePane, Container().Parent)
     End Sub
 
     <Fact>

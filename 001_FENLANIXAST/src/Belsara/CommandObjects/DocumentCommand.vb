@@ -79,6 +79,7 @@ Public Class DocumentCommand
     ''' </summary>
     Private Sub SaveDocument(ByVal saveAs As Boolean)
         Dim doc As Document = _root.ActiveDocument
+        Dim filePath As String = doc.FilePath
         If saveAs OrElse String.IsNullOrEmpty(doc.FilePath) OrElse doc.FileReadOnly Then
             Using dialog As New SaveFileDialog()
                 dialog.Filter = FileFilter
@@ -87,13 +88,13 @@ Public Class DocumentCommand
                 If dialog.ShowDialog(_root.MainWindow) <> DialogResult.OK Then
                     Return
                 End If
-                doc.FilePath = dialog.FileName
+                filePath = dialog.FileName
             End Using
         End If
         Try
-            doc.Save()
+            doc.Save(filePath)
         Catch ex As Exception
-            MessageBox.Show("保存できませんでした。" & vbCrLf & doc.FilePath & vbCrLf & ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("保存できませんでした。" & vbCrLf & filePath & vbCrLf & ex.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
         End Try
         _root.AppConfig.CurrentFolderPath = Path.GetDirectoryName(doc.FilePath)

@@ -289,11 +289,15 @@ Public Class Document
         Me._savedImage = ProjectFile.ToBytes(Me)
     End Sub
 
-    ''' <summary>表示中の作業ページを格納して、FilePath に保存します。パスが変わった場合は新しいファイルをロックします。</summary>
-    Public Sub Save()
+    ''' <summary>
+    ''' 表示中の作業ページを格納して、fileName（省略すると FilePath）に保存します。パスが変わった場合は新しいファイルを
+    ''' ロックします。保存できたときだけ FilePath を fileName にします。
+    ''' </summary>
+    Public Sub Save(Optional fileName As String = Nothing)
+        If fileName Is Nothing Then fileName = Me.FilePath
         Me.WorkPages.StorePage()
-        If Me._fileStream Is Nothing OrElse Me._fileStream.Name <> Path.GetFullPath(Me.FilePath) Then
-            Dim stream As FileStream = LockFile(Me.FilePath, FileMode.OpenOrCreate)
+        If Me._fileStream Is Nothing OrElse Me._fileStream.Name <> Path.GetFullPath(fileName) Then
+            Dim stream As FileStream = LockFile(fileName, FileMode.OpenOrCreate)
             Me.UnLockDocumentFile()
             Me._fileStream = stream
         End If
@@ -303,6 +307,7 @@ Public Class Document
         Me._fileStream.SetLength(0)
         Me._fileStream.Write(image, 0, image.Length)
         Me._fileStream.Flush(True)
+        Me.FilePath = fileName
         Me._fileReadOnly = False
         Me._savedImage = image
     End Sub

@@ -3,17 +3,16 @@ Imports Belsara.FixedDataObjects
 Namespace Global.Belsara.DocumentObjects
 
 ''' <summary>
-''' 性能表示項目ごとの選択状態です。Item は未登録の項目を未選択で登録して返します。
+''' 性能表示項目ごとの選択状態です。すべての項目を未選択で持ちます。
 ''' </summary>
 Public Class EvaluationItemSelectedStateCollection
     Inherits Dictionary(Of EvaluationItemTypeKeys, EvaluationItemSelectedState)
 
-    Default Public Shadows ReadOnly Property Item(key As EvaluationItemTypeKeys) As EvaluationItemSelectedState
-        Get
-            If Not Me.ContainsKey(key) Then Me.Add(key, New EvaluationItemSelectedState())
-            Return MyBase.Item(key)
-        End Get
-    End Property
+    Public Sub New()
+        For Each key As EvaluationItemTypeKeys In [Enum].GetValues(GetType(EvaluationItemTypeKeys))
+            Me.Add(key, New EvaluationItemSelectedState())
+        Next
+    End Sub
 
     ''' <summary>key の項目が登録されているかどうかを返します。</summary>
     Public Function Contains(key As EvaluationItemTypeKeys) As Boolean

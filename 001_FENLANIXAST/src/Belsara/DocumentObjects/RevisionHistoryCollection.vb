@@ -17,6 +17,10 @@ Public Class RevisionHistoryCollection
         Me._items.Add(history)
         Return history
     End Function
+
+    Public Sub Clear()
+        Me._items.Clear()
+    End Sub
 End Class
 
 End Namespace
