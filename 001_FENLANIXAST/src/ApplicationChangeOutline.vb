@@ -264,16 +264,6 @@ Public Class ApplicationChangeOutline
                Me._issueBodyName.BackColor = SystemColors.Window
             End If
 
-            With _outline
-               For r As Integer = 0 To 3
-                  If InstrExternalStr(Me._outline(0, r).Text) >= 0 Then
-                     Me._outline(0, r).BackColor = ExternalStrBackColor
-                  Else
-                     Me._outline(0, r).BackColor = SystemColors.Window
-                  End If
-               Next
-            End With
-
             ' Only set after the switch to all units. On any other refresh the boxes keep whatever
             ' enabled state they had.
             If _reload Then
@@ -317,6 +307,19 @@ Public Class ApplicationChangeOutline
             For c As Integer = 0 To 199
                _entries(c) = .GetValue(210 + c)
             Next
+         End If
+
+         ' The cover cells are coloured once their stored text is loaded above.
+         If _document.Properties.ProjectFileMode = ProjectFileModeKeys.変更 Then
+            With _outline
+               For r As Integer = 0 To 3
+                  If InstrExternalStr(Me._outline(0, r).Text) >= 0 Then
+                     Me._outline(0, r).BackColor = ExternalStrBackColor
+                  Else
+                     Me._outline(0, r).BackColor = SystemColors.Window
+                  End If
+               Next
+            End With
          End If
 
       End With
@@ -648,6 +651,7 @@ Public Class ApplicationChangeOutline
 
          End If
       End With
+      dlg.Dispose()
 
    End Sub
 
@@ -665,12 +669,14 @@ Public Class ApplicationChangeOutline
          dlgResult = .ShowDialog()
 			' On Cancel the previous entries are kept unchanged.
 			If dlgResult = Windows.Forms.DialogResult.Cancel Then
+				.Dispose()
 				Exit Sub
 			Else
 				_entries = .Entries
 			End If
 
       End With
+      dlg.Dispose()
 
    End Sub
 
@@ -736,10 +742,11 @@ Public Class ApplicationChangeOutline
 			Dim _from As Integer = CInt(Me._issueBranchFrom.Text)
 			Me._issueBranchFrom.Text = Format(_from, "00000")
 
-         ' The end of the range is filled in from 評価対象戸数. For example, starting at 00011 with 24
+         ' The end of the range is filled in from the valid unit count of the backup diagram, the
+         ' count the page's check and toChecker use. For example, starting at 00011 with 24
          ' units gives 00034. The result must fit in five digits, so anything over 99999 clears
          ' the start instead.
-         Dim _to As Integer = _document.ApplicationBuilding.GetIntValue(DocumentApplicationBuildingKeys.評価対象戸数) + _from - 1
+         Dim _to As Integer = _document.BackupDiagramRoot.Rooms.ToValidUnitsEx.Count + _from - 1
 
 			' Lower numbers are five digits wide.
 			If _to > 99999 Then

@@ -420,6 +420,7 @@ Public Class ApplicationContainer
             'ノードが見つからない場合
             docElem = Nothing
             xdoc = Nothing
+            Cursor.Current = Cursors.Default
             MessageBox.Show(fileName & vbCrLf & vbCrLf & _
                 "には、申請に関するデータが存在しませんでした。", _
                 Application.ProductName, _

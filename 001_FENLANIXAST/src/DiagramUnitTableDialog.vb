@@ -444,9 +444,9 @@ Public Class DiagramUnitTableDialog
         '界壁_界床の有無_界床_下階
         room.UnitInfos(DiagramRoom.UnitInfoTypes.界壁_界床の有無_界床_下階) = Belsara.ElTabelle.ElTabelleTools.GetCellCheckBoxStatus(sheet(CInt(SheetCols.界壁_界床の有無_界床_下階), row))
 
-        ' Long-term and maisonette cells are written back whenever the document-level flag is set,
-        ' for every row.
-        If Me._isLongTerm Then    '所管行政庁に提出する場合で、長期使用構造等であることの確認の要否が選択されている場合のみ入力データを保存する
+        ' Long-term and maisonette cells are written back only for rows whose cells LoadItem
+        ' opened: the document-level flag is set and the room itself has 長期要否 selected.
+        If Me._isLongTerm AndAlso room.EvaluationItemSelectedStates(EvaluationItemTypeKeys.長期要否).Selected Then    '所管行政庁に提出する場合で、長期使用構造等であることの確認の要否が選択されている場合のみ入力データを保存する
             room.LongTermArea = sheet(CInt(SheetCols.長期使用構造等面積), row).Text
             room.MaisonetteFloors(DiagramRoom.MaisonetteTypes.a) = sheet(CInt(SheetCols.メゾネット階1), row).Text
             room.MaisonetteAreas(DiagramRoom.MaisonetteTypes.a) = sheet(CInt(SheetCols.メゾネット面積1), row).Text

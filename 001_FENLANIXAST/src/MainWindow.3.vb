@@ -586,6 +586,7 @@ Partial Public Class MainWindow
             RefreshButtonState()
             RefreshMenuButtonBackColor()
         End If
+        dialog.Dispose()
     End Sub
     Private Sub menuItem_Click(ByVal sender As Object, ByVal e As EventArgs)
         Dim item As ToolStripItem = TryCast(sender, ToolStripItem)

@@ -284,6 +284,7 @@ Partial Public Class MainWindow
         If f.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
         End If
+        f.Dispose()
 
     End Sub
 
@@ -299,6 +300,7 @@ Partial Public Class MainWindow
             RefreshButtonState()
             RefreshMenuButtonBackColor()
         End If
+        f.Dispose()
 
     End Sub
 
@@ -318,6 +320,7 @@ Partial Public Class MainWindow
         Me.Cursor = Cursors.Default
 
         f.ShowDialog(Me)
+        f.Dispose()
 
         RefreshButtonState()
     End Sub
@@ -325,16 +328,16 @@ Partial Public Class MainWindow
 
     Private Sub _informationPanePanel_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles _informationPanePanel.Paint
         With e.Graphics
-            ' This draws two one-pixel vertical lines at the right edge: white at Right-1 and
-            ' dark gray at Right-2.
-            .DrawLine(Pens.White, _informationPanePanel.Right - 1,
-                   _informationPanePanel.Top,
-                   _informationPanePanel.Right - 1,
-                   _informationPanePanel.Bottom)
-            .DrawLine(Pens.DarkGray, _informationPanePanel.Right - 2,
-                   _informationPanePanel.Top,
-                   _informationPanePanel.Right - 2,
-                   _informationPanePanel.Bottom)
+            ' This draws two one-pixel vertical lines at the right edge, in the panel's own
+            ' coordinates: white at Width-1 and dark gray at Width-2.
+            .DrawLine(Pens.White, _informationPanePanel.Width - 1,
+                   0,
+                   _informationPanePanel.Width - 1,
+                   _informationPanePanel.Height)
+            .DrawLine(Pens.DarkGray, _informationPanePanel.Width - 2,
+                   0,
+                   _informationPanePanel.Width - 2,
+                   _informationPanePanel.Height)
         End With
     End Sub
 
@@ -386,7 +389,7 @@ Partial Public Class MainWindow
         If _root.ActiveDocument.Properties.ApplyDate = "" Then
 
             MessageBox.Show("申請日を入力してください。", Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-
+            Exit Sub
         End If
 
         Dim fileName As String
@@ -401,8 +404,8 @@ Partial Public Class MainWindow
         Else
             ' This builds "EA" + receipt number + mode suffix. For example, receipt "123"
             ' gives "EA123SK" for new, and "EA123HS_2" for modification with ModifyCount 2.
-            ' For modification construction nothing follows "HK_". Any other mode adds no
-            ' suffix.
+            ' Modification construction adds its count after "HK_" the same way. Any other mode
+            ' adds no suffix.
             fileName &= "EA"        'PREFIX
             fileName &= receiptNumber
             Select Case _root.ActiveDocument.Properties.ProjectFileMode
@@ -415,7 +418,7 @@ Partial Public Class MainWindow
                     fileName &= "KN"
                 Case ProjectFileModeKeys.変更建設
                     fileName &= "HK_"
-                    fileName &= ""
+                    fileName &= _root.ActiveDocument.Properties.ModifyConstrunctionCount.ToString
             End Select
         End If
 

@@ -141,8 +141,8 @@ Partial Public Class MainWindow
                         For Each renewalKeyValue As KeyValuePair(Of DocumentUnitRenewalKeys, String) In renewalData
                             'DocumentUnitRenewalKeysは開口側(100台)とドア側(300台)で同じEnum値を使うので
                             '200を超える場合には開口側に入れ直す
-                            Dim renewalKey As Integer = CInt(renewalKeyValue.Key) Mod 200
-                            Dim datakey As DocumentUnitRenewalKeys = ur.GetDataKey(count - 1, CType(renewalKey, DocumentUnitRenewalKeys), 0)
+                            Dim renewalKey As Integer = CInt(renewalKeyValue.Key) Mod 1000 Mod 200
+                            Dim datakey As DocumentUnitRenewalKeys = ur.GetDataKey(count - 1, CType(renewalKey, DocumentUnitRenewalKeys), CInt(renewalKeyValue.Key) \ 1000)
                             ' An existing key is never overwritten, so when two data keys
                             ' collide the first value written stays.
                             If (Not ud.DataDictionary.ContainsKey(datakey)) Then
@@ -244,15 +244,16 @@ Partial Public Class MainWindow
                         If (unitroom IsNot Nothing) Then
                             Dim modifyRoom As ModifyRoom = Me._root.ActiveDocument.ModifyRooms.TryCurrentRoomItem(unitroom)
                             If (modifyRoom IsNot Nothing AndAlso modifyRoom.ModifyItems.Contains(WorkPageKeys.住戸_更新対策)) Then
-                                ' One dictionary is made per changed room, and each holds the
-                                ' whole entry including the full 住戸Key string. An entry
-                                ' listing rooms 3 and 7, both changed, is therefore backed up
-                                ' twice.
+                                ' One dictionary is made for the entry's first changed room,
+                                ' and it holds the whole entry including the full 住戸Key
+                                ' string. An entry listing rooms 3 and 7, both changed, is
+                                ' backed up once.
                                 Dim dic As New Dictionary(Of DocumentUnitRenewalKeys, String)
                                 ctr += 1
                                 For ulvl As Integer = 0 To udlvl - 1
                                     ' Header fields such as the type name and row number are
-                                    ' taken once, from level 0.
+                                    ' taken once, from level 0. Each level's own fields are
+                                    ' keyed 1000 apart, as GetDataKey lays out the levels.
                                     If (ulvl = 0) Then
                                         dic.Add(DocumentUnitRenewalKeys.タイプ名, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.タイプ名, ulvl)))
                                         dic.Add(DocumentUnitRenewalKeys.最終グループ番号, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最終グループ番号, ulvl)))
@@ -261,28 +262,29 @@ Partial Public Class MainWindow
                                         dic.Add(DocumentUnitRenewalKeys.層数, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.層数, ulvl)))
                                         dic.Add(DocumentUnitRenewalKeys.行番号, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.行番号, ulvl)))
                                     End If
-                                    dic.Add(DocumentUnitRenewalKeys.設計内容数, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.設計内容数, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.躯体天井高_対象住戸床レベル差, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.躯体天井高_対象住戸床レベル差, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.躯体天井高_上階床レベル差, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.躯体天井高_上階床レベル差, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.躯体天井高_上階スラブ符号, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.躯体天井高_上階スラブ符号, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.躯体天井高_上階床厚, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.躯体天井高_上階床厚, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.低減値, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.低減値, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.躯体天井高_低減値, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.躯体天井高_低減値, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.躯体天井高_表示値, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.躯体天井高_表示値, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.最低部室_対象住戸床レベル差, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_対象住戸床レベル差, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.最低部室_上階床レベル差, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_上階床レベル差, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.最低部室_上階スラブ符号, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_上階スラブ符号, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.最低部室_上階梁成床厚, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_上階梁成床厚, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.最低部室_内法高さ_設計値, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_内法高さ_設計値, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.最低部室_内法高さ_低減値, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_内法高さ_低減値, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.最低部室_内法高さ_表示値, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_内法高さ_表示値, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.最低部室_部位_梁, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_部位_梁, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.最低部室_部位_傾斜屋根, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_部位_傾斜屋根, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.最低部室_部位_その他, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_部位_その他, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.住戸専用部_壁の有無, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.住戸専用部_壁の有無, ulvl)))
-                                    dic.Add(DocumentUnitRenewalKeys.住戸専用部_柱の有無, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.住戸専用部_柱の有無, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.設計内容数 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.設計内容数, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.躯体天井高_対象住戸床レベル差 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.躯体天井高_対象住戸床レベル差, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.躯体天井高_上階床レベル差 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.躯体天井高_上階床レベル差, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.躯体天井高_上階スラブ符号 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.躯体天井高_上階スラブ符号, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.躯体天井高_上階床厚 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.躯体天井高_上階床厚, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.低減値 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.低減値, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.躯体天井高_低減値 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.躯体天井高_低減値, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.躯体天井高_表示値 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.躯体天井高_表示値, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.最低部室_対象住戸床レベル差 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_対象住戸床レベル差, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.最低部室_上階床レベル差 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_上階床レベル差, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.最低部室_上階スラブ符号 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_上階スラブ符号, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.最低部室_上階梁成床厚 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_上階梁成床厚, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.最低部室_内法高さ_設計値 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_内法高さ_設計値, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.最低部室_内法高さ_低減値 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_内法高さ_低減値, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.最低部室_内法高さ_表示値 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_内法高さ_表示値, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.最低部室_部位_梁 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_部位_梁, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.最低部室_部位_傾斜屋根 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_部位_傾斜屋根, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.最低部室_部位_その他 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.最低部室_部位_その他, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.住戸専用部_壁の有無 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.住戸専用部_壁の有無, ulvl)))
+                                    dic.Add(DocumentUnitRenewalKeys.住戸専用部_柱の有無 + ulvl * 1000, doc.GetValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.住戸専用部_柱の有無, ulvl)))
                                 Next
                                 renewalDatas.Add(dic)
+                                Exit For
                             End If
                         End If
                     End If

@@ -195,7 +195,7 @@ Partial Public Class MainWindow
 
                 ' Before220219 always clears long-term data with True, whatever the previous
                 ' period was.
-                _root.ActiveDocument.ClearLongTerm(True)
+                If _root.ActiveDocument IsNot Nothing Then _root.ActiveDocument.ClearLongTerm(True)
 
             Case Belsara.DocumentObjects.TimingOfApplicationKeys.After220220
 
@@ -255,8 +255,9 @@ Partial Public Class MainWindow
                 Belsara.FixedDataObjects.FixedDatas.EvaluationItemTypes.Item(Belsara.FixedDataObjects.EvaluationItemTypeKeys.温熱5_2).MustSelect = False
         End Select
 
-        ' Runs the clearing passes that the prompts warned about; with None nothing is removed.
-        If selectTime <> Belsara.DocumentObjects.TimingOfApplicationKeys.None Then
+        ' Runs the clearing passes that the prompts warned about; with None, or with no document,
+        ' nothing is removed.
+        If selectTime <> Belsara.DocumentObjects.TimingOfApplicationKeys.None AndAlso _root.ActiveDocument IsNot Nothing Then
             ContaintsUnitThermalDisableRank(selectTime, True)
             DifferentUnitThermalGroupArea(selectTime, True)
         End If

@@ -220,7 +220,7 @@ Partial Public Class MainWindow
     ''' monitor or the nearest one. The handle is what GetScaleFactorForMonitor expects, so this
     ''' call has to come first.
     ''' </summary>
-    Public Declare Function MonitorFromPoint Lib "user32.dll" (ByVal point As Point, ByVal dwFlags As Long) As IntPtr
+    Public Declare Function MonitorFromPoint Lib "user32.dll" (ByVal point As Point, ByVal dwFlags As Integer) As IntPtr
 
     ''' <summary>
     ''' Shcore.dll exists only on Windows 8.1 and later. The Declare is resolved on its first call,

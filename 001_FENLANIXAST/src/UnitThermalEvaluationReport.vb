@@ -243,6 +243,7 @@ Public Class UnitThermalEvaluationReport
 
                 ' Leaving here keeps both change lists, so the next confirmed save still records
                 ' reasons for these groups.
+                dialog.Dispose()
                 Return False
 
             Else
@@ -296,8 +297,11 @@ Public Class UnitThermalEvaluationReport
 
         If MessageBox.Show("設計内容を編集前の状態に戻します。" & vbNewLine & "よろしいですか?", Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) <> Windows.Forms.DialogResult.Yes Then Return
 
-        ' Reloads from the document, discarding edits and taking a new snapshot.
+        ' Reloads from the document, discarding edits and taking a new snapshot. The discarded
+        ' edits no longer ask for a change reason.
         RefreshPage()
+        _chgGrp51List.Clear()
+        _chgGrp52List.Clear()
 
     End Sub
 
@@ -711,9 +715,9 @@ Public Class UnitThermalEvaluationReport
                 '入力可能グループ判断…false=入力不可グループする
                 Dim enableGroup As Boolean = True
 
-                ' In 変更 mode, a room whose ModifyRoom lacks the insulation item keeps its stored
-                ' insulation state untouched.
-                If _root.ActiveDocument.Properties.ProjectFileMode = ProjectFileModeKeys.変更 Then
+                ' In 変更 and 変更建設 modes, a room whose ModifyRoom lacks the insulation item keeps
+                ' its stored insulation state untouched, as SetData locks its cells.
+                If _root.ActiveDocument.Properties.ProjectFileMode = ProjectFileModeKeys.変更 OrElse _root.ActiveDocument.Properties.ProjectFileMode = ProjectFileModeKeys.変更建設 Then
                     Dim modifyRoom As ModifyRoom = _root.ActiveDocument.ModifyRooms.TryCurrentRoomItem(room)
                     If modifyRoom Is Nothing OrElse Not modifyRoom.ModifyItems.Contains(WorkPageKeys.住戸_温熱環境_断熱性能) Then
                         enableGroup = False

@@ -149,7 +149,7 @@ Partial Public Class UnitThermalPrimaryEnergy
         ' change on its own.
         AddHandler Me._showPrimaryEnergyCheckBox.CheckedChanged, AddressOf OnCheckBox_CheckedChanged
         AddHandler Me._areaCheckManager.CheckedChanged, AddressOf OnCheckBox_CheckedChanged
-        AddHandler Me._standardCheckManager.CheckedChanged, AddressOf OnCheckBox_CheckedChanged
+        AddHandler Me._outerWallCheckGroupManager.CheckedChanged, AddressOf OnCheckBox_CheckedChanged
         AddHandler Me._std2StandardCheckGroupManager.CheckedChanged, AddressOf OnCheckBox_CheckedChanged
         AddHandler Me._std2Standard2CheckGroupManager.CheckedChanged, AddressOf OnCheckBox_CheckedChanged
         AddHandler Me._rankGroupCheckBox.CheckedChanged, AddressOf OnCheckBox_CheckedChanged

@@ -87,6 +87,8 @@ Public Class DiagramAndLongTermTests
         doc.ApplicationSummary.SetValue(DocumentApplicationSummaryKeys.長期使用構造等であることの確認の要否, "True")
         Dim longTermRoom As DiagramRoom = doc.DiagramRoot.Rooms(1)
         longTermRoom.EvaluationItemSelectedStates(EvaluationItemTypeKeys.長期要否).Selected = True
+        ' 102 doesn't need the confirmation: its locked cells keep what it holds.
+        doc.DiagramRoot.Rooms(2).LongTermArea = "60"
 
         Using dialog As New DiagramUnitTableDialog(doc.DiagramRoot)
             Dim sheet As Sheet = dialog._sheet
@@ -99,7 +101,7 @@ Public Class DiagramAndLongTermTests
             dialog._okButton.PerformClick()
         End Using
 
-        Assert.Equal("80", longTermRoom.LongTermArea)
+        Assert.Equal({"80", "60"}, {longTermRoom.LongTermArea, doc.DiagramRoot.Rooms(2).LongTermArea})
     End Sub
 
     <Fact>

@@ -298,6 +298,38 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub J11_ImportingTheDesignDataKeepsAChangedRenewalEntryOnceWithAllItsLevels()
+        Dim design As Document = New Documents(Nothing).Add()
+        design.UnitRenewal.SetValue(DocumentUnitRenewalKeys.設計内容数, "1")
+        design.UnitRenewal.SetValue(design.UnitRenewal.GetDataKey(0, DocumentUnitRenewalKeys.住戸Key), "3,4")
+        design.FilePath = Path.Combine(Me._folder, "設計評価." & Document.DefaultFileExtension)
+        design.Save()
+        design.Close()
+        Dim doc As Document = Me.OpenProject(Sub(d)
+                                                 d.ConvertModifyDesignDocument()
+                                                 For Each room As DiagramRoom In d.DwellingUnits.Take(2)
+                                                     With d.ModifyRooms.Add()
+                                                         .CurrentRoom = room
+                                                         .ModifyItems.Add(WorkPageKeys.住戸_更新対策)
+                                                     End With
+                                                 Next
+                                                 ' One entry for the two changed units 101 and 102, on two levels.
+                                                 With d.UnitRenewal
+                                                     .SetValue(DocumentUnitRenewalKeys.設計内容数, "1")
+                                                     .SetValue(.GetDataKey(0, DocumentUnitRenewalKeys.住戸Key), "1,2")
+                                                     .SetValue(.GetDataKey(0, DocumentUnitRenewalKeys.層数), "2")
+                                                     .SetValue(.GetDataKey(0, DocumentUnitRenewalKeys.躯体天井高_表示値, 1), "2400")
+                                                 End With
+                                             End Sub)
+        Using Answer(FileDialog(design.FilePath), Press("OK"), Press("OK"))
+            Click(Me._window, "_importDesignDocumentButton")
+        End Using
+        With doc.UnitRenewal
+            Assert.Equal({"2", "3,4", "1,2", "2400"}, {.GetValue(DocumentUnitRenewalKeys.設計内容数), .GetValue(.GetDataKey(0, DocumentUnitRenewalKeys.住戸Key)), .GetValue(.GetDataKey(1, DocumentUnitRenewalKeys.住戸Key)), .GetValue(.GetDataKey(1, DocumentUnitRenewalKeys.躯体天井高_表示値, 1))})
+        End With
+    End Sub
+
+    <Fact>
     Public Sub J12_TheItemSelectionChangesWhichUnitButtonsAreEnabled()
         Dim doc As Document = Me.OpenProject(Sub(d)
                                              End Sub)
@@ -371,6 +403,17 @@ Public Class MainWindowTests
         Dim xml As New XmlDocument() With {.PreserveWhitespace = True}
         xml.Load(fileName)
         Assert.Equal({"", "甲野 太郎"}, {xml.SelectSingleNode("//第一面/申請者/会社名").InnerText, xml.SelectSingleNode("//第一面/申請者/氏名").InnerText})
+    End Sub
+
+    <Fact>
+    Public Sub J14_WithoutTheApplyDateNoXmlIsWritten()
+        Me.OpenProject(Sub(d) d.ApplicationBuilding.SetValue(DocumentApplicationBuildingKeys.構造, "0"))
+        Dim fileName As String = Path.Combine(Me._folder, "申請.xml")
+        Using Answer(Press("OK"), FileDialog(fileName))
+            Click(Me._window, "_outputXMLPublicButton")
+            Application.DoEvents()
+        End Using
+        Assert.False(File.Exists(fileName))
     End Sub
 
 End Class

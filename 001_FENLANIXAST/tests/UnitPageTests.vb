@@ -159,6 +159,18 @@ Public Class UnitPageTests
     End Sub
 
     <Fact>
+    Public Sub J8_InAModifyConstructionFileTheLockedInsulationOfAnUnchangedUnitIsKept()
+        Dim root As Root = NewReportRoot()
+        root.ActiveDocument.Properties.ProjectFileMode = ProjectFileModeKeys.変更建設
+        Dim room As DiagramRoom = root.ActiveDocument.DiagramRoot.Rooms(1)
+        room.UnitThermalInsulationStates = New DiagramRoom.UnitThermalInsulationState With {.ShowUA = True, .UA = "0.6"}
+        Dim page As UnitThermalEvaluationReport = Show(New UnitThermalEvaluationReport(root, WorkPageContainerKeys.住戸))
+        Assert.False(Find(Of GrapeCity.Win.ElTabelleSheet.Sheet)(page, "_mainSheet")(4, 0).Enabled)
+        Answering(Sub() FindButton(page, "変更内容を保存...").PerformClick(), "Yes")
+        Assert.Equal("0.6", room.UnitThermalInsulationStates.UA)
+    End Sub
+
+    <Fact>
     Public Sub J8_WithAReceiptNumberSavesOnlyWithAModifyReason()
         Dim root As Root = NewReportRoot()
         root.ActiveDocument.Properties.ReceiptNumber = "R-1"

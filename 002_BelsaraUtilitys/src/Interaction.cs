@@ -31,6 +31,7 @@ namespace Belsara.Utilitys
             {
                 ret = f.Response;
             }
+            f.Dispose();
             return ret;
         }
 

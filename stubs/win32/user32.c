@@ -3,7 +3,7 @@
    gives its handle, 1. */
 typedef struct { int x; int y; } POINT;
 
-void *MonitorFromPoint(POINT pt, long dwFlags)
+void *MonitorFromPoint(POINT pt, unsigned int dwFlags)
 {
     (void)pt; (void)dwFlags;
     return (void *)1;

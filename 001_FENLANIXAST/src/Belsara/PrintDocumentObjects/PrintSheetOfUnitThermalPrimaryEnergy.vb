@@ -725,6 +725,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                     clearList.Add(row, col)
                 Next
             End If
+            clearSpecificationRow(exSheet, clearList)
 
             Return True
         End Function
