@@ -14,8 +14,6 @@ Imports Belsara.DocumentObjects
 Imports Belsara.DialogObjects
 Imports Belsara.ElTabelle
 Imports Belsara.FixedDataObjects
-Imports Belsara.SpreadsheetObjects
-Imports Belsara.WorkPaperObjects
 Imports Belsara.Utilitys
 Imports Belsara.BaseCollections
 Imports ExcelCreator

@@ -1,4 +1,3 @@
-Imports Belsara.WinForms
 Imports Belsara.ElTabelle
 Imports Belsara.DocumentObjects
 

@@ -4,9 +4,6 @@ Option Infer Off
 
 Imports Belsara.Utilitys
 
-Imports FENLANIX.AST.XMLMapping
-Imports FENLANIX.AST.Logic
-
 Partial Public Class MainWindow
     Inherits System.Windows.Forms.Form
 

@@ -3,8 +3,6 @@ Option Explicit On
 Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
-Imports Belsara.UIUtility
-Imports Belsara.SheetObjects
 Imports Belsara.BaseCollections
 Imports Belsara.CommandObjects
 Imports Belsara.DocumentObjects

@@ -1,14 +1,10 @@
 Option Strict On
 Option Explicit On
 Imports System.Windows.Forms
-Imports Belsara.ElTabelleSheets
-Imports Belsara.HansenExcel
 Imports FENLANIX.AST.WorkPageKeys
 
 Imports Belsara.VirtualExcel
 Imports System.Text.RegularExpressions
-Imports GrapeCity.Win.ElTabelleSheet.CommandBar
-Imports Belsara.Documents
 Imports Belsara.DocumentObjects
 Imports Belsara.FixedDataObjects
 

@@ -1,9 +1,6 @@
-Imports FENLANIX.AST.Collation
 Imports ExcelCreator
 Imports Microsoft.VisualBasic.FileIO
 Imports Microsoft.VisualBasic
-Imports FENLANIX.AST.Common
-Imports FENLANIX.AST.Resource
 Imports System.Runtime.InteropServices
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
