@@ -85,7 +85,7 @@ Public Class DiagramUnitTableDialog
 
         '長期使用構造等であることの確認の要否が設定されているかどうか
         If (Not Me._diagramRoot.Document Is Nothing) _
-            AndAlso (Me._diagramRoot.Document.Properties.TimingOfApplication >= 2) _
+            AndAlso (Me._diagramRoot.Document.Properties.TimingOfApplication >= TimingOfApplicationKeys.After220220) _
             AndAlso Me._diagramRoot.Document.ApplicationSummary.DataDictionary.ContainsKey(DocumentApplicationSummaryKeys.長期使用構造等であることの確認の要否) _
            AndAlso Me._diagramRoot.Document.ApplicationSummary.GetBoolValue(DocumentApplicationSummaryKeys.長期使用構造等であることの確認の要否) Then
             '所管行政庁に申請する場合で、長期使用構造等であることの確認の要否が選択されている場合
@@ -339,9 +339,9 @@ Public Class DiagramUnitTableDialog
             isLongTerm = False
         End If
         ' The note text depends only on the document, so every row sets the same text. With
-        ' TimingOfApplication at 4 or more it shows the certification wording.
+        ' TimingOfApplication at After221001 or later it shows the certification wording.
         If Me._isLongTerm Then
-            If Me._diagramRoot.Document.Properties.TimingOfApplication >= 4 Then
+            If Me._diagramRoot.Document.Properties.TimingOfApplication >= TimingOfApplicationKeys.After221001 Then
                 Me.LabelLongTermInputAreaExplanation.Text = "※2 認定申請書に記載する各階床面積となります（必要に応じて入力してください）"
             Else
                 Me.LabelLongTermInputAreaExplanation.Text = "※2 長期優良住宅の規模基準における床面積を入力してください。（評価書に転記される面積になります）"

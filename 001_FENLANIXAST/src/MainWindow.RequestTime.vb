@@ -56,7 +56,7 @@ Partial Public Class MainWindow
 
         ' 長期使用構造等への警告・操作
         If _root.ActiveDocument IsNot Nothing Then
-            If _root.ActiveDocument.ApplicationSummary.DataDictionary.ContainsKey(1620) = True AndAlso _root.ActiveDocument.ApplicationSummary.GetBoolValue(Belsara.DocumentObjects.DocumentApplicationSummaryKeys.長期使用構造等であることの確認の要否) = True AndAlso _beforeTime <> 0 AndAlso _beforeTime <> Belsara.DocumentObjects.TimingOfApplicationKeys.None Then
+            If _root.ActiveDocument.ApplicationSummary.DataDictionary.ContainsKey(Belsara.DocumentObjects.DocumentApplicationSummaryKeys.長期使用構造等であることの確認の要否) = True AndAlso _root.ActiveDocument.ApplicationSummary.GetBoolValue(Belsara.DocumentObjects.DocumentApplicationSummaryKeys.長期使用構造等であることの確認の要否) = True AndAlso _beforeTime <> Belsara.DocumentObjects.TimingOfApplicationKeys.None Then
                 ' Moving into Before220219 from any other period gets its own prompt, since that
                 ' period always clears long-term data.
                 If _beforeTime <> Belsara.DocumentObjects.TimingOfApplicationKeys.Before220219 AndAlso time = Belsara.DocumentObjects.TimingOfApplicationKeys.Before220219 Then
@@ -67,13 +67,12 @@ Partial Public Class MainWindow
                 Else
                     Dim exec As Boolean = False
                     ' Periods are compared by their numeric enum values, so the keys must stay in
-                    ' chronological order; the thresholds 3, 4, 5 and 6 used in this file depend
-                    ' on it. A warning is shown only when the change crosses value 4 in either
-                    ' direction.
-                    If _beforeTime < 4 AndAlso time >= 4 Then
+                    ' chronological order. A warning is shown only when the change crosses
+                    ' After221001 in either direction.
+                    If _beforeTime < Belsara.DocumentObjects.TimingOfApplicationKeys.After221001 AndAlso time >= Belsara.DocumentObjects.TimingOfApplicationKeys.After221001 Then
                         '以前は温熱等級あり → 以降は温熱等級なし は警告
                         exec = True
-                    ElseIf _beforeTime >= 4 AndAlso time < 4 Then
+                    ElseIf _beforeTime >= Belsara.DocumentObjects.TimingOfApplicationKeys.After221001 AndAlso time < Belsara.DocumentObjects.TimingOfApplicationKeys.After221001 Then
                         '以前は以降は温熱等級なし →  は温熱等級あり は警告
                         exec = True
                     End If
@@ -93,9 +92,9 @@ Partial Public Class MainWindow
                 = "5-1 等級7、6、5、5-2 等級8、7、6"
                 ' The message text is chosen by period value and only describes what is cleared.
                 ' The actual limits come from GetMaxRank.
-                If time >= 5 Then
+                If time >= Belsara.DocumentObjects.TimingOfApplicationKeys.After230401 Then
                     rankStr = "5-1 等級3、2かつ地域8、5-2 等級8、7"
-                ElseIf time >= 3 Then
+                ElseIf time >= Belsara.DocumentObjects.TimingOfApplicationKeys.After220401 Then
                     rankStr = "5-1 等級7、6、5-2 等級8、7"
                 End If
                 Dim ret As DialogResult = MessageBox.Show(rankStr & " の設計内容がクリアされます。" & vbCrLf & "よろしいですか?", Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2)
@@ -114,8 +113,8 @@ Partial Public Class MainWindow
 
             '3018 下記2，9の条件による警告（参照）
             If _root.ActiveDocument.IsApplicationInputted AndAlso
-                time >= 4 AndAlso
-               _root.ActiveDocument.ApplicationSummary.DataDictionary.ContainsKey(1620) = True AndAlso _root.ActiveDocument.ApplicationSummary.GetBoolValue(Belsara.DocumentObjects.DocumentApplicationSummaryKeys.長期使用構造等であることの確認の要否) = True Then
+                time >= Belsara.DocumentObjects.TimingOfApplicationKeys.After221001 AndAlso
+               _root.ActiveDocument.ApplicationSummary.DataDictionary.ContainsKey(Belsara.DocumentObjects.DocumentApplicationSummaryKeys.長期使用構造等であることの確認の要否) = True AndAlso _root.ActiveDocument.ApplicationSummary.GetBoolValue(Belsara.DocumentObjects.DocumentApplicationSummaryKeys.長期使用構造等であることの確認の要否) = True Then
 
                 If _root.ActiveDocument.ApplicationBuilding.DataDictionary.ContainsKey(128) = False Then
                     MessageBox.Show("申請書の作成―建築物に関する事項―12.備考の" & vbCrLf &
@@ -202,9 +201,9 @@ Partial Public Class MainWindow
                 Belsara.FixedDataObjects.FixedDatas.EvaluationItemTypes.Item(Belsara.FixedDataObjects.EvaluationItemTypeKeys.温熱5_1).MustSelect = False
                 Belsara.FixedDataObjects.FixedDatas.EvaluationItemTypes.Item(Belsara.FixedDataObjects.EvaluationItemTypeKeys.温熱5_2).MustSelect = False
 
-                ' Coming back from a period of 4 or above clears the long-term design, matching
+                ' Coming back from After221001 or later clears the long-term design, matching
                 ' the second prompt in ExecSelectRequestTimeButton.
-                If _beforeTime >= 4 Then
+                If _beforeTime >= Belsara.DocumentObjects.TimingOfApplicationKeys.After221001 Then
                     _root.ActiveDocument.ClearLongTerm(False)
                 End If
 
@@ -213,7 +212,7 @@ Partial Public Class MainWindow
                 Belsara.FixedDataObjects.FixedDatas.EvaluationItemTypes.Item(Belsara.FixedDataObjects.EvaluationItemTypeKeys.温熱5_1).MustSelect = False
                 Belsara.FixedDataObjects.FixedDatas.EvaluationItemTypes.Item(Belsara.FixedDataObjects.EvaluationItemTypeKeys.温熱5_2).MustSelect = False
 
-                If _beforeTime >= 4 Then
+                If _beforeTime >= Belsara.DocumentObjects.TimingOfApplicationKeys.After221001 Then
                     _root.ActiveDocument.ClearLongTerm(False)
                 End If
 
@@ -225,12 +224,11 @@ Partial Public Class MainWindow
                 Belsara.FixedDataObjects.FixedDatas.EvaluationItemTypes.Item(Belsara.FixedDataObjects.EvaluationItemTypeKeys.温熱5_1).MustSelect = True
                 Belsara.FixedDataObjects.FixedDatas.EvaluationItemTypes.Item(Belsara.FixedDataObjects.EvaluationItemTypeKeys.温熱5_2).MustSelect = True
 
-                ' Comparing an enum to Nothing tests against 0, so this matches the check at 78.
-                ' Only a move from a period below 4 clears long-term data here. It also marks 5-1
-                ' and 5-2 as selected on the document and on every valid unit, because these
-                ' periods set MustSelect for both items.
-                If _beforeTime <> Nothing AndAlso _beforeTime <> Belsara.DocumentObjects.TimingOfApplicationKeys.None Then
-                    If _beforeTime < 4 Then
+                ' Only a move from a period before After221001 clears long-term data here. It also
+                ' marks 5-1 and 5-2 as selected on the document and on every valid unit, because
+                ' these periods set MustSelect for both items.
+                If _beforeTime <> Belsara.DocumentObjects.TimingOfApplicationKeys.None Then
+                    If _beforeTime < Belsara.DocumentObjects.TimingOfApplicationKeys.After221001 Then
                         _root.ActiveDocument.ClearLongTerm(False)
 
                         Dim rooms As DiagramRoom() = _root.ActiveDocument.DiagramRoot.Rooms.ToValidUnits
@@ -374,9 +372,9 @@ Partial Public Class MainWindow
     ''' ユニット温熱 グループの地域が違う場合の判定 isClear が True の場合は削除する
     ''' </summary>
     Private Function DifferentUnitThermalGroupArea(ByVal selectTime As Belsara.DocumentObjects.TimingOfApplicationKeys, Optional ByVal isClear As Boolean = True) As Boolean
-        ' Region consistency is checked only for periods with value 6 or higher; earlier periods
-        ' always return False.
-        If selectTime < 6 Then
+        ' Region consistency is checked only from After251201 on; earlier periods always return
+        ' False.
+        If selectTime < Belsara.DocumentObjects.TimingOfApplicationKeys.After251201 Then
             Return False
         End If
         Dim removeKeys As New List(Of Integer)

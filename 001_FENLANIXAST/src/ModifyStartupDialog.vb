@@ -99,7 +99,7 @@ Public Class ModifyStartupDialog
                 If _quantity > 1 Then
                     ' Rows 1 onward of the upper column only mirror row 0, so only those rows get
                     ' this cell setting. A single row needs none.
-                    _entrySheet.SetCellInfo(New Range(ColumnKeys.交付番号_High, 1, ColumnKeys.交付番号_High, _entrySheet.MaxRows - 1, CType(1, RangeStyle)), CType(8, CellInfo), False)
+                    _entrySheet.SetCellInfo(New Range(ColumnKeys.交付番号_High, 1, ColumnKeys.交付番号_High, _entrySheet.MaxRows - 1, RangeStyle.Rows), CellInfo.Lock, False)
                 End If
 
             Else
@@ -126,7 +126,7 @@ Public Class ModifyStartupDialog
             If .MaxRows > 1 Then
                 ' Row 0 is read before rows 1 onward are overwritten. This keeps the locked rows
                 ' equal to the editable first row after the row count changes.
-                highIssue = _entrySheet(1, 0).Text.Trim()
+                highIssue = _entrySheet(ColumnKeys.交付番号_High, 0).Text.Trim()
 
                 .CellRange = New Range(ColumnKeys.交付番号_High, 1, ColumnKeys.交付番号_High, .MaxRows - 1)
                 .CellBackColor = Root.AppConfig.EnvironmentColors.NonEditCellBack
@@ -135,8 +135,8 @@ Public Class ModifyStartupDialog
                 .CellText = highIssue
 
                 .CellRange = New Range(0, 0, .MaxColumns - 1, .MaxRows - 1)
-                Dim border As New BorderLine(Color.LightGray, CType(7, BorderLineStyle))
-                .SetBorder(.CellRange, border, CType(63, Borders))
+                Dim border As New BorderLine(Color.LightGray, BorderLineStyle.Hair)
+                .SetBorder(.CellRange, border, Borders.All)
             End If
 
             If .MaxRows > 0 Then
@@ -155,7 +155,7 @@ Public Class ModifyStartupDialog
 
                 ' The default is seeded only when the cell has no value, so a number typed earlier
                 ' survives a later quantity change.
-                If _entrySheet(1, 0).Value Is Nothing Then _entrySheet(1, 0).Value = "01900000012"
+                If _entrySheet(ColumnKeys.交付番号_High, 0).Value Is Nothing Then _entrySheet(ColumnKeys.交付番号_High, 0).Value = "01900000012"
 
             End If
             Me.Cursor = Cursors.Default
@@ -228,7 +228,7 @@ Public Class ModifyStartupDialog
 
             '住戸番号の存在チェックを行う
             For i = 0 To _entrySheet.MaxRows - 1
-                Dim roomNumber As String = _entrySheet(0, i).Text.Trim()
+                Dim roomNumber As String = _entrySheet(ColumnKeys.住戸番号, i).Text.Trim()
 
                 Dim wExistFlag As Boolean = False
 
@@ -298,7 +298,7 @@ Public Class ModifyStartupDialog
             ' 変更住戸の交付番号下が入っているかチェックする
             For i = 0 To _entrySheet.MaxRows - 1
                 ' Every row needs a lower issue number. The upper number is filled from row 0.
-                Dim lowIssue As String = _entrySheet(2, i).Text.Trim()
+                Dim lowIssue As String = _entrySheet(ColumnKeys.交付番号_Low, i).Text.Trim()
 
                 If lowIssue = "" Then
                     MessageBox.Show("交付番号を入力してください。", Application.ProductName, _
@@ -326,14 +326,14 @@ Public Class ModifyStartupDialog
             If _modeAttachedOptionButton.Checked Then
 
                 '交付番号区分設定
-                Root.ActiveDocument.ApplicationChangeOutline.SetValue(DocumentApplicationChangeOutlineKeys.交付番号区分, (2).ToString())
+                Root.ActiveDocument.ApplicationChangeOutline.SetValue(DocumentApplicationChangeOutlineKeys.交付番号区分, CInt(ModifyRoomRangeKeys.一部住戸).ToString())
 
                 ' 変更住戸数の設定
                 Root.ActiveDocument.ApplicationChangeOutline.SetValue(DocumentApplicationChangeOutlineKeys.変更住戸数, _quantity.ToString())
 
                 For i = 0 To _entrySheet.MaxRows - 1
 
-                    Dim roomNumber As String = _entrySheet(0, i).Text.Trim()
+                    Dim roomNumber As String = _entrySheet(ColumnKeys.住戸番号, i).Text.Trim()
 
                     Dim modifyRoom As ModifyRoom = Nothing
 
@@ -349,14 +349,14 @@ Public Class ModifyStartupDialog
                     modifyRoom.CurrentRoom = Root.ActiveDocument.DiagramRoot.Rooms.Item(filterdictionary(roomNumber).Key)
 
                     '交付番号上の設定
-                    modifyRoom.DeliveryNumber_High = _entrySheet(1, i).Text
-                    modifyRoom.DeliveryNumber_Low = _entrySheet(2, i).Text
+                    modifyRoom.DeliveryNumber_High = _entrySheet(ColumnKeys.交付番号_High, i).Text
+                    modifyRoom.DeliveryNumber_Low = _entrySheet(ColumnKeys.交付番号_Low, i).Text
                 Next
             Else
                 '0の場合、住棟の全住戸をセットする
 
                 '交付番号区分設定
-                Root.ActiveDocument.ApplicationChangeOutline.SetValue(DocumentApplicationChangeOutlineKeys.交付番号区分, (1).ToString())
+                Root.ActiveDocument.ApplicationChangeOutline.SetValue(DocumentApplicationChangeOutlineKeys.交付番号区分, CInt(ModifyRoomRangeKeys.全住戸).ToString())
 
                 '※住戸構成図に追加を行った際に、住戸構成図内で枝番を自動で実施する
                 idx = 0
@@ -586,10 +586,10 @@ Public Class ModifyStartupDialog
             With _entrySheet
                 .Redraw = False
 
-                Dim val As String = _entrySheet(1, 0).Text
+                Dim val As String = _entrySheet(ColumnKeys.交付番号_High, 0).Text
 
                 For i = 1 To .MaxRows - 1
-                    _entrySheet(1, i).Text = val
+                    _entrySheet(ColumnKeys.交付番号_High, i).Text = val
                 Next
 
                 .Redraw = True

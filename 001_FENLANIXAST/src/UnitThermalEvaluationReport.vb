@@ -5,8 +5,7 @@ Public Class UnitThermalEvaluationReport
     Inherits UnitWorkPageFormBase
 
     ''' <summary>
-    ''' Values are sheet column indexes. SetData and SaveData also address the same columns by
-    ''' literal numbers 0–14, so reordering or inserting members means changing those literals too.
+    ''' Values are sheet column indexes.
     ''' </summary>
     Private Enum ColumnKeys
         None = -1
@@ -357,23 +356,23 @@ Public Class UnitThermalEvaluationReport
             _mainSheet.MaxRows = curRow + 1
 
             'タイプ名(0)
-            _mainSheet(0, curRow).Text = room.PlanTypeName
+            _mainSheet(ColumnKeys.タイプ名, curRow).Text = room.PlanTypeName
             '住戸番号(1)
-            _mainSheet(1, curRow).Text = room.Text
+            _mainSheet(ColumnKeys.住戸番号, curRow).Text = room.Text
             ' The room key in this Tag is how SaveData finds the room again.
-            _mainSheet(1, curRow).Tag = room.Key
+            _mainSheet(ColumnKeys.住戸番号, curRow).Tag = room.Key
             '階(2)
-            _mainSheet(2, curRow).Text = room.Floor.Text
+            _mainSheet(ColumnKeys.階, curRow).Text = room.Floor.Text
 
             '部屋グループの取得
             Dim grpThermal As Group
 
             '断熱性能…oldmain_dat510
             grpThermal = _root.ActiveDocument.UnitThermalInsulation.FindRoom(room)
-            If grpThermal IsNot Nothing Then _mainSheet(3, curRow).Tag = grpThermal.Key
+            If grpThermal IsNot Nothing Then _mainSheet(ColumnKeys.断熱性能_等級, curRow).Tag = grpThermal.Key
             Dim grade As Integer = GetGroupIntValue(grpThermal, 1, 0)
             If grade > 0 Then
-                _mainSheet(3, curRow).Text = grade.ToString
+                _mainSheet(ColumnKeys.断熱性能_等級, curRow).Text = grade.ToString
             End If
 
             '等級7以上 or 地域区分8地域で等級6の場合
@@ -398,14 +397,14 @@ Public Class UnitThermalEvaluationReport
                         '断熱性能入力 UA値…&UA表示有無　oldmain_dat811:Ture
                         If showUA Then
                             '断熱性能入力 UA値…oldmain_dat811
-                            _mainSheet(4, curRow).Value = True
+                            _mainSheet(ColumnKeys.断熱性能_UA表示, curRow).Value = True
                             '断熱性能入力 UA値…oldmain_dat812
-                            _mainSheet(5, curRow).Text = uAValue
+                            _mainSheet(ColumnKeys.断熱性能_UA値, curRow).Text = uAValue
                         Else
-                            _mainSheet.SetCellInfo(5, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
+                            _mainSheet.SetCellInfo(ColumnKeys.断熱性能_UA値, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
                         End If
                     Else
-                        Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(4, curRow, 5, curRow)
+                        Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(ColumnKeys.断熱性能_UA表示, curRow, ColumnKeys.断熱性能_UA値, curRow)
                         _mainSheet.SetCellInfo(rng1, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
                     End If
                     '必要な場合の入力 ηA値…oldmain_dat820:Ture
@@ -423,26 +422,26 @@ Public Class UnitThermalEvaluationReport
                         '断熱性能入力 ηA表示有無…～しないチェックの判断　oldmain_dat821:Ture
                         If showETAA Then
                             '断熱性能入力 ηA値…oldmain_dat822
-                            _mainSheet(6, curRow).Value = True
-                            _mainSheet(7, curRow).Text = ETAAValue
+                            _mainSheet(ColumnKeys.断熱性能_ηA表示, curRow).Value = True
+                            _mainSheet(ColumnKeys.断熱性能_ηA値, curRow).Text = ETAAValue
                         Else
-                            _mainSheet.SetCellInfo(7, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
+                            _mainSheet.SetCellInfo(ColumnKeys.断熱性能_ηA値, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
                         End If
                     Else
-                        Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(6, curRow, 7, curRow)
+                        Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(ColumnKeys.断熱性能_ηA表示, curRow, ColumnKeys.断熱性能_ηA値, curRow)
                         _mainSheet.SetCellInfo(rng1, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
                     End If
                 Else
                     '必要な場合の入力 UA値…oldmain_dat810:False or oldmain_dat810無し
                     '必要な場合の入力 ηA値…oldmain_dat820:False or oldmain_dat820無し
-                    Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(4, curRow, 7, curRow)
+                    Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(ColumnKeys.断熱性能_UA表示, curRow, ColumnKeys.断熱性能_ηA値, curRow)
                     _mainSheet.SetCellInfo(rng1, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
 
                 End If
             Else
                 '必要な場合の入力 UA値…oldmain_dat810:False or oldmain_dat810無し
                 '必要な場合の入力 ηA値…oldmain_dat820:False or oldmain_dat820無し
-                Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(4, curRow, 7, curRow)
+                Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(ColumnKeys.断熱性能_UA表示, curRow, ColumnKeys.断熱性能_ηA値, curRow)
                 _mainSheet.SetCellInfo(rng1, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
             End If
 
@@ -465,16 +464,16 @@ Public Class UnitThermalEvaluationReport
             End If
 
             If enabledUnitThermalInsulation = False Then
-                Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(3, curRow, 7, curRow)
+                Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(ColumnKeys.断熱性能_等級, curRow, ColumnKeys.断熱性能_ηA値, curRow)
                 _mainSheet.SetCellInfo(rng1, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
             End If
 
             '一次エネルギー…oldmain_dat52
             grpThermal = _root.ActiveDocument.UnitThermalPrimaryEnergy.FindRoom(room)
-            If grpThermal IsNot Nothing Then _mainSheet(8, curRow).Tag = grpThermal.Key
-            grade = GetGroupIntValue(grpThermal, 1, 0)
+            If grpThermal IsNot Nothing Then _mainSheet(ColumnKeys.一次エネ_等級, curRow).Tag = grpThermal.Key
+            grade = GetGroupIntValue(grpThermal, DocumentUnitThermalPrimaryEnergyKeys.等級, 0)
             If grade > 0 Then
-                _mainSheet(8, curRow).Text = grade.ToString
+                _mainSheet(ColumnKeys.一次エネ_等級, curRow).Text = grade.ToString
             End If
 
             '住戸_温熱環境_一次エネルギー消費量…grade存在判断
@@ -484,7 +483,7 @@ Public Class UnitThermalEvaluationReport
             ' are primary-energy inputs set up. Any other grade, including 0 when there is no
             ' group, locks columns 9 to max.
             If grade = 6 Then
-                Dim needWrite As Boolean = GetGroupBoolValue(grpThermal, 210, False)
+                Dim needWrite As Boolean = GetGroupBoolValue(grpThermal, DocumentUnitThermalPrimaryEnergyKeys.適用する基準_仕様基準, False)
                 If Not needWrite Then
                     readingHide = True
                 End If
@@ -498,10 +497,10 @@ Public Class UnitThermalEvaluationReport
                 '住戸_温熱環境_一次エネ_太陽光発電利用…oldmain_dat200:true
                 Dim addRead62 As Boolean = False
                 If grade = 6 Then
-                    addRead62 = GetGroupBoolValue(grpThermal, 210, False)
+                    addRead62 = GetGroupBoolValue(grpThermal, DocumentUnitThermalPrimaryEnergyKeys.適用する基準_仕様基準, False)
                 End If
                 '一次エネルギー消費量
-                Dim fixedIN200 As Boolean = GetGroupBoolValue(grpThermal, 200, False)
+                Dim fixedIN200 As Boolean = GetGroupBoolValue(grpThermal, DocumentUnitThermalPrimaryEnergyKeys.適用する基準_性能基準, False)
                 If fixedIN200 Then
                     Dim showPrimaryEnergy As Boolean = False
                     Dim primaryEnergyValue As String = ""
@@ -509,25 +508,25 @@ Public Class UnitThermalEvaluationReport
                         showPrimaryEnergy = room.UnitThermalPrimaryEnergyStates.ShowPrimaryEnergy
                         primaryEnergyValue = room.UnitThermalPrimaryEnergyStates.PrimaryEnergy
                     Else
-                        showPrimaryEnergy = GetGroupBoolValue(grpThermal, 201, False)
-                        primaryEnergyValue = GetGroupValue(grpThermal, 202, "")
+                        showPrimaryEnergy = GetGroupBoolValue(grpThermal, DocumentUnitThermalPrimaryEnergyKeys.適用する基準_一次エネルギー消費量_表示, False)
+                        primaryEnergyValue = GetGroupValue(grpThermal, DocumentUnitThermalPrimaryEnergyKeys.適用する基準_一次エネルギー消費量_値, "")
                     End If
                     '住戸_温熱環境_一次エネルギー消費量…oldmain_dat201
                     If showPrimaryEnergy Then
-                        _mainSheet(9, curRow).Value = True
-                        _mainSheet(10, curRow).Text = primaryEnergyValue
+                        _mainSheet(ColumnKeys.一次エネ_表示, curRow).Value = True
+                        _mainSheet(ColumnKeys.一次エネ_値, curRow).Text = primaryEnergyValue
                     Else
-                        _mainSheet.SetCellInfo(10, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
+                        _mainSheet.SetCellInfo(ColumnKeys.一次エネ_値, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
                     End If
                 Else
-                    Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(9, curRow, 10, curRow)
+                    Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(ColumnKeys.一次エネ_表示, curRow, ColumnKeys.一次エネ_値, curRow)
                     _mainSheet.SetCellInfo(rng1, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
                 End If
 
                 '右：住戸_温熱環境_一次エネ_太陽光発電利用
                 If room.UnitThermalEvaluationStates IsNot Nothing AndAlso room.UnitThermalEvaluationStates.ShowReductionRate Then
                     '住戸_温熱環境_一次エネ_太陽光発電利用…oldmain_dat611:true
-                    _mainSheet(11, curRow).Value = True
+                    _mainSheet(ColumnKeys.一次エネ_太陽光_表示, curRow).Value = True
                     '売電分含むか
                     '住戸_温熱環境_一次エネ_太陽光発電利用…oldmain_dat612 -1
                     Select Case room.UnitThermalEvaluationStates.IncludesElectricitySales
@@ -535,33 +534,33 @@ Public Class UnitThermalEvaluationReport
                         ' 13, 2 is Include with the rate in column 14. SaveData and both cell
                         ' event handlers use the same mapping.
                         Case DiagramRoom.IncludeTypes.None
-                            _mainSheet(12, curRow).Value() = Nothing
-                            _mainSheet.SetCellInfo(13, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
-                            _mainSheet.SetCellInfo(14, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
+                            _mainSheet(ColumnKeys.一次エネ_太陽光_売電分含むか, curRow).Value() = Nothing
+                            _mainSheet.SetCellInfo(ColumnKeys.一次エネ_太陽光_自家消費削減率, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
+                            _mainSheet.SetCellInfo(ColumnKeys.一次エネ_太陽光_売電分含む削減率, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
 
                         Case DiagramRoom.IncludeTypes.NotInclude
                             '住戸_温熱環境_一次エネ_太陽光発電利用…oldmain_dat612 2
-                            _mainSheet(12, curRow).Value = 1
+                            _mainSheet(ColumnKeys.一次エネ_太陽光_売電分含むか, curRow).Value = 1
                             '自家消費削減率
                             '住戸_温熱環境_一次エネ_太陽光発電利用…oldmain_dat613 値
-                            _mainSheet(13, curRow).Text = room.UnitThermalEvaluationStates.ReductionRate
-                            _mainSheet.SetCellInfo(14, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
+                            _mainSheet(ColumnKeys.一次エネ_太陽光_自家消費削減率, curRow).Text = room.UnitThermalEvaluationStates.ReductionRate
+                            _mainSheet.SetCellInfo(ColumnKeys.一次エネ_太陽光_売電分含む削減率, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
 
                         Case DiagramRoom.IncludeTypes.Include
                             '住戸_温熱環境_一次エネ_太陽光発電利用…oldmain_dat612  1
-                            _mainSheet(12, curRow).Value = 2
-                            _mainSheet.SetCellInfo(13, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
+                            _mainSheet(ColumnKeys.一次エネ_太陽光_売電分含むか, curRow).Value = 2
+                            _mainSheet.SetCellInfo(ColumnKeys.一次エネ_太陽光_自家消費削減率, curRow, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
                             '売電分含む削減率
                             '住戸_温熱環境_一次エネ_太陽光発電利用…oldmain_dat613 値
-                            _mainSheet(14, curRow).Text = room.UnitThermalEvaluationStates.ReductionRate
+                            _mainSheet(ColumnKeys.一次エネ_太陽光_売電分含む削減率, curRow).Text = room.UnitThermalEvaluationStates.ReductionRate
                     End Select
 
                 Else
-                    Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(12, curRow, ColumnKeys.max, curRow)
+                    Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(ColumnKeys.一次エネ_太陽光_売電分含むか, curRow, ColumnKeys.max, curRow)
                     _mainSheet.SetCellInfo(rng1, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
                 End If
             Else
-                Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(9, curRow, ColumnKeys.max, curRow)
+                Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(ColumnKeys.一次エネ_表示, curRow, ColumnKeys.max, curRow)
                 _mainSheet.SetCellInfo(rng1, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
             End If
 
@@ -583,7 +582,7 @@ Public Class UnitThermalEvaluationReport
             End If
 
             If enabledUnitThermalPrimaryEnergy = False Then
-                Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(8, curRow, ColumnKeys.max, curRow)
+                Dim rng1 As New GrapeCity.Win.ElTabelleSheet.Range(ColumnKeys.一次エネ_等級, curRow, ColumnKeys.max, curRow)
                 _mainSheet.SetCellInfo(rng1, GrapeCity.Win.ElTabelleSheet.CellInfo.Enabled, False)
             End If
 
@@ -704,10 +703,10 @@ Public Class UnitThermalEvaluationReport
         Dim cmpStr As String = ""
 
         For curRow As Integer = 0 To _mainSheet.MaxRows - 1
-            cmpStr = _mainSheet(1, curRow).Text
-            If _root.ActiveDocument.DiagramRoot.Rooms.Contains(cmpStr) AndAlso _mainSheet(1, curRow).Tag IsNot Nothing Then
+            cmpStr = _mainSheet(ColumnKeys.住戸番号, curRow).Text
+            If _root.ActiveDocument.DiagramRoot.Rooms.Contains(cmpStr) AndAlso _mainSheet(ColumnKeys.住戸番号, curRow).Tag IsNot Nothing Then
 
-                Dim room As DiagramRoom = _root.ActiveDocument.DiagramRoot.Rooms.Item(DirectCast(_mainSheet(1, curRow).Tag, Integer))
+                Dim room As DiagramRoom = _root.ActiveDocument.DiagramRoot.Rooms.Item(DirectCast(_mainSheet(ColumnKeys.住戸番号, curRow).Tag, Integer))
 
                 '----------------------------------------------
                 ' 部屋ノードを開いている場合の処理
@@ -730,19 +729,19 @@ Public Class UnitThermalEvaluationReport
                     ' carries over from the previous state.
                     room.UnitThermalInsulationStates = New DiagramRoom.UnitThermalInsulationState
 
-                    If Me._mainSheet(4, curRow).Enabled Then
-                        room.UnitThermalInsulationStates.ShowUA = CBool(Me._mainSheet(4, curRow).Value)
+                    If Me._mainSheet(ColumnKeys.断熱性能_UA表示, curRow).Enabled Then
+                        room.UnitThermalInsulationStates.ShowUA = CBool(Me._mainSheet(ColumnKeys.断熱性能_UA表示, curRow).Value)
                         If room.UnitThermalInsulationStates.ShowUA Then
                             ' Text is kept only while the checkbox is on; unchecked leaves UA
                             ' unset in the new state.
-                            room.UnitThermalInsulationStates.UA = Me._mainSheet(5, curRow).Text
+                            room.UnitThermalInsulationStates.UA = Me._mainSheet(ColumnKeys.断熱性能_UA値, curRow).Text
                         End If
                     End If
 
-                    If Me._mainSheet(6, curRow).Enabled Then
-                        room.UnitThermalInsulationStates.ShowEtaA = CBool(Me._mainSheet(6, curRow).Value)
+                    If Me._mainSheet(ColumnKeys.断熱性能_ηA表示, curRow).Enabled Then
+                        room.UnitThermalInsulationStates.ShowEtaA = CBool(Me._mainSheet(ColumnKeys.断熱性能_ηA表示, curRow).Value)
                         If room.UnitThermalInsulationStates.ShowEtaA Then
-                            room.UnitThermalInsulationStates.EtaA = Me._mainSheet(7, curRow).Text
+                            room.UnitThermalInsulationStates.EtaA = Me._mainSheet(ColumnKeys.断熱性能_ηA値, curRow).Text
                         End If
                     End If
 
@@ -765,32 +764,32 @@ Public Class UnitThermalEvaluationReport
                 If enableGroup Then
                     room.UnitThermalPrimaryEnergyStates = New DiagramRoom.UnitThermalPrimaryEnergyState
 
-                    If Me._mainSheet(9, curRow).Enabled Then
-                        room.UnitThermalPrimaryEnergyStates.ShowPrimaryEnergy = CBool(Me._mainSheet(9, curRow).Value)
+                    If Me._mainSheet(ColumnKeys.一次エネ_表示, curRow).Enabled Then
+                        room.UnitThermalPrimaryEnergyStates.ShowPrimaryEnergy = CBool(Me._mainSheet(ColumnKeys.一次エネ_表示, curRow).Value)
                         If room.UnitThermalPrimaryEnergyStates.ShowPrimaryEnergy Then
-                            room.UnitThermalPrimaryEnergyStates.PrimaryEnergy = Me._mainSheet(10, curRow).Text
+                            room.UnitThermalPrimaryEnergyStates.PrimaryEnergy = Me._mainSheet(ColumnKeys.一次エネ_値, curRow).Text
                         End If
                     End If
 
                     ' Solar state is rebuilt whenever the primary-energy block is writable, even
                     ' when column 11 is locked.
                     room.UnitThermalEvaluationStates = New DiagramRoom.UnitThermalEvaluationState
-                    If Me._mainSheet(11, curRow).Enabled Then
-                        room.UnitThermalEvaluationStates.ShowReductionRate = CBool(Me._mainSheet(11, curRow).Value)
+                    If Me._mainSheet(ColumnKeys.一次エネ_太陽光_表示, curRow).Enabled Then
+                        room.UnitThermalEvaluationStates.ShowReductionRate = CBool(Me._mainSheet(ColumnKeys.一次エネ_太陽光_表示, curRow).Value)
                         If room.UnitThermalEvaluationStates.ShowReductionRate Then
                             Dim isetr As DiagramRoom.IncludeTypes = DiagramRoom.IncludeTypes.None
                             Dim selectValue As Double = 0
                             ' Combo value 1 or 2 picks which rate column is saved. An empty or
                             ' other value leaves IncludesElectricitySales and ReductionRate at the
                             ' new state's defaults.
-                            If Me._mainSheet(12, curRow).Value IsNot Nothing AndAlso Double.TryParse(Me._mainSheet(12, curRow).Value.ToString, selectValue) Then
+                            If Me._mainSheet(ColumnKeys.一次エネ_太陽光_売電分含むか, curRow).Value IsNot Nothing AndAlso Double.TryParse(Me._mainSheet(ColumnKeys.一次エネ_太陽光_売電分含むか, curRow).Value.ToString, selectValue) Then
                                 If selectValue = 1 Then
                                     room.UnitThermalEvaluationStates.IncludesElectricitySales = DiagramRoom.IncludeTypes.NotInclude
-                                    room.UnitThermalEvaluationStates.ReductionRate = Me._mainSheet(13, curRow).Text
+                                    room.UnitThermalEvaluationStates.ReductionRate = Me._mainSheet(ColumnKeys.一次エネ_太陽光_自家消費削減率, curRow).Text
 
                                 ElseIf selectValue = 2 Then
                                     room.UnitThermalEvaluationStates.IncludesElectricitySales = DiagramRoom.IncludeTypes.Include
-                                    room.UnitThermalEvaluationStates.ReductionRate = Me._mainSheet(14, curRow).Text
+                                    room.UnitThermalEvaluationStates.ReductionRate = Me._mainSheet(ColumnKeys.一次エネ_太陽光_売電分含む削減率, curRow).Text
                                 End If
                             End If
 

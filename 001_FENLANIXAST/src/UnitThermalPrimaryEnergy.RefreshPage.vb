@@ -139,7 +139,7 @@ Partial Public Class UnitThermalPrimaryEnergy
                 If group.DataDictionary.ContainsKey(802) = False Then
                     'データがない
                 Else
-                    Dim borderTypeStr = group.DataDictionary(CInt(802))
+                    Dim borderTypeStr = group.DataDictionary(802)
                     If borderTypeStr = CStr(True) Then
                         _specBase5_1Exists = True
                         Exit For

@@ -309,14 +309,14 @@ Partial Public Class UnitThermalPrimaryEnergy
 
     End Sub
     ''' <summary>
-    ''' The timing is compared by its integer value: below 3 gives 5, 3 to 5 gives 6, and 6 or more
-    ''' gives 8. For example, timing 4 gives 6.
+    ''' Before After220401 gives 5, from After220401 to before After251201 gives 6, and After251201
+    ''' or later gives 8. For example, After221001 gives 6.
     ''' </summary>
     Public Function GetMaxRank(ByVal timing As Belsara.DocumentObjects.TimingOfApplicationKeys) As Integer
 
-        If CInt(timing) < 3 Then
+        If timing < TimingOfApplicationKeys.After220401 Then
             Return 5
-        ElseIf CInt(timing) < 6 Then
+        ElseIf timing < TimingOfApplicationKeys.After251201 Then
             Return 6
         Else
             Return 8
@@ -371,10 +371,10 @@ Partial Public Class UnitThermalPrimaryEnergy
                 ctls.Add(_blockStd1Panel2)
 
                 Dim enableVal As Boolean = False
-                ' The primary-energy display is allowed only for rank 5 when the timing value is
-                ' below 3, and for rank 6 or above otherwise. When disallowed it is unchecked and
+                ' The primary-energy display is allowed only for rank 5 when the timing is before
+                ' After220401, and for rank 6 or above otherwise. When disallowed it is unchecked and
                 ' emptied, so StorePage cannot save a leftover value.
-                If CInt(_root.ActiveDocument.Properties.TimingOfApplication) < 3 Then
+                If _root.ActiveDocument.Properties.TimingOfApplication < TimingOfApplicationKeys.After220401 Then
                     enableVal = If(iTmpRank = 5, True, False)
                 Else
                     enableVal = If(iTmpRank >= 6, True, False)

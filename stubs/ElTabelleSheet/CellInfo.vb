@@ -1,6 +1,6 @@
 ' Stand-in for the GrapeCity ElTabelleSheet grid, written from its callers in this program.
 Namespace GrapeCity.Win.ElTabelleSheet
-    ''' <summary>The cell setting that Sheet.SetCellInfo changes (Lock is passed as the raw value 8).</summary>
+    ''' <summary>The cell setting that Sheet.SetCellInfo changes.</summary>
     Public Enum CellInfo
         Enabled = 0
         BackColor = 1

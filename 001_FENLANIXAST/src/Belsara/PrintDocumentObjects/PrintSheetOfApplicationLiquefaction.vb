@@ -520,24 +520,24 @@ Namespace Global.Belsara.PrintDocumentObjects
 
             ' When this entry is absent from the dictionary, the first box is ticked by default.
             ' The other three boxes below stay unticked when their entries are absent.
-            If Me._document.ApplicationSummary.DataDictionary.ContainsKey(1640) Then
+            If Me._document.ApplicationSummary.DataDictionary.ContainsKey(DocumentApplicationSummaryKeys.委任設計住宅性能評価) Then
                 If Me._document.ApplicationSummary.GetBoolValue(DocumentApplicationSummaryKeys.委任設計住宅性能評価) Then
                     exSheet.SetValue(CellKeys.設計, "■")
                 End If
             Else
                 exSheet.SetValue(CellKeys.設計, "■")
             End If
-            If Me._document.ApplicationSummary.DataDictionary.ContainsKey(1641) Then
+            If Me._document.ApplicationSummary.DataDictionary.ContainsKey(DocumentApplicationSummaryKeys.委任変更設計住宅性能評価) Then
                 If Me._document.ApplicationSummary.GetBoolValue(DocumentApplicationSummaryKeys.委任変更設計住宅性能評価) Then
                     exSheet.SetValue(CellKeys.変更設計, "■")
                 End If
             End If
-            If Me._document.ApplicationSummary.DataDictionary.ContainsKey(1642) Then
+            If Me._document.ApplicationSummary.DataDictionary.ContainsKey(DocumentApplicationSummaryKeys.委任建築住宅性能評価) Then
                 If Me._document.ApplicationSummary.GetBoolValue(DocumentApplicationSummaryKeys.委任建築住宅性能評価) Then
                     exSheet.SetValue(CellKeys.建設, "■")
                 End If
             End If
-            If Me._document.ApplicationSummary.DataDictionary.ContainsKey(1643) Then
+            If Me._document.ApplicationSummary.DataDictionary.ContainsKey(DocumentApplicationSummaryKeys.委任変更建築住宅性能評価) Then
                 If Me._document.ApplicationSummary.GetBoolValue(DocumentApplicationSummaryKeys.委任変更建築住宅性能評価) Then
                     exSheet.SetValue(CellKeys.変更建設, "■")
                 End If
@@ -572,7 +572,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                 exSheet.SetValue(CellKeys.地名番地2, value1)
             End If
 
-            If Me._document.ApplicationSummary.DataDictionary.ContainsKey(1644) Then
+            If Me._document.ApplicationSummary.DataDictionary.ContainsKey(DocumentApplicationSummaryKeys.委任状入力年月日) Then
                 Dim val = Me._document.ApplicationSummary.GetValue(DocumentApplicationSummaryKeys.委任状入力年月日)
                 Dim date1 As Date = Nothing
                 ' The date cells are filled only when the stored text is non-empty and

@@ -66,9 +66,9 @@ Namespace Global.Belsara.PrintDocumentObjects
                 Const SheetName_Old_Sub As String = "第一面木造SUB221001"
 
                 If _parentBookObject.Document.ApplicationBuilding.GetConstructionType(False) = ConstructionTypeKeys.木造 Then
-                    ' A TimingOfApplication of 7 or more selects the newer wooden template, and
-                    ' anything below it the older one.
-                    If 7 <= _parentBookObject.Document.Properties.TimingOfApplication Then
+                    ' A TimingOfApplication of After260401 or later selects the newer wooden
+                    ' template, and anything before it the older one.
+                    If _parentBookObject.Document.Properties.TimingOfApplication >= S.TimingOfApplicationKeys.After260401 Then
                         Return SheetName_New
                     Else
                         Return SheetName_Old
@@ -375,12 +375,12 @@ Namespace Global.Belsara.PrintDocumentObjects
                         bOK = .GetBoolValue(S.DocumentLongTermEarthquakeKeys.木造その他_構造計算方法_壁量計算等_基礎_スパン)
                         exSheet.SetValue(CellKeys.耐震_木造_倒壊等防止_基礎_スパン表, If(bOK, csStrOK, csStrNG))
                         'デフォルト
-                        If (7 > _document.Properties.TimingOfApplication) Then
+                        If _document.Properties.TimingOfApplication < S.TimingOfApplicationKeys.After260401 Then
                             ' These two wall-quantity criterion boxes and their note are written
-                            ' only while TimingOfApplication is below 7. SheetName uses the same
-                            ' threshold to pick the older template, so a change to one should be
-                            ' matched in the other. From 7 upward this branch leaves the three
-                            ' cells unwritten.
+                            ' only while TimingOfApplication is before After260401. SheetName uses
+                            ' the same threshold to pick the older template, so a change to one
+                            ' should be matched in the other. From After260401 on this branch leaves
+                            ' the three cells unwritten.
                             bOK = .GetBoolValue(S.DocumentLongTermEarthquakeKeys.木造その他_構造計算方法_木造の壁量計算基準_新基準)
                             exSheet.SetValue(CellKeys.耐震_木造_倒壊等防止_木造の壁量計算基準_新基準, If(bOK, csStrOK, csStrNG))
                             bOK = .GetBoolValue(S.DocumentLongTermEarthquakeKeys.木造その他_構造計算方法_木造の壁量計算基準_旧基準)

@@ -23,9 +23,9 @@ Namespace Global.Belsara.PrintDocumentObjects
             MyBase.New(printDocumentOfUnit, pageNumber)
             'すべての住戸単位評価シートにはこの記述が必要
             _parentBookObject = printDocumentOfUnit
-            ' TimingOfApplication 4 and above selects the shortened layout: another sheet name, no
-            ' region cell and no 基準2 equipment rows.
-            _isOver221001 = (CInt(_document.Properties.TimingOfApplication) >= 4)
+            ' TimingOfApplication After221001 and later selects the shortened layout: another sheet
+            ' name, no region cell and no 基準2 equipment rows.
+            _isOver221001 = (_document.Properties.TimingOfApplication >= DocumentObjects.TimingOfApplicationKeys.After221001)
         End Sub
 
         ''' <summary>
@@ -224,10 +224,10 @@ Namespace Global.Belsara.PrintDocumentObjects
             Dim keyCollectionOfEnvironment As New List(Of CellKeys)
 
             '仕様基準有りの判定
-            If CInt(_document.Properties.TimingOfApplication) >= 5 Then
+            If _document.Properties.TimingOfApplication >= DocumentObjects.TimingOfApplicationKeys.After230401 Then
                 '29年基準以降かつグループが作成されている場合
                 If _document.UnitThermalInsulation.Groups.Count > 0 Then
-                    ' The 外皮仕様基準 mark is read only from timing 5 on, when both group lists are
+                    ' The 外皮仕様基準 mark is read only from After230401 on, when both group lists are
                     ' non-empty and some insulation group has data 802 equal to "True". The first
                     ' match is enough.
                     If _document.UnitThermalPrimaryEnergy.Groups.Count > 0 Then
@@ -408,10 +408,10 @@ Namespace Global.Belsara.PrintDocumentObjects
                         ' self-evaluation; every criteria field stays unset.
                         If kindOd別に改ページ <> 1 Then
                             Dim is6以上 = True
-                            ' From timing 3 on, the design value is shown only for grade 6 and
+                            ' From After220401 on, the design value is shown only for grade 6 and
                             ' above. Before that it is shown whenever its display flag is set.
                             ' This matches the note written on each page.
-                            If CInt(_document.Properties.TimingOfApplication) >= 3 Then
+                            If _document.Properties.TimingOfApplication >= DocumentObjects.TimingOfApplicationKeys.After220401 Then
                                 Dim intBase = one.GetIntValue(DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.等級)
                                 If intBase <= 5 Then
                                     is6以上 = False
@@ -577,7 +577,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                         exSheet.SetValue(CellKeys.記載図書, string_Index, 0, memoValues(string_Index))
                     Next
 
-                    If CInt(_document.Properties.TimingOfApplication) >= 3 Then
+                    If _document.Properties.TimingOfApplication >= DocumentObjects.TimingOfApplicationKeys.After220401 Then
                         exSheet.SetValue(CellKeys.等級表示値説明, 0, 0, "(等級6の場合に表示する設計一次エネルギー消費量値の表示値については設計内容説明書と同様)")
                     Else
                         exSheet.SetValue(CellKeys.等級表示値説明, 0, 0, "(等級5の場合に表示する設計一次エネルギー消費量値の表示値については設計内容説明書と同様)")
