@@ -122,11 +122,9 @@ Public Class ApplicationChangeOutline
 		For Each room As DiagramRoom In _document.BackupDiagramRoot.Rooms.ToValidUnitsEx
 
 			Dim bHaveRoom As Boolean = False
-			Dim bMr As ModifyRoom = Nothing
 			For Each mr As ModifyRoom In _document.ModifyRooms
 				If Not mr.PreviousRoom Is Nothing AndAlso mr.PreviousRoom.Key = room.Key Then
 					bHaveRoom = True
-					bMr = mr
 					Exit For
 				End If
 			Next
@@ -151,7 +149,6 @@ Public Class ApplicationChangeOutline
 
 		Next
 
-		Dim issueNum As Integer = _document.ApplicationChangeOutline.GetIntValue(DocumentApplicationChangeOutlineKeys.交付番号下開始)
 		For Each cpMr As ModifyRoom In cpyedMr
 
 			Dim mr As ModifyRoom = _document.ModifyRooms.Add()
@@ -198,7 +195,6 @@ Public Class ApplicationChangeOutline
 
 		End If
 
-		Dim defaultCompleteDateString As String = ""
 		Dim dcds As String
 
 		If _document.Properties.ProjectFileMode = ProjectFileModeKeys.変更 Then

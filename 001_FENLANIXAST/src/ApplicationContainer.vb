@@ -370,7 +370,6 @@ Public Class ApplicationContainer
         Dim resType As Boolean = False
         Dim docElem As XmlElement = xdoc.DocumentElement
         Dim nAppNode As XmlNode = Nothing
-        Dim xlNodes As XmlNodeList = Nothing
 
         ' The file is accepted only if the 基本情報 block has 基本_区分 = "1" and 基本_種別 = "1" or "4". If
         ' the block is missing, both flags stay False and the file is rejected.
@@ -1374,12 +1373,10 @@ Public Class ApplicationContainer
                                         Dim year As String = xSubNode2.InnerXml.Substring(0, 4) + "/"
                                         Dim month As String = xSubNode2.InnerXml.Substring(4, 2) + "/"
                                         Dim day As String = xSubNode2.InnerXml.Substring(6, 2)
-                                        Dim index As Integer = key + 200
-                                        construction.SetValue(CType(index, DocumentApplicationConstructionOutlineKeys), year & month & day)
+                                        construction.SetValue(key + 200, year & month & day)
                                     End If
                                 Case SupportToolNodeName.特定工程
-                                    Dim index As Integer = key + 201
-                                    construction.SetValue(CType(index, DocumentApplicationConstructionOutlineKeys), xSubNode2.InnerXml)
+                                    construction.SetValue(key + 201, xSubNode2.InnerXml)
                             End Select
                         Next
                     End If
@@ -1468,7 +1465,6 @@ Public Class ApplicationContainer
 
         Dim docElem As XmlElement = xdoc.DocumentElement
         Dim nAppNode As XmlNode = Nothing
-        Dim xlNodes As XmlNodeList = Nothing
 
         Dim nappElem As XmlElement = Nothing
         Dim nappelemFirst As XmlElement = Nothing

@@ -535,7 +535,7 @@ Public Class DiagramUnitTableDialog
         If e.CloseReason = CloseReason.UserClosing Then
             ' Yes saves the same way as OK. No closes without saving. The close is never cancelled
             ' here.
-            If MessageBox.Show("入力した内容を保存しますか?", Application.ProductName, CType((MessageBoxButtons.YesNo), MessageBoxButtons), CType((MessageBoxIcon.Exclamation), MessageBoxIcon)) = DialogResult.Yes Then
+            If MessageBox.Show("入力した内容を保存しますか?", Application.ProductName, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = DialogResult.Yes Then
                 Me.SaveDatas()
             End If
         End If

@@ -30,7 +30,7 @@ Public Class ERIASTConstants
     Public Shared Function GetMultilineText(value As String, maxLines As Integer, lineByteLength As Integer, ByRef lineCount As Integer) As String
         Dim lines As New List(Of String)
         If Not String.IsNullOrEmpty(value) Then
-            For Each paragraph As String In value.Replace(vbCrLf, vbLf).Split(ChrW(10))
+            For Each paragraph As String In value.Replace(vbCrLf, vbLf).Split(ControlChars.Lf)
                 Do
                     Dim line As String = ByteCutString(paragraph, lineByteLength)
                     lines.Add(line)

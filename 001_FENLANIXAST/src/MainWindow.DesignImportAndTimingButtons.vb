@@ -226,7 +226,6 @@ Partial Public Class MainWindow
         ' Every entry of the current document is walked, and entries whose level count is 0 or
         ' less are skipped.
         Dim uds As Integer = doc.GetIntValue(DocumentUnitRenewalKeys.設計内容数)
-        Dim ctr As Integer = uds
         For uindex As Integer = 0 To uds - 1
             Dim udlvl As Integer = doc.GetIntValue(doc.GetDataKey(uindex, DocumentUnitRenewalKeys.層数, 0))
             If (udlvl > 0) Then
@@ -248,7 +247,6 @@ Partial Public Class MainWindow
                                 ' string. An entry listing rooms 3 and 7, both changed, is
                                 ' backed up once.
                                 Dim dic As New Dictionary(Of DocumentUnitRenewalKeys, String)
-                                ctr += 1
                                 For ulvl As Integer = 0 To udlvl - 1
                                     ' Header fields such as the type name and row number are
                                     ' taken once, from level 0. Each level's own fields are

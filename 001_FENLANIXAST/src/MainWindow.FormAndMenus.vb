@@ -358,7 +358,7 @@ Partial Public Class MainWindow
             If _documents.ActiveItem.ActiveWorkPage IsNot Nothing Then
                 If _documents.ActiveItem.Properties.ProjectFileMode = ProjectFileModeKeys.新規 Or
                     _documents.ActiveItem.Properties.ProjectFileMode = ProjectFileModeKeys.変更 Then
-                    title = title & " - [" & Convert.ToString(FixedDatas.DisplayItemTypes(_documents.ActiveItem.ActiveWorkPage.Key).Text) & "]"
+                    title = title & " - [" & FixedDatas.DisplayItemTypes(_documents.ActiveItem.ActiveWorkPage.Key).Text & "]"
                 End If
             End If
 

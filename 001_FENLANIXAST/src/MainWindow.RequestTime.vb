@@ -88,8 +88,7 @@ Partial Public Class MainWindow
             '3018 上記8の選択によるクリア処理（参照・操作）
             Dim ranks As Dictionary(Of Belsara.FixedDataObjects.EvaluationItemTypeKeys, List(Of Integer)) = ContaintsUnitThermalDisableRank(time, False)
             If ranks.Any Then
-                Dim rankStr _
-                = "5-1 等級7、6、5、5-2 等級8、7、6"
+                Dim rankStr = "5-1 等級7、6、5、5-2 等級8、7、6"
                 ' The message text is chosen by period value and only describes what is cleared.
                 ' The actual limits come from GetMaxRank.
                 If time >= Belsara.DocumentObjects.TimingOfApplicationKeys.After230401 Then
@@ -232,10 +231,7 @@ Partial Public Class MainWindow
                         _root.ActiveDocument.ClearLongTerm(False)
 
                         Dim rooms As DiagramRoom() = _root.ActiveDocument.DiagramRoot.Rooms.ToValidUnits
-                        Dim evaluationItemTypes As Array = Array.CreateInstance(GetType(Belsara.FixedDataObjects.EvaluationItemTypeKeys), 2)
-                        evaluationItemTypes.SetValue(Belsara.FixedDataObjects.EvaluationItemTypeKeys.温熱5_1, 0)
-                        evaluationItemTypes.SetValue(Belsara.FixedDataObjects.EvaluationItemTypeKeys.温熱5_2, 1)
-                        For Each evaluationItemType As Belsara.FixedDataObjects.EvaluationItemTypeKeys In evaluationItemTypes
+                        For Each evaluationItemType As Belsara.FixedDataObjects.EvaluationItemTypeKeys In {Belsara.FixedDataObjects.EvaluationItemTypeKeys.温熱5_1, Belsara.FixedDataObjects.EvaluationItemTypeKeys.温熱5_2}
                             If _root.ActiveDocument.EvaluationItemSelectedStates.Contains(evaluationItemType) = True Then
                                 _root.ActiveDocument.EvaluationItemSelectedStates(evaluationItemType).Selected = True
                             End If

@@ -395,7 +395,7 @@ Public Class ModifyStartupDialog
             End If
 
             '交付番号区分&範囲の設定
-            strRangeMode = (CType(If(_modeAllOptionButton.Checked, ModifyRoomRangeKeys.False, ModifyRoomRangeKeys.True), ModifyRoomRangeKeys)).ToString()
+            strRangeMode = If(_modeAllOptionButton.Checked, ModifyRoomRangeKeys.False, ModifyRoomRangeKeys.True).ToString()
 
             ' This replaces the 交付番号区分 value written in either branch above. The stored value is
             ' the ModifyRoomRangeKeys name, not "1" or "2".

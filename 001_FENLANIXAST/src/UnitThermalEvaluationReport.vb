@@ -495,10 +495,6 @@ Public Class UnitThermalEvaluationReport
 
                 '左：必要な場合の入力
                 '住戸_温熱環境_一次エネ_太陽光発電利用…oldmain_dat200:true
-                Dim addRead62 As Boolean = False
-                If grade = 6 Then
-                    addRead62 = GetGroupBoolValue(grpThermal, DocumentUnitThermalPrimaryEnergyKeys.適用する基準_仕様基準, False)
-                End If
                 '一次エネルギー消費量
                 Dim fixedIN200 As Boolean = GetGroupBoolValue(grpThermal, DocumentUnitThermalPrimaryEnergyKeys.適用する基準_性能基準, False)
                 If fixedIN200 Then
@@ -777,7 +773,6 @@ Public Class UnitThermalEvaluationReport
                     If Me._mainSheet(ColumnKeys.一次エネ_太陽光_表示, curRow).Enabled Then
                         room.UnitThermalEvaluationStates.ShowReductionRate = CBool(Me._mainSheet(ColumnKeys.一次エネ_太陽光_表示, curRow).Value)
                         If room.UnitThermalEvaluationStates.ShowReductionRate Then
-                            Dim isetr As DiagramRoom.IncludeTypes = DiagramRoom.IncludeTypes.None
                             Dim selectValue As Double = 0
                             ' Combo value 1 or 2 picks which rate column is saved. An empty or
                             ' other value leaves IncludesElectricitySales and ReductionRate at the

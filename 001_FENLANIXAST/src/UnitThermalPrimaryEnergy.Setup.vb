@@ -22,8 +22,6 @@ Partial Public Class UnitThermalPrimaryEnergy
     Private WithEvents _std2Standard2CheckGroupManager As CheckGroupManager = Nothing
     ''' <summary>ページ初期化中を示すフラグ</summary>
     Private _pageInitializing As Boolean = False
-    ''' <summary>チェックのコントロールタイミングを調整するためのフラグ。</summary>
-    Private _checkControl As Boolean = False
 
     ''' <summary>
     ''' Parameterless form used by the Windows Forms designer. It builds only the controls and sets

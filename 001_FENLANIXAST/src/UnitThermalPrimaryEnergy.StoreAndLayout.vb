@@ -479,8 +479,6 @@ PanelOutOfRange2:
         Dim key As EnergySavingRegionType.Keys
         If rst = Windows.Forms.DialogResult.OK Then
             key = dlg.GetKey
-            Dim iTmpRank As Integer = 0
-            If _rankGroupCheckBox.CheckedItem Is Nothing = False Then iTmpRank = CType(_rankGroupCheckBox.CheckedItem.Tag, Integer)
             ' The check box is found by name, so key 3 looks up "_areaCheckBox3". A missing name,
             ' or a control that is not a CheckBox, leaves the selection unchanged.
             Dim ctlName As String = "_areaCheckBox" & CInt(key).ToString

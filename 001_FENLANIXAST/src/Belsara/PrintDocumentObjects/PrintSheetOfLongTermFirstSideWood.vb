@@ -167,14 +167,12 @@ Namespace Global.Belsara.PrintDocumentObjects
             Const csStrNG As String = "□"
 
             Dim bOK As Boolean = False      '■とするならTrue
-            ' csNo is used only for the certificate box just below.
-            Dim csNo As Integer = CellKeys.劣化_木造_認定書等
 
             '劣化対策等級の入力シート
             With _document.LongTermDeterioration '劣化対策等級キーオブジェクト
                 '木造・認定書
                 bOK = .GetBoolValue(S.DocumentLongTermDeteriorationKeys.木造_認定書等_活用)
-                exSheet.SetValue(csNo, If(bOK, csStrOK, csStrNG))
+                exSheet.SetValue(CellKeys.劣化_木造_認定書等, If(bOK, csStrOK, csStrNG))
                 ' mokuzouMode is the parent ventilated-wall item. The seven post, framing and
                 ' plywood boxes below print ■ only when both it and their own flag are on. A child
                 ' flag left set under an unchecked parent still prints □.

@@ -294,7 +294,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                                     ' Only the exact text "True" counts as checked. Each checked
                                     ' item is listed under its key name, in the order of these
                                     ' checks.
-                                    FlagOf仕上表 = CBool(.Item(Belsara.DocumentObjects.DescriptionItemKeys.仕上表).ToString = "True")
+                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.仕上表).ToString = "True"
                                     If FlagOf仕上表 = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.仕上表.ToString
                                         MemoCount += 1
@@ -302,28 +302,28 @@ Namespace Global.Belsara.PrintDocumentObjects
                                 End If
 
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.平面図) Then
-                                    FlagOf仕上表 = CBool(.Item(Belsara.DocumentObjects.DescriptionItemKeys.平面図).ToString = "True")
+                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.平面図).ToString = "True"
                                     If FlagOf仕上表 = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.平面図.ToString
                                         MemoCount += 1
                                     End If
                                 End If
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.立面図) Then
-                                    FlagOf仕上表 = CBool(.Item(Belsara.DocumentObjects.DescriptionItemKeys.立面図).ToString = "True")
+                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.立面図).ToString = "True"
                                     If FlagOf仕上表 = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.立面図.ToString
                                         MemoCount += 1
                                     End If
                                 End If
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.矩計図) Then
-                                    FlagOf仕上表 = CBool(.Item(Belsara.DocumentObjects.DescriptionItemKeys.矩計図).ToString = "True")
+                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.矩計図).ToString = "True"
                                     If FlagOf仕上表 = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.矩計図.ToString
                                         MemoCount += 1
                                     End If
                                 End If
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.設備図) Then
-                                    FlagOf仕上表 = CBool(.Item(Belsara.DocumentObjects.DescriptionItemKeys.設備図).ToString = "True")
+                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.設備図).ToString = "True"
                                     If FlagOf仕上表 = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.設備図.ToString
                                         MemoCount += 1
@@ -331,7 +331,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                                 End If
 
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.建具表) Then
-                                    FlagOf仕上表 = CBool(.Item(Belsara.DocumentObjects.DescriptionItemKeys.建具表).ToString = "True")
+                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.建具表).ToString = "True"
                                     If FlagOf仕上表 = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.建具表.ToString
                                         MemoCount += 1
@@ -339,7 +339,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                                 End If
 
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.計算書) Then
-                                    FlagOf仕上表 = CBool(.Item(Belsara.DocumentObjects.DescriptionItemKeys.計算書).ToString = "True")
+                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.計算書).ToString = "True"
                                     If FlagOf仕上表 = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.計算書.ToString
                                         MemoCount += 1
@@ -347,7 +347,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                                 End If
 
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.温熱係数表) Then
-                                    FlagOf仕上表 = CBool(.Item(Belsara.DocumentObjects.DescriptionItemKeys.温熱係数表).ToString = "True")
+                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.温熱係数表).ToString = "True"
                                     If FlagOf仕上表 = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.温熱係数表.ToString
                                         MemoCount += 1
@@ -355,7 +355,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                                 End If
 
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.断熱範囲図) Then
-                                    FlagOf仕上表 = CBool(.Item(Belsara.DocumentObjects.DescriptionItemKeys.断熱範囲図).ToString = "True")
+                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.断熱範囲図).ToString = "True"
                                     If FlagOf仕上表 = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.断熱範囲図.ToString
                                         MemoCount += 1
@@ -572,7 +572,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                     cellIndex = 0
 
                     'メモ記載
-                    For string_Index = CInt(LBound(memoValues)) To CInt(UBound(memoValues))
+                    For string_Index = LBound(memoValues) To UBound(memoValues)
                         ' All eleven slots are written on every page, unused ones included.
                         exSheet.SetValue(CellKeys.記載図書, string_Index, 0, memoValues(string_Index))
                     Next
@@ -736,7 +736,7 @@ Namespace Global.Belsara.PrintDocumentObjects
         ''' </summary>
         Private Sub clearSpecificationRow(ByVal exSheet As Belsara.VirtualExcel.ExcelSheet, ByVal clearList As SortedList(Of Integer, Integer))
             For Each foo In clearList
-                Dim row As Integer = CInt(foo.Key)
+                Dim row As Integer = foo.Key
                 Dim col As Integer = foo.Value
                 exSheet.SetValueByAddress(row, col, "")
             Next
@@ -776,7 +776,7 @@ Namespace Global.Belsara.PrintDocumentObjects
             Dim newList As New List(Of Integer)
 
             ' master must hold at least one slot; the caller's ReDim always gives Count + 1 slots.
-            currentSortValue = CStr(master(0).地域区分)
+            currentSortValue = master(0).地域区分
             For itemIndex = 0 To itemCount
                 oldList.Add(itemIndex)
             Next
@@ -785,7 +785,7 @@ Namespace Global.Belsara.PrintDocumentObjects
             ' non-empty list, so the loop always ends.
             Do While oldList.Count <> 0
 
-                If currentSortValue = CStr(master(oldList(0)).地域区分) Then
+                If currentSortValue = master(oldList(0)).地域区分 Then
                     ' ヘッダの表示順が一致する場合はここにセットしてあげる
                     buildArray(buildIndex) = master(oldList(0))
                     buildIndex += 1
@@ -809,7 +809,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                     pageCounter = 0
                     oldList = newList
                     newList = New List(Of Integer)
-                    currentSortValue = CStr(master(oldList(0)).地域区分)
+                    currentSortValue = master(oldList(0)).地域区分
                 End If
             Loop
             Return buildArray
