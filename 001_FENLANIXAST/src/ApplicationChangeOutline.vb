@@ -274,10 +274,10 @@ Public Class ApplicationChangeOutline
             ' group box is shrunk to fit it.
             Me._outlinePanel.Location = Me._HIssueNumber.Location
 
-            Dim obj As Control
-            For Each obj In Me._updateGroupBox.Controls
-               If obj IsNot Me._outlinePanel Then
-                  obj.Visible = False
+            Dim ctl As Control
+            For Each ctl In Me._updateGroupBox.Controls
+               If ctl IsNot Me._outlinePanel Then
+                  ctl.Visible = False
                End If
             Next
 
@@ -577,10 +577,10 @@ Public Class ApplicationChangeOutline
 			If Not .Checked Then Exit Sub
 		End With
 
-		Dim flag As Boolean = Me._titleSheet.Checked
+		Dim isTitleSheet As Boolean = Me._titleSheet.Checked
 
-		Me._outline.Enabled = flag
-		Me._inputSeparateButton.Enabled = Not flag
+		Me._outline.Enabled = isTitleSheet
+		Me._inputSeparateButton.Enabled = Not isTitleSheet
 
 	End Sub
 

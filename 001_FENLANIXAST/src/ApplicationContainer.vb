@@ -85,7 +85,7 @@ Public Class ApplicationContainer
         '==========================================================
         '作業画面用ツールストリップ内容設定
         '==========================================================
-        With Me._workPagesToolStrip.Items
+        With Me.workPagesToolStrip.Items
             ' Clearing drops the previous buttons together with their handlers, so handlers are
             ' attached only to the buttons built in this call.
             .Clear()
@@ -205,7 +205,7 @@ Public Class ApplicationContainer
             ' A button whose Tag is Nothing returns to the main menu instead of opening a page.
             ' This happens if GetCommandFromWorkPageKey gave Nothing. Labels and separators get no
             ' handler.
-            For Each toolItem In _workPagesToolStrip.Items
+            For Each toolItem In workPagesToolStrip.Items
                 If TypeOf toolItem Is ToolStripButton Then
                     If toolItem.Tag Is Nothing Then
                         AddHandler DirectCast(toolItem, ToolStripButton).Click, AddressOf Me.ReturnButtonClicked
@@ -281,7 +281,7 @@ Public Class ApplicationContainer
         Me._root.AppConfig.MenuSplitterPaneWidth = Me._mainSplitContainer.SplitterDistance
     End Sub
 
-    Private Sub ConfirmResultContainer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ApplicationContainer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' A stored width of zero or less means none has been saved, and the designer's 216 is
         ' kept.
         If Me._root.AppConfig.MenuSplitterPaneWidth > 0 Then
@@ -478,7 +478,7 @@ Public Class ApplicationContainer
 
                             ' These are reset for every child, so an entry that lacks a field
                             ' writes an empty string for it.
-                            Dim cForm As String = ""
+                            Dim applicantNumber As String = ""
                             Dim kName As String = ""
                             Dim sName As String = ""
 
@@ -487,7 +487,7 @@ Public Class ApplicationContainer
                                     For Each apConstruction As XmlElement In applicattant.ChildNodes
                                         Select Case apConstruction.Name
                                             Case SupportToolNodeName.他の申請者_番号
-                                                cForm = apConstruction.InnerXml
+                                                applicantNumber = apConstruction.InnerXml
                                             Case SupportToolNodeName.申請者_会社名
                                                 kName = apConstruction.InnerXml
                                             Case SupportToolNodeName.申請者_氏名
@@ -498,7 +498,7 @@ Public Class ApplicationContainer
                                     ' Additional applicants are numbered from 1 here, whereas the
                                     ' other lists in this method start at 2. Numbers outside 1 to
                                     ' 5 are dropped.
-                                    Select Case cForm
+                                    Select Case applicantNumber
                                         Case "1"
                                             summary.SetValue(DocumentApplicationSummaryKeys.申請者１会社名, kName)
                                             summary.SetValue(DocumentApplicationSummaryKeys.申請者１氏名, sName)
@@ -1467,7 +1467,7 @@ Public Class ApplicationContainer
         Dim nAppNode As XmlNode = Nothing
 
         Dim nappElem As XmlElement = Nothing
-        Dim nappelemFirst As XmlElement = Nothing
+        Dim nappelemPlan As XmlElement = Nothing
         Dim nappelemSecond As XmlElement = Nothing
         Dim nappelemThird As XmlElement = Nothing
         Dim esgmsg As String = fileName & vbCrLf & vbCrLf & _
@@ -1503,10 +1503,10 @@ Public Class ApplicationContainer
                    MessageBoxIcon.Warning)
                 Return ret
             End If
-            nappelemFirst = DirectCast(nAppNode, XmlElement)
+            nappelemPlan = DirectCast(nAppNode, XmlElement)
             nAppNode = Nothing
 
-            nAppNode = nappelemFirst.SelectSingleNode(SupportToolNodeName.第二面)
+            nAppNode = nappelemPlan.SelectSingleNode(SupportToolNodeName.第二面)
             If nAppNode Is Nothing Then
                 Cursor.Current = Cursors.Default
                 MessageBox.Show(esgmsg, _
@@ -1518,7 +1518,7 @@ Public Class ApplicationContainer
             nappelemSecond = DirectCast(nAppNode, XmlElement)
             nAppNode = Nothing
 
-            nAppNode = nappelemFirst.SelectSingleNode(SupportToolNodeName.第三面)
+            nAppNode = nappelemPlan.SelectSingleNode(SupportToolNodeName.第三面)
             If nAppNode Is Nothing Then
                 Cursor.Current = Cursors.Default
                 MessageBox.Show(esgmsg, _
@@ -1559,7 +1559,7 @@ Public Class ApplicationContainer
         '============================================================
         '建築主
         '============================================================
-        nAppNode = nappelemFirst.SelectSingleNode(SupportToolNodeName.第二面 + "/" + SupportToolNodeName.建築主)
+        nAppNode = nappelemPlan.SelectSingleNode(SupportToolNodeName.第二面 + "/" + SupportToolNodeName.建築主)
         If nAppNode IsNot Nothing Then
             For Each xchildNode As XmlElement In nAppNode.ChildNodes
                 Select Case xchildNode.Name
@@ -1589,7 +1589,7 @@ Public Class ApplicationContainer
         End If
 
         'その他の建築主
-        nAppNode = nappelemFirst.SelectSingleNode(SupportToolNodeName.第二面 + "/" + SupportToolNodeName.その他の建築主)
+        nAppNode = nappelemPlan.SelectSingleNode(SupportToolNodeName.第二面 + "/" + SupportToolNodeName.その他の建築主)
         If nAppNode IsNot Nothing Then
             For Each xchildNode As XmlElement In nAppNode.ChildNodes
                 Select Case xchildNode.Name
@@ -1676,7 +1676,7 @@ Public Class ApplicationContainer
         '============================================================
         '代理者
         '============================================================
-        nAppNode = nappelemFirst.SelectSingleNode(SupportToolNodeName.第二面 + "/" + SupportToolNodeName.代理者)
+        nAppNode = nappelemPlan.SelectSingleNode(SupportToolNodeName.第二面 + "/" + SupportToolNodeName.代理者)
         If nAppNode IsNot Nothing Then
             For Each xchildNode As XmlElement In nAppNode.ChildNodes
                 Select Case xchildNode.Name
@@ -1704,7 +1704,7 @@ Public Class ApplicationContainer
         '============================================================
         '設計者
         '============================================================
-        nAppNode = nappelemFirst.SelectSingleNode(SupportToolNodeName.第二面 + "/" + SupportToolNodeName.設計者)
+        nAppNode = nappelemPlan.SelectSingleNode(SupportToolNodeName.第二面 + "/" + SupportToolNodeName.設計者)
         If nAppNode IsNot Nothing Then
             For Each xchildNode As XmlElement In nAppNode.ChildNodes
                 Select Case xchildNode.Name
@@ -1748,7 +1748,7 @@ Public Class ApplicationContainer
         '============================================================
         'その他の設計者情報
         '============================================================
-        nAppNode = nappelemFirst.SelectSingleNode(SupportToolNodeName.第二面 + "/" + SupportToolNodeName.その他の設計者)
+        nAppNode = nappelemPlan.SelectSingleNode(SupportToolNodeName.第二面 + "/" + SupportToolNodeName.その他の設計者)
         If nAppNode IsNot Nothing Then
             For Each xchildNode As XmlElement In nAppNode.ChildNodes
                 Select Case xchildNode.Name
@@ -1843,7 +1843,7 @@ Public Class ApplicationContainer
         '============================================================
         '備考
         '============================================================
-        nAppNode = nappelemFirst.SelectSingleNode(SupportToolNodeName.第二面 + "/" + SupportToolNodeName.備考)
+        nAppNode = nappelemPlan.SelectSingleNode(SupportToolNodeName.第二面 + "/" + SupportToolNodeName.備考)
         If nAppNode IsNot Nothing Then
             For Each xchildNode As XmlElement In nAppNode.ChildNodes
                 Select Case xchildNode.Name
@@ -1862,7 +1862,7 @@ Public Class ApplicationContainer
         '============================================================
         '地名地番
         '============================================================
-        nAppNode = nappelemFirst.SelectSingleNode(SupportToolNodeName.第三面 + "/" + SupportToolNodeName.地名地番)
+        nAppNode = nappelemPlan.SelectSingleNode(SupportToolNodeName.第三面 + "/" + SupportToolNodeName.地名地番)
         If nAppNode IsNot Nothing Then
             For Each xchildNode As XmlElement In nAppNode.ChildNodes
                 Select Case xchildNode.Name
@@ -1881,7 +1881,7 @@ Public Class ApplicationContainer
 
         '地上・地下
         '============================================================
-        nAppNode = nappelemFirst.SelectSingleNode(SupportToolNodeName.第三面 + "/" + SupportToolNodeName.建築物の階数)
+        nAppNode = nappelemPlan.SelectSingleNode(SupportToolNodeName.第三面 + "/" + SupportToolNodeName.建築物の階数)
         If nAppNode IsNot Nothing Then
             For Each xchildNode As XmlElement In nAppNode.ChildNodes
                 Select Case xchildNode.Name
@@ -1896,7 +1896,7 @@ Public Class ApplicationContainer
 
         '構造・一部
         '============================================================
-        nAppNode = nappelemFirst.SelectSingleNode(SupportToolNodeName.第三面 + "/" + SupportToolNodeName.構造)
+        nAppNode = nappelemPlan.SelectSingleNode(SupportToolNodeName.第三面 + "/" + SupportToolNodeName.構造)
         If nAppNode IsNot Nothing Then
             For Each xchildNode As XmlElement In nAppNode.ChildNodes
                 Select Case xchildNode.Name

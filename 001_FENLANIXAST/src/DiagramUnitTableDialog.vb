@@ -196,7 +196,7 @@ Public Class DiagramUnitTableDialog
     ''' </summary>
     Protected Sub LoadItem(ByVal sheet As GrapeCity.Win.ElTabelleSheet.Sheet, ByVal row As Integer, ByVal room As DiagramRoom)
         Dim isBeginUpdated As Boolean
-        Dim flag As Boolean
+        Dim is光視7_1Selected As Boolean
         Dim border As GrapeCity.Win.ElTabelleSheet.BorderLine
 
         ' The handler is detached while cells are filled, so loading values does not recompute the
@@ -274,9 +274,9 @@ Public Class DiagramUnitTableDialog
         sheet(CInt(SheetCols.住戸の居室面積), row).SetBorder(border, GrapeCity.Win.ElTabelleSheet.Borders.All)
         ' When 光視7-1 is selected the cell is locked, as note ※1 on the form states. SaveItem skips
         ' locked cells, so the room's value is kept.
-        flag = room.EvaluationItemSelectedStates(EvaluationItemTypeKeys.光視7_1).Selected()
-        sheet(CInt(SheetCols.住戸の居室面積), row).Lock = flag
-        sheet(CInt(SheetCols.住戸の居室面積), row).BackColor = If(flag, ERIASTConstants.LockedCellColor, SystemColors.Window)
+        is光視7_1Selected = room.EvaluationItemSelectedStates(EvaluationItemTypeKeys.光視7_1).Selected()
+        sheet(CInt(SheetCols.住戸の居室面積), row).Lock = is光視7_1Selected
+        sheet(CInt(SheetCols.住戸の居室面積), row).BackColor = If(is光視7_1Selected, ERIASTConstants.LockedCellColor, SystemColors.Window)
         '申請書第四面の住戸の居室面積
         sheet(CInt(SheetCols.申請書第四面の住戸の居室面積), row).Text = room.LivingRoomAreaReport4
         'バルコニー等専用部分の面積1
@@ -333,7 +333,7 @@ Public Class DiagramUnitTableDialog
 
         '長期項目の初期表示
         Dim isLongTerm As Boolean = Me._isLongTerm
-        ' A row gets editable long-term cells only when the document-level flag is set and the
+        ' A row gets editable long-term cells only when the document-level is光視7_1Selected is set and the
         ' room itself has 長期要否 selected.
         If isLongTerm AndAlso Not room.EvaluationItemSelectedStates(EvaluationItemTypeKeys.長期要否).Selected Then
             isLongTerm = False
@@ -445,7 +445,7 @@ Public Class DiagramUnitTableDialog
         room.UnitInfos(DiagramRoom.UnitInfoTypes.界壁_界床の有無_界床_下階) = Belsara.ElTabelle.ElTabelleTools.GetCellCheckBoxStatus(sheet(CInt(SheetCols.界壁_界床の有無_界床_下階), row))
 
         ' Long-term and maisonette cells are written back only for rows whose cells LoadItem
-        ' opened: the document-level flag is set and the room itself has 長期要否 selected.
+        ' opened: the document-level is光視7_1Selected is set and the room itself has 長期要否 selected.
         If Me._isLongTerm AndAlso room.EvaluationItemSelectedStates(EvaluationItemTypeKeys.長期要否).Selected Then    '所管行政庁に提出する場合で、長期使用構造等であることの確認の要否が選択されている場合のみ入力データを保存する
             room.LongTermArea = sheet(CInt(SheetCols.長期使用構造等面積), row).Text
             room.MaisonetteFloors(DiagramRoom.MaisonetteTypes.a) = sheet(CInt(SheetCols.メゾネット階1), row).Text

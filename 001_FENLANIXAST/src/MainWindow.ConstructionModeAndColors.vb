@@ -39,17 +39,17 @@ Partial Public Class MainWindow
         _menuDiagramButton.Enabled = _root.ActiveDocument.ModifyRooms.Count > 0
         _menuDiagramLabel.Enabled = _root.ActiveDocument.ModifyRooms.Count > 0
 
-        ' enable2 is true only when 住戸範囲区分 is 1, 2 or 3. A value of 0 or any other value keeps the
-        ' display item button disabled even when modify rooms exist.
-        Dim enable2 As Boolean = False
+        ' roomRangeSelected is true only when 住戸範囲区分 is 1, 2 or 3. A value of 0 or any other value
+        ' keeps the display item button disabled even when modify rooms exist.
+        Dim roomRangeSelected As Boolean = False
 
         Select Case _root.ActiveDocument.ApplicationConstructionOutline.GetIntValue(DocumentApplicationConstructionOutlineKeys.住戸範囲区分)
             Case 1, 2, 3
-                enable2 = True
+                roomRangeSelected = True
         End Select
 
-        _modifyDisplayItemButton.Enabled = _root.ActiveDocument.ModifyRooms.Count > 0 AndAlso enable2
-        _modifyDisplayItemLabel.Enabled = _root.ActiveDocument.ModifyRooms.Count > 0 AndAlso enable2
+        _modifyDisplayItemButton.Enabled = _root.ActiveDocument.ModifyRooms.Count > 0 AndAlso roomRangeSelected
+        _modifyDisplayItemLabel.Enabled = _root.ActiveDocument.ModifyRooms.Count > 0 AndAlso roomRangeSelected
 
         '設計内容の変更が終わらないことには後続の操作を行えない
         If _root.ActiveDocument.Properties.RoomDecided Then
@@ -207,11 +207,11 @@ Partial Public Class MainWindow
         End If
 
         ' Liquefaction input is offered only when both summary flags are true.
-        Dim enableSelectGroupbox1 As Boolean = _root.ActiveDocument.ApplicationSummary.GetBoolValue(DocumentApplicationSummaryKeys.地盤の液状化に関する情報提供)
-        Dim enableSelectGroupbox2 As Boolean = _root.ActiveDocument.ApplicationSummary.GetBoolValue(DocumentApplicationSummaryKeys.液状化情報は申出書による)
+        Dim liquefactionInformationProvided As Boolean = _root.ActiveDocument.ApplicationSummary.GetBoolValue(DocumentApplicationSummaryKeys.地盤の液状化に関する情報提供)
+        Dim liquefactionByRequestForm As Boolean = _root.ActiveDocument.ApplicationSummary.GetBoolValue(DocumentApplicationSummaryKeys.液状化情報は申出書による)
 
-        _menuLiquefactionButton.Enabled = enableSelectGroupbox1 AndAlso enableSelectGroupbox2
-        _menuLiquefactionLabel.Enabled = enableSelectGroupbox1 AndAlso enableSelectGroupbox2
+        _menuLiquefactionButton.Enabled = liquefactionInformationProvided AndAlso liquefactionByRequestForm
+        _menuLiquefactionLabel.Enabled = liquefactionInformationProvided AndAlso liquefactionByRequestForm
 
         ' Every button and label in the project information group is enabled here. The individual
         ' settings after this loop win for any control that sits in this group, so the loop must
@@ -296,8 +296,8 @@ Partial Public Class MainWindow
         _noEvaluateBuilding = False
         _noEvaluateUnit = False
 
-        Dim blue As Color = Color.PaleGreen
-        Dim orange As Color = Color.LightPink
+        Dim completeColor As Color = Color.PaleGreen
+        Dim incompleteColor As Color = Color.LightPink
         Dim invalid As Color = SystemColors.Control
 
         If _root.ActiveDocument Is Nothing Then
@@ -331,7 +331,7 @@ Partial Public Class MainWindow
                 result = False
                 ' In 建設 and 変更建設 modes the application counts as complete only when both
                 ' ApplicationSummary and ApplicationConstructionOutline hold at least one entry.
-                ' An empty dictionary in either one gives orange.
+                ' An empty dictionary in either one gives incompleteColor.
                 If _root.ActiveDocument.Properties.ProjectFileMode = ProjectFileModeKeys.建設 Or _root.ActiveDocument.Properties.ProjectFileMode = ProjectFileModeKeys.変更建設 Then
                     If _root.ActiveDocument.ApplicationSummary.DataDictionary.Count > 0 And _root.ActiveDocument.ApplicationConstructionOutline.DataDictionary.Count > 0 Then
                         result = True
@@ -344,18 +344,18 @@ Partial Public Class MainWindow
 
                 _noEvaluate = False
 
-                _menuApplicationButton.BackColor = If(_menuApplicationButton.Enabled, If(result, blue, orange), invalid)
-                ' The orange color is assigned only to an enabled button with missing input, so
+                _menuApplicationButton.BackColor = If(_menuApplicationButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                ' incompleteColor is assigned only to an enabled button with missing input, so
                 ' this comparison detects an enabled but incomplete item. The same test is used
                 ' for every button below.
-                If _menuApplicationButton.BackColor = orange Then
+                If _menuApplicationButton.BackColor = incompleteColor Then
                     _noEvaluate = True
                 End If
 
                 '建築物
                 result = .DiagramRoot.Floors.Count > 0
-                _menuDiagramButton.BackColor = If(_menuDiagramButton.Enabled, If(result, blue, orange), invalid)
-                If _menuDiagramButton.BackColor = orange Then
+                _menuDiagramButton.BackColor = If(_menuDiagramButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuDiagramButton.BackColor = incompleteColor Then
                     _noEvaluate = True
                 End If
 
@@ -365,33 +365,33 @@ Partial Public Class MainWindow
                 Else
                     result = False
                 End If
-                _menuBuildingStructureButton.BackColor = If(_menuBuildingStructureButton.Enabled, If(result, blue, orange), invalid)
+                _menuBuildingStructureButton.BackColor = If(_menuBuildingStructureButton.Enabled, If(result, completeColor, incompleteColor), invalid)
 
-                If _menuBuildingStructureButton.BackColor = orange Then
+                If _menuBuildingStructureButton.BackColor = incompleteColor Then
                     _noEvaluateBuilding = True
                 End If
 
                 result = .BuildingFire.DataDictionary.Count > 0
-                _menuBuildingFireButton.BackColor = If(_menuBuildingFireButton.Enabled, If(result, blue, orange), invalid)
-                If _menuBuildingFireButton.BackColor = orange Then
+                _menuBuildingFireButton.BackColor = If(_menuBuildingFireButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuBuildingFireButton.BackColor = incompleteColor Then
                     _noEvaluateBuilding = True
                 End If
 
                 result = .BuildingDeterioration.DataDictionary.Count > 0
-                _menuBuildingDeterirationButton.BackColor = If(_menuBuildingDeterirationButton.Enabled, If(result, blue, orange), invalid)
-                If _menuBuildingDeterirationButton.BackColor = orange Then
+                _menuBuildingDeterirationButton.BackColor = If(_menuBuildingDeterirationButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuBuildingDeterirationButton.BackColor = incompleteColor Then
                     _noEvaluateBuilding = True
                 End If
 
                 result = .BuildingMaintenance.DataDictionary.Count > 0
-                _menuBuildingMaintenanceButton.BackColor = If(_menuBuildingMaintenanceButton.Enabled, If(result, blue, orange), invalid)
-                If _menuBuildingMaintenanceButton.BackColor = orange Then
+                _menuBuildingMaintenanceButton.BackColor = If(_menuBuildingMaintenanceButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuBuildingMaintenanceButton.BackColor = incompleteColor Then
                     _noEvaluateBuilding = True
                 End If
 
                 result = .BuildingRenewal.DataDictionary.Count > 0
-                _menuBuildingUpdateButton.BackColor = If(_menuBuildingUpdateButton.Enabled, If(result, blue, orange), invalid)
-                If _menuBuildingUpdateButton.BackColor = orange Then
+                _menuBuildingUpdateButton.BackColor = If(_menuBuildingUpdateButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuBuildingUpdateButton.BackColor = incompleteColor Then
                     _noEvaluateBuilding = True
                 End If
 
@@ -402,62 +402,62 @@ Partial Public Class MainWindow
 
                 '住戸ごとの入力がすべて完了していなければ住戸ごとの評価なし
                 result = IsInputAssessItemCompleted(AssessItemKeys.火災時の安全)
-                _menuUnitFireButton.BackColor = If(_menuUnitFireButton.Enabled, If(result, blue, orange), invalid)
-                If _menuUnitFireButton.BackColor = orange Then
+                _menuUnitFireButton.BackColor = If(_menuUnitFireButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuUnitFireButton.BackColor = incompleteColor Then
                     _noEvaluateUnit = True
                 End If
 
                 result = IsInputAssessItemCompleted(AssessItemKeys.維持管理)
-                _menuUnitMaintenanceButton.BackColor = If(_menuUnitMaintenanceButton.Enabled, If(result, blue, orange), invalid)
-                If _menuUnitMaintenanceButton.BackColor = orange Then
+                _menuUnitMaintenanceButton.BackColor = If(_menuUnitMaintenanceButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuUnitMaintenanceButton.BackColor = incompleteColor Then
                     _noEvaluateUnit = True
                 End If
 
                 result = IsInputAssessItemCompleted(AssessItemKeys.更新対策)
-                _menuUnitRenewalButton.BackColor = If(_menuUnitRenewalButton.Enabled, If(result, blue, orange), invalid)
-                If _menuUnitRenewalButton.BackColor = orange Then
+                _menuUnitRenewalButton.BackColor = If(_menuUnitRenewalButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuUnitRenewalButton.BackColor = incompleteColor Then
                     _noEvaluateUnit = True
                 End If
 
                 result = IsInputAssessItemCompleted(AssessItemKeys.温熱環境)
-                _menuUnitThermalButton.BackColor = If(_menuUnitThermalButton.Enabled, If(result, blue, orange), invalid)
-                If _menuUnitThermalButton.BackColor = orange Then
+                _menuUnitThermalButton.BackColor = If(_menuUnitThermalButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuUnitThermalButton.BackColor = incompleteColor Then
                     _noEvaluateUnit = True
                 End If
 
                 result = IsInputAssessItemCompleted(AssessItemKeys.空気環境)
-                _menuUnitAirButton.BackColor = If(_menuUnitAirButton.Enabled, If(result, blue, orange), invalid)
-                If _menuUnitAirButton.BackColor = orange Then
+                _menuUnitAirButton.BackColor = If(_menuUnitAirButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuUnitAirButton.BackColor = incompleteColor Then
                     _noEvaluateUnit = True
                 End If
 
                 result = IsInputAssessItemCompleted(AssessItemKeys.光視環境)
-                _menuUnitLightButton.BackColor = If(_menuUnitLightButton.Enabled, If(result, blue, orange), invalid)
-                If _menuUnitLightButton.BackColor = orange Then
+                _menuUnitLightButton.BackColor = If(_menuUnitLightButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuUnitLightButton.BackColor = incompleteColor Then
                     _noEvaluateUnit = True
                 End If
 
                 result = IsInputAssessItemCompleted(AssessItemKeys.高齢者_専用)
-                _menuUnitOldPersonExclusiveButton.BackColor = If(_menuUnitOldPersonExclusiveButton.Enabled, If(result, blue, orange), invalid)
-                If _menuUnitOldPersonExclusiveButton.BackColor = orange Then
+                _menuUnitOldPersonExclusiveButton.BackColor = If(_menuUnitOldPersonExclusiveButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuUnitOldPersonExclusiveButton.BackColor = incompleteColor Then
                     _noEvaluateUnit = True
                 End If
 
                 result = IsInputAssessItemCompleted(AssessItemKeys.高齢者_共用)
-                _menuUnitOldPersonCommonButton.BackColor = If(_menuUnitOldPersonCommonButton.Enabled, If(result, blue, orange), invalid)
-                If _menuUnitOldPersonCommonButton.BackColor = orange Then
+                _menuUnitOldPersonCommonButton.BackColor = If(_menuUnitOldPersonCommonButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuUnitOldPersonCommonButton.BackColor = incompleteColor Then
                     _noEvaluateUnit = True
                 End If
 
                 result = IsInputAssessItemCompleted(AssessItemKeys.防犯)
-                _menuUnitSecurityButton.BackColor = If(_menuUnitSecurityButton.Enabled, If(result, blue, orange), invalid)
-                If _menuUnitSecurityButton.BackColor = orange Then
+                _menuUnitSecurityButton.BackColor = If(_menuUnitSecurityButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuUnitSecurityButton.BackColor = incompleteColor Then
                     _noEvaluateUnit = True
                 End If
 
                 result = IsInputAssessItemCompleted(AssessItemKeys.音環境)
-                _menuUnitSoundButton.BackColor = If(_menuUnitSoundButton.Enabled, If(result, blue, orange), invalid)
-                If _menuUnitSoundButton.BackColor = orange Then
+                _menuUnitSoundButton.BackColor = If(_menuUnitSoundButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuUnitSoundButton.BackColor = incompleteColor Then
                     _noEvaluateUnit = True
                 End If
 
@@ -469,13 +469,13 @@ Partial Public Class MainWindow
                 ' The display item button is colored from RoomDecided only in 変更 mode. In other
                 ' modes it always gets the control color, so it never sets _noEvaluate there.
                 If _root.ActiveDocument.Properties.ProjectFileMode = ProjectFileModeKeys.変更 Then
-                    _modifyDisplayItemButton.BackColor = If(_modifyDisplayItemButton.Enabled, If(_root.ActiveDocument.Properties.RoomDecided, blue, orange), invalid)
-                    If _modifyDisplayItemButton.BackColor = orange Then
+                    _modifyDisplayItemButton.BackColor = If(_modifyDisplayItemButton.Enabled, If(_root.ActiveDocument.Properties.RoomDecided, completeColor, incompleteColor), invalid)
+                    If _modifyDisplayItemButton.BackColor = incompleteColor Then
                         _noEvaluate = True
                     End If
                 Else
                     _modifyDisplayItemButton.BackColor = invalid
-                    If _modifyDisplayItemButton.BackColor = orange Then
+                    If _modifyDisplayItemButton.BackColor = incompleteColor Then
                         _noEvaluate = True
                     End If
 
@@ -505,16 +505,16 @@ Partial Public Class MainWindow
 
                 End If
 
-                _menuLongTermButton.BackColor = If(_menuLongTermButton.Enabled, If(result, blue, orange), invalid)
-                If _menuLongTermButton.BackColor = orange Then
+                _menuLongTermButton.BackColor = If(_menuLongTermButton.Enabled, If(result, completeColor, incompleteColor), invalid)
+                If _menuLongTermButton.BackColor = incompleteColor Then
                     _noEvaluate = True
                 End If
 
-                ' Liquefaction shows Transparent rather than the complete color when data exists,
-                ' and orange when ApplicationLiquefaction is Nothing. It never sets _noEvaluate,
+                ' Liquefaction shows Transparent rather than completeColor when data exists,
+                ' and incompleteColor when ApplicationLiquefaction is Nothing. It never sets _noEvaluate,
                 ' so missing liquefaction data does not block evaluation.
                 result = Not _root.ActiveDocument.ApplicationLiquefaction Is Nothing
-                _menuLiquefactionButton.BackColor = If(_menuLiquefactionButton.Enabled, If(result, Color.Transparent, orange), invalid)
+                _menuLiquefactionButton.BackColor = If(_menuLiquefactionButton.Enabled, If(result, Color.Transparent, incompleteColor), invalid)
 
             End With
 

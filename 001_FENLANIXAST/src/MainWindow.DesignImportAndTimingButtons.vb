@@ -105,22 +105,22 @@ Partial Public Class MainWindow
                     new_gr.Editable = False
                     Dim tmp_gr As Group = ud.Groups.Add()
                     tmp_gr.Import(new_gr)
-                    Dim bExitwhile As Boolean = False
+                    Dim removedUnit As Boolean = False
                     ' Removing from UnitList inside its own For Each would break the
                     ' enumeration, so each pass removes at most one unit and then starts over.
                     ' The loop ends on the first pass that finds no held unit. The removed
                     ' units come back with the held groups added further down.
                     Do
-                        bExitwhile = False
+                        removedUnit = False
                         For Each tmp_unit As DiagramRoom In tmp_gr.UnitList
                             If (unit.Contains(tmp_unit)) Then
                                 'ユーザが取り込んでいる組み合わせ
                                 tmp_gr.UnitList.Remove(tmp_unit)
-                                bExitwhile = True
+                                removedUnit = True
                                 Exit For
                             End If
                         Next tmp_unit
-                        If (Not (bExitwhile)) Then Exit Do
+                        If (Not (removedUnit)) Then Exit Do
                     Loop
                 Next new_gr
                 '住戸専用部の場合,設計内容のインポート済みデータが上書きされるため削除する

@@ -27,8 +27,8 @@ Partial Public Class MainWindow
     ''' <returns></returns>
     ''' <remarks></remarks>
     Private Function IsInputAssessItemCompleted(ByVal key As AssessItemKeys) As Boolean
-        Dim seikaiFlag As Boolean = False '誤り有り
-        Dim flag As Boolean = False
+        Dim hasError As Boolean = False '誤り有り
+        Dim completed As Boolean = False
 
         If key = AssessItemKeys.更新対策 Then
             '住戸_更新対策用
@@ -106,7 +106,7 @@ Partial Public Class MainWindow
             ' entries "1,2" and "2,3" give counter 3, which is complete; no targets and no entries
             ' give 0 = 0, which also passes.
             If alllist.Count = counter Then
-                flag = True
+                completed = True
             End If
         ElseIf key = AssessItemKeys.長期使用構造等_可変性 Then
             Dim variability As DocumentLongTermVariability = Me._root.ActiveDocument.LongTermVariability
@@ -146,17 +146,17 @@ Partial Public Class MainWindow
 
             '210326 天井点検口・床下点検口の有無によっては入力不要を見分ける　ここから2行
             If _root.ActiveDocument.GetEnableLongTermInputCeilingSheet = 2 Then
-                flag = True
+                completed = True
             Else
                 '------
                 If alllist.Count = counter Then
-                    flag = True
+                    completed = True
                 End If
             End If
         Else
             ' Starts as complete and is cleared by the first failing document. If no evaluation
             ' item of this group is selected, the list stays empty and the result is True.
-            flag = True
+            completed = True
 
             '評価項目によって2つに分ける
             Dim list As New List(Of GroupDocumentBase)
@@ -185,16 +185,15 @@ Partial Public Class MainWindow
                         '2-7の状態
                         For Each g As Belsara.DocumentObjects.Group In Me._root.ActiveDocument(WorkPageKeys.住戸_火災_耐火等級).Groups
                             ' Each 2-7 group must hold 済 or 該当 for slot 1, and likewise for slot
-                            ' 2. One group missing either pair sets seikaiFlag, which is never
-                            ' reset.
+                            ' 2. One group missing either pair sets hasError, which is never reset.
                             If g.DataDictionary.ContainsKey(GroupEnablesKey.済1) = False AndAlso g.DataDictionary.ContainsKey(GroupEnablesKey.該当1) = False Then
-                                seikaiFlag = True
+                                hasError = True
                             End If
                             If g.DataDictionary.ContainsKey(GroupEnablesKey.済2) = False AndAlso g.DataDictionary.ContainsKey(GroupEnablesKey.該当2) = False Then
-                                seikaiFlag = True
+                                hasError = True
                             End If
 
-                            If seikaiFlag = True Then
+                            If hasError = True Then
                                 Exit For
                             End If
                         Next
@@ -354,7 +353,7 @@ Partial Public Class MainWindow
                         If inputedcount <> efflist.Count Or inputedcount = 0 Then
                             ' inputedcount counts distinct efflist rooms, so matching counts mean
                             ' every required room appears in some group.
-                            flag = False
+                            completed = False
                             ' Stops at the first incomplete document; later ones are not examined.
                             Exit For
                         End If
@@ -364,15 +363,15 @@ Partial Public Class MainWindow
                     If key = AssessItemKeys.火災時の安全 Then
                         ' A 2-7 state failure fails the whole fire item on the first document in
                         ' the list, whatever its room coverage.
-                        If seikaiFlag = True Then
-                            flag = False
+                        If hasError = True Then
+                            completed = False
                             Exit For
                         End If
                     End If
                 Next
             End If
         End If
-        Return flag
+        Return completed
     End Function
 
     ''' <summary>
@@ -547,27 +546,27 @@ Partial Public Class MainWindow
         End If
 
         '-------------------------------(ここからフラグオンオフに11行は追加)
-        Dim flag As Boolean = False
+        Dim receiptInformationVisible As Boolean = False
         ' The receipt date, last-update and collation-ID labels show only for an open document
         ' outside the construction modes.
         If Me._root.ActiveDocument IsNot Nothing Then
             If Me._root.ActiveDocument.Properties.ProjectFileMode = ProjectFileModeKeys.建設 Or Me._root.ActiveDocument.Properties.ProjectFileMode = ProjectFileModeKeys.変更建設 Then
                 '不活性化
-                flag = False
+                receiptInformationVisible = False
             Else
-                flag = True
+                receiptInformationVisible = True
             End If
         Else
-            flag = False
+            receiptInformationVisible = False
         End If
-        Me._receiptDateTitleLabel.Visible = flag
-        Me._receiptDateLabel.Visible = flag
-        Me._lastUpdateDateTitleLabel.Visible = flag
-        Me._lastUpdateDateLabel.Visible = flag
+        Me._receiptDateTitleLabel.Visible = receiptInformationVisible
+        Me._receiptDateLabel.Visible = receiptInformationVisible
+        Me._lastUpdateDateTitleLabel.Visible = receiptInformationVisible
+        Me._lastUpdateDateLabel.Visible = receiptInformationVisible
 
 
-        Me._collationIDTitleLabel.Visible = flag
-        Me._printCompareIDLabel.Visible = flag
+        Me._collationIDTitleLabel.Visible = receiptInformationVisible
+        Me._printCompareIDLabel.Visible = receiptInformationVisible
         '---------------------------------(ここまで)
     End Sub
 

@@ -97,5 +97,5 @@ Partial Class UnitThermalPrimaryEnergy
     Friend WithEvents _headerLabel10 As System.Windows.Forms.Label
     Friend WithEvents _headerLabel9 As System.Windows.Forms.Label
     Friend WithEvents _headerLabel12 As System.Windows.Forms.Label
-    Friend WithEvents _std2HotWaterCoolingGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents _std2HotWaterHeaterGroupBox As System.Windows.Forms.GroupBox
 End Class

@@ -156,11 +156,11 @@ Partial Public Class UnitThermalPrimaryEnergy
             Dim primaryDoc As DocumentUnitThermalPrimaryEnergy = DirectCast(ActiveUnitDocument, DocumentUnitThermalPrimaryEnergy)
 
             '評価対象建築物の省エネ措置のうち一次エネルキー
-            Dim specialIndex = primaryDoc.GetIntValue(DocumentUnitThermalPrimaryEnergyKeys.等級)
+            Dim savedRank = primaryDoc.GetIntValue(DocumentUnitThermalPrimaryEnergyKeys.等級)
             ' A zero or missing grade leaves every rank box unchecked. A stored grade with no
             ' matching tag is ignored.
-            If specialIndex > 0 Then
-                Dim checkbox = _rankGroupCheckBox.FindItemByTag(specialIndex, True)
+            If savedRank > 0 Then
+                Dim checkbox = _rankGroupCheckBox.FindItemByTag(savedRank, True)
                 If checkbox IsNot Nothing Then
                     checkbox.Checked = True
                 End If
@@ -246,7 +246,7 @@ Partial Public Class UnitThermalPrimaryEnergy
                         OrElse primaryDoc.GetBoolValue(DocumentUnitThermalPrimaryEnergyKeys.基準1_発電_コージェネレーション_Web)
 
                 ElseIf primaryDoc.GetBoolValue(DocumentUnitThermalPrimaryEnergyKeys.適用する基準_仕様基準) AndAlso _
-                    specialIndex = 4 Then
+                    savedRank = 4 Then
                     '等級 4 と 6 は文字列が同じ
 
                     _newStandardCheckBox2.Checked = True
@@ -282,9 +282,9 @@ Partial Public Class UnitThermalPrimaryEnergy
                             primaryDoc.GetBoolValue(DocumentUnitThermalPrimaryEnergyKeys.基準2_換気_換気設備方式)
                         _std2VentHeatExchangeCheckBox.Checked =
                             primaryDoc.GetBoolValue(DocumentUnitThermalPrimaryEnergyKeys.基準2_換気_熱交換型換気設備)
-                        _std2HotWaterCoolingCheckBox1.Checked =
+                        _std2HotWaterHeaterCheckBox1.Checked =
                             primaryDoc.GetBoolValue(DocumentUnitThermalPrimaryEnergyKeys.基準2_給湯_給湯熱源機_石油)
-                        _std2HotWaterCoolingCheckBox2.Checked =
+                        _std2HotWaterHeaterCheckBox2.Checked =
                             primaryDoc.GetBoolValue(DocumentUnitThermalPrimaryEnergyKeys.基準2_給湯_給湯熱源機_ガス)
                         _std2LightingCheckBox.Checked =
                             primaryDoc.GetBoolValue(DocumentUnitThermalPrimaryEnergyKeys.基準2_照明_照明設備)
@@ -292,7 +292,7 @@ Partial Public Class UnitThermalPrimaryEnergy
 
 
                 ElseIf primaryDoc.GetBoolValue(DocumentUnitThermalPrimaryEnergyKeys.適用する基準_仕様基準) AndAlso _
-                    specialIndex = 6 AndAlso _
+                    savedRank = 6 AndAlso _
                     _isOver221001 Then
 
                     ' Grade 6 reaches here only at or after the _isOver221001 threshold. At
@@ -305,7 +305,7 @@ Partial Public Class UnitThermalPrimaryEnergy
 
 
                 ElseIf primaryDoc.GetBoolValue(DocumentUnitThermalPrimaryEnergyKeys.適用する基準_仕様基準) AndAlso _
-                    (specialIndex = 7 Or specialIndex = 8) AndAlso _
+                    (savedRank = 7 Or savedRank = 8) AndAlso _
                     _isOver251201 Then
 
                     ' Grades 7 and 8 are honoured only at or after the _isOver251201 threshold.

@@ -143,8 +143,8 @@ Partial Public Class UnitThermalPrimaryEnergy
                         If _std2VentMethodCheckBox.Checked = True Then .SetValue(DocumentUnitThermalPrimaryEnergyKeys.基準2_換気_換気設備方式, "True")
                         If _std2VentHeatExchangeCheckBox.Checked = True Then .SetValue(DocumentUnitThermalPrimaryEnergyKeys.基準2_換気_熱交換型換気設備, "True")
 
-                        If _std2HotWaterCoolingCheckBox1.Checked = True Then .SetValue(DocumentUnitThermalPrimaryEnergyKeys.基準2_給湯_給湯熱源機_石油, "True")
-                        If _std2HotWaterCoolingCheckBox2.Checked = True Then .SetValue(DocumentUnitThermalPrimaryEnergyKeys.基準2_給湯_給湯熱源機_ガス, "True")
+                        If _std2HotWaterHeaterCheckBox1.Checked = True Then .SetValue(DocumentUnitThermalPrimaryEnergyKeys.基準2_給湯_給湯熱源機_石油, "True")
+                        If _std2HotWaterHeaterCheckBox2.Checked = True Then .SetValue(DocumentUnitThermalPrimaryEnergyKeys.基準2_給湯_給湯熱源機_ガス, "True")
 
                         If _std2LightingCheckBox.Checked = True Then .SetValue(DocumentUnitThermalPrimaryEnergyKeys.基準2_照明_照明設備, "True")
                     End If

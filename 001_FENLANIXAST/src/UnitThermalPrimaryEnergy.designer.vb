@@ -102,9 +102,9 @@ Partial Class UnitThermalPrimaryEnergy
         Me._std2StandardCheckBox1 = New System.Windows.Forms.CheckBox
         Me._std2VentHeatExchangeGroupBox = New System.Windows.Forms.GroupBox
         Me._std2VentHeatExchangeCheckBox = New System.Windows.Forms.CheckBox
-        Me._std2HotWaterCoolingGroupBox = New System.Windows.Forms.GroupBox
-        Me._std2HotWaterCoolingCheckBox2 = New System.Windows.Forms.CheckBox
-        Me._std2HotWaterCoolingCheckBox1 = New System.Windows.Forms.CheckBox
+        Me._std2HotWaterHeaterGroupBox = New System.Windows.Forms.GroupBox
+        Me._std2HotWaterHeaterCheckBox2 = New System.Windows.Forms.CheckBox
+        Me._std2HotWaterHeaterCheckBox1 = New System.Windows.Forms.CheckBox
         Me._std2CoolingMethodGroupBox = New System.Windows.Forms.GroupBox
         Me._std2CoolingMethodCheckBox2 = New System.Windows.Forms.CheckBox
         Me._std2CoolingMethodCheckBox1 = New System.Windows.Forms.CheckBox
@@ -172,7 +172,7 @@ Partial Class UnitThermalPrimaryEnergy
         Me._std2LightingGroupBox.SuspendLayout()
         Me._std2StandardGroupBox.SuspendLayout()
         Me._std2VentHeatExchangeGroupBox.SuspendLayout()
-        Me._std2HotWaterCoolingGroupBox.SuspendLayout()
+        Me._std2HotWaterHeaterGroupBox.SuspendLayout()
         Me._std2CoolingMethodGroupBox.SuspendLayout()
         Me._std2VentMethodGroupBox.SuspendLayout()
         Me._std2HeatingMethodGroupBox.SuspendLayout()
@@ -1194,7 +1194,7 @@ Partial Class UnitThermalPrimaryEnergy
         Me._blockStd2Panel.Controls.Add(Me._headerLabel12)
         Me._blockStd2Panel.Controls.Add(Me._std2StandardGroupBox)
         Me._blockStd2Panel.Controls.Add(Me._std2VentHeatExchangeGroupBox)
-        Me._blockStd2Panel.Controls.Add(Me._std2HotWaterCoolingGroupBox)
+        Me._blockStd2Panel.Controls.Add(Me._std2HotWaterHeaterGroupBox)
         Me._blockStd2Panel.Controls.Add(Me._std2CoolingMethodGroupBox)
         Me._blockStd2Panel.Controls.Add(Me._std2VentMethodGroupBox)
         Me._blockStd2Panel.Controls.Add(Me._std2HeatingMethodGroupBox)
@@ -1336,43 +1336,43 @@ Partial Class UnitThermalPrimaryEnergy
         Me._std2VentHeatExchangeCheckBox.Text = "比消費電力を有効換気量率で除した値が0.3以下"
         Me._std2VentHeatExchangeCheckBox.UseVisualStyleBackColor = True
         '
-        '_std2HotWaterCoolingGroupBox
+        '_std2HotWaterHeaterGroupBox
         '
-        Me._std2HotWaterCoolingGroupBox.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me._std2HotWaterHeaterGroupBox.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me._std2HotWaterCoolingGroupBox.Controls.Add(Me._std2HotWaterCoolingCheckBox2)
-        Me._std2HotWaterCoolingGroupBox.Controls.Add(Me._std2HotWaterCoolingCheckBox1)
-        Me._std2HotWaterCoolingGroupBox.Location = New System.Drawing.Point(15, 506)
-        Me._std2HotWaterCoolingGroupBox.Margin = New System.Windows.Forms.Padding(3, 6, 10, 3)
-        Me._std2HotWaterCoolingGroupBox.Name = "_std2HotWaterCoolingGroupBox"
-        Me._std2HotWaterCoolingGroupBox.Size = New System.Drawing.Size(511, 65)
-        Me._std2HotWaterCoolingGroupBox.TabIndex = 28
-        Me._std2HotWaterCoolingGroupBox.TabStop = False
-        Me._std2HotWaterCoolingGroupBox.Text = "給湯器"
+        Me._std2HotWaterHeaterGroupBox.Controls.Add(Me._std2HotWaterHeaterCheckBox2)
+        Me._std2HotWaterHeaterGroupBox.Controls.Add(Me._std2HotWaterHeaterCheckBox1)
+        Me._std2HotWaterHeaterGroupBox.Location = New System.Drawing.Point(15, 506)
+        Me._std2HotWaterHeaterGroupBox.Margin = New System.Windows.Forms.Padding(3, 6, 10, 3)
+        Me._std2HotWaterHeaterGroupBox.Name = "_std2HotWaterHeaterGroupBox"
+        Me._std2HotWaterHeaterGroupBox.Size = New System.Drawing.Size(511, 65)
+        Me._std2HotWaterHeaterGroupBox.TabIndex = 28
+        Me._std2HotWaterHeaterGroupBox.TabStop = False
+        Me._std2HotWaterHeaterGroupBox.Text = "給湯器"
         '
-        '_std2HotWaterCoolingCheckBox2
+        '_std2HotWaterHeaterCheckBox2
         '
-        Me._std2HotWaterCoolingCheckBox2.AutoSize = True
-        Me._std2HotWaterCoolingCheckBox2.Location = New System.Drawing.Point(22, 40)
-        Me._std2HotWaterCoolingCheckBox2.Margin = New System.Windows.Forms.Padding(15, 3, 3, 3)
-        Me._std2HotWaterCoolingCheckBox2.Name = "_std2HotWaterCoolingCheckBox2"
-        Me._std2HotWaterCoolingCheckBox2.Padding = New System.Windows.Forms.Padding(5, 0, 0, 0)
-        Me._std2HotWaterCoolingCheckBox2.Size = New System.Drawing.Size(84, 16)
-        Me._std2HotWaterCoolingCheckBox2.TabIndex = 0
-        Me._std2HotWaterCoolingCheckBox2.Text = "ガス給湯器"
-        Me._std2HotWaterCoolingCheckBox2.UseVisualStyleBackColor = True
+        Me._std2HotWaterHeaterCheckBox2.AutoSize = True
+        Me._std2HotWaterHeaterCheckBox2.Location = New System.Drawing.Point(22, 40)
+        Me._std2HotWaterHeaterCheckBox2.Margin = New System.Windows.Forms.Padding(15, 3, 3, 3)
+        Me._std2HotWaterHeaterCheckBox2.Name = "_std2HotWaterHeaterCheckBox2"
+        Me._std2HotWaterHeaterCheckBox2.Padding = New System.Windows.Forms.Padding(5, 0, 0, 0)
+        Me._std2HotWaterHeaterCheckBox2.Size = New System.Drawing.Size(84, 16)
+        Me._std2HotWaterHeaterCheckBox2.TabIndex = 0
+        Me._std2HotWaterHeaterCheckBox2.Text = "ガス給湯器"
+        Me._std2HotWaterHeaterCheckBox2.UseVisualStyleBackColor = True
         '
-        '_std2HotWaterCoolingCheckBox1
+        '_std2HotWaterHeaterCheckBox1
         '
-        Me._std2HotWaterCoolingCheckBox1.AutoSize = True
-        Me._std2HotWaterCoolingCheckBox1.Location = New System.Drawing.Point(22, 18)
-        Me._std2HotWaterCoolingCheckBox1.Margin = New System.Windows.Forms.Padding(15, 8, 3, 3)
-        Me._std2HotWaterCoolingCheckBox1.Name = "_std2HotWaterCoolingCheckBox1"
-        Me._std2HotWaterCoolingCheckBox1.Padding = New System.Windows.Forms.Padding(5, 0, 0, 0)
-        Me._std2HotWaterCoolingCheckBox1.Size = New System.Drawing.Size(89, 16)
-        Me._std2HotWaterCoolingCheckBox1.TabIndex = 0
-        Me._std2HotWaterCoolingCheckBox1.Text = "石油給湯器"
-        Me._std2HotWaterCoolingCheckBox1.UseVisualStyleBackColor = True
+        Me._std2HotWaterHeaterCheckBox1.AutoSize = True
+        Me._std2HotWaterHeaterCheckBox1.Location = New System.Drawing.Point(22, 18)
+        Me._std2HotWaterHeaterCheckBox1.Margin = New System.Windows.Forms.Padding(15, 8, 3, 3)
+        Me._std2HotWaterHeaterCheckBox1.Name = "_std2HotWaterHeaterCheckBox1"
+        Me._std2HotWaterHeaterCheckBox1.Padding = New System.Windows.Forms.Padding(5, 0, 0, 0)
+        Me._std2HotWaterHeaterCheckBox1.Size = New System.Drawing.Size(89, 16)
+        Me._std2HotWaterHeaterCheckBox1.TabIndex = 0
+        Me._std2HotWaterHeaterCheckBox1.Text = "石油給湯器"
+        Me._std2HotWaterHeaterCheckBox1.UseVisualStyleBackColor = True
         '
         '_std2CoolingMethodGroupBox
         '
@@ -1895,8 +1895,8 @@ Partial Class UnitThermalPrimaryEnergy
         Me._std2StandardGroupBox.PerformLayout()
         Me._std2VentHeatExchangeGroupBox.ResumeLayout(False)
         Me._std2VentHeatExchangeGroupBox.PerformLayout()
-        Me._std2HotWaterCoolingGroupBox.ResumeLayout(False)
-        Me._std2HotWaterCoolingGroupBox.PerformLayout()
+        Me._std2HotWaterHeaterGroupBox.ResumeLayout(False)
+        Me._std2HotWaterHeaterGroupBox.PerformLayout()
         Me._std2CoolingMethodGroupBox.ResumeLayout(False)
         Me._std2CoolingMethodGroupBox.PerformLayout()
         Me._std2VentMethodGroupBox.ResumeLayout(False)

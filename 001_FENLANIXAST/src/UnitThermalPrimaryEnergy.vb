@@ -21,8 +21,8 @@ Partial Public Class UnitThermalPrimaryEnergy
     'Windows フォーム デザイナで必要です。
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents _std2HotWaterCoolingCheckBox2 As System.Windows.Forms.CheckBox
-    Friend WithEvents _std2HotWaterCoolingCheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents _std2HotWaterHeaterCheckBox2 As System.Windows.Forms.CheckBox
+    Friend WithEvents _std2HotWaterHeaterCheckBox1 As System.Windows.Forms.CheckBox
     Friend WithEvents _std2CoolingMethodCheckBox2 As System.Windows.Forms.CheckBox
     Friend WithEvents _std2CoolingMethodCheckBox1 As System.Windows.Forms.CheckBox
     Friend WithEvents _std2HeatingMethodCheckBox5 As System.Windows.Forms.CheckBox

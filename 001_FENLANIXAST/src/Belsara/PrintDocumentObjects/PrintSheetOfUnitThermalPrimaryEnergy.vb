@@ -206,7 +206,7 @@ Namespace Global.Belsara.PrintDocumentObjects
             ' The same call is repeated for every page added below.
             SetAssessorsInputCheck(exSheet, False)
 
-            Dim FlagOf仕上表 As Boolean = False
+            Dim itemChecked As Boolean = False
             Dim detailBase As PrintSheetOfUnitThermalPrimaryEnergy.details()
             Dim detail等級5以下 As PrintSheetOfUnitThermalPrimaryEnergy.details()
 
@@ -218,7 +218,7 @@ Namespace Global.Belsara.PrintDocumentObjects
             Dim DatumCount As Integer = 0
             Dim cellIndex As Integer
             Dim clearList As SortedList(Of Integer, Integer)
-            Dim isDuct仕様基準 As Boolean = False
+            Dim is外皮仕様基準 As Boolean = False
 
             ' 基準に依存しないキーリスト
             Dim keyCollectionOfEnvironment As New List(Of CellKeys)
@@ -234,7 +234,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                         For Each group As Belsara.DocumentObjects.Group In _document.UnitThermalInsulation.Groups
                             If group.DataDictionary.ContainsKey(802) Then
                                 If group.DataDictionary(802) = "True" Then
-                                    isDuct仕様基準 = True
+                                    is外皮仕様基準 = True
                                     Exit For
                                 End If
                             End If
@@ -258,18 +258,18 @@ Namespace Global.Belsara.PrintDocumentObjects
                     currentGroup.Activate()
 
                     'ここでグループのフィルタリングを行う
-                    Dim _flaggroup As Boolean = True
+                    Dim isTargetGroup As Boolean = True
                     ' In change mode a group is printed only if one of its units has the same Text
                     ' as the current room of some modified room. Modified rooms without a current
                     ' room are ignored.
                     If _document.Properties.ProjectFileMode = DocumentObjects.ProjectFileModeKeys.変更 Then
-                        _flaggroup = False
+                        isTargetGroup = False
                         For Each room As FENLANIX.AST.DiagramRoom In currentGroup.UnitList
                             For Each moRoom As Belsara.DocumentObjects.ModifyRoom In _document.ModifyRooms
 
                                 If moRoom.CurrentRoom IsNot Nothing Then
                                     If room.Text = moRoom.CurrentRoom.Text Then
-                                        _flaggroup = True
+                                        isTargetGroup = True
                                         Exit For
                                     End If
                                 End If
@@ -278,7 +278,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                         Next
                     End If
 
-                    If _flaggroup Then
+                    If isTargetGroup Then
                         Dim one As Belsara.DocumentObjects.DocumentUnitThermalPrimaryEnergy = currentGroup.Document.UnitThermalPrimaryEnergy
 
                         '記載図書の取得
@@ -294,69 +294,69 @@ Namespace Global.Belsara.PrintDocumentObjects
                                     ' Only the exact text "True" counts as checked. Each checked
                                     ' item is listed under its key name, in the order of these
                                     ' checks.
-                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.仕上表).ToString = "True"
-                                    If FlagOf仕上表 = True Then
+                                    itemChecked = .Item(Belsara.DocumentObjects.DescriptionItemKeys.仕上表).ToString = "True"
+                                    If itemChecked = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.仕上表.ToString
                                         MemoCount += 1
                                     End If
                                 End If
 
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.平面図) Then
-                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.平面図).ToString = "True"
-                                    If FlagOf仕上表 = True Then
+                                    itemChecked = .Item(Belsara.DocumentObjects.DescriptionItemKeys.平面図).ToString = "True"
+                                    If itemChecked = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.平面図.ToString
                                         MemoCount += 1
                                     End If
                                 End If
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.立面図) Then
-                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.立面図).ToString = "True"
-                                    If FlagOf仕上表 = True Then
+                                    itemChecked = .Item(Belsara.DocumentObjects.DescriptionItemKeys.立面図).ToString = "True"
+                                    If itemChecked = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.立面図.ToString
                                         MemoCount += 1
                                     End If
                                 End If
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.矩計図) Then
-                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.矩計図).ToString = "True"
-                                    If FlagOf仕上表 = True Then
+                                    itemChecked = .Item(Belsara.DocumentObjects.DescriptionItemKeys.矩計図).ToString = "True"
+                                    If itemChecked = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.矩計図.ToString
                                         MemoCount += 1
                                     End If
                                 End If
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.設備図) Then
-                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.設備図).ToString = "True"
-                                    If FlagOf仕上表 = True Then
+                                    itemChecked = .Item(Belsara.DocumentObjects.DescriptionItemKeys.設備図).ToString = "True"
+                                    If itemChecked = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.設備図.ToString
                                         MemoCount += 1
                                     End If
                                 End If
 
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.建具表) Then
-                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.建具表).ToString = "True"
-                                    If FlagOf仕上表 = True Then
+                                    itemChecked = .Item(Belsara.DocumentObjects.DescriptionItemKeys.建具表).ToString = "True"
+                                    If itemChecked = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.建具表.ToString
                                         MemoCount += 1
                                     End If
                                 End If
 
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.計算書) Then
-                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.計算書).ToString = "True"
-                                    If FlagOf仕上表 = True Then
+                                    itemChecked = .Item(Belsara.DocumentObjects.DescriptionItemKeys.計算書).ToString = "True"
+                                    If itemChecked = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.計算書.ToString
                                         MemoCount += 1
                                     End If
                                 End If
 
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.温熱係数表) Then
-                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.温熱係数表).ToString = "True"
-                                    If FlagOf仕上表 = True Then
+                                    itemChecked = .Item(Belsara.DocumentObjects.DescriptionItemKeys.温熱係数表).ToString = "True"
+                                    If itemChecked = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.温熱係数表.ToString
                                         MemoCount += 1
                                     End If
                                 End If
 
                                 If .ContainsKey(Belsara.DocumentObjects.DescriptionItemKeys.断熱範囲図) Then
-                                    FlagOf仕上表 = .Item(Belsara.DocumentObjects.DescriptionItemKeys.断熱範囲図).ToString = "True"
-                                    If FlagOf仕上表 = True Then
+                                    itemChecked = .Item(Belsara.DocumentObjects.DescriptionItemKeys.断熱範囲図).ToString = "True"
+                                    If itemChecked = True Then
                                         memoValues(MemoCount) = Belsara.DocumentObjects.DescriptionItemKeys.断熱範囲図.ToString
                                         MemoCount += 1
                                     End If
@@ -393,7 +393,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                         'メインロジック
                         detailBase(DatumCount).グループ番号 = currentGroup.Number.ToString
                         '等級
-                        Dim kindOd別に改ページ = one.GetIntValue(DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.等級)
+                        Dim grade = one.GetIntValue(DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.等級)
                         ' After the cutoff no region is stored, so optimizeSort sees equal regions
                         ' and breaks pages only every five records.
                         If Not _isOver221001 Then
@@ -406,7 +406,7 @@ Namespace Global.Belsara.PrintDocumentObjects
 
                         ' A grade 1 record keeps only region, certificate marks and
                         ' self-evaluation; every criteria field stays unset.
-                        If kindOd別に改ページ <> 1 Then
+                        If grade <> 1 Then
                             Dim is6以上 = True
                             ' From After220401 on, the design value is shown only for grade 6 and
                             ' above. Before that it is shown whenever its display flag is set.
@@ -432,17 +432,17 @@ Namespace Global.Belsara.PrintDocumentObjects
                             detailBase(DatumCount).基準1_外皮_性能基準 = Me.GetReportCheckMark(one, DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.基準1_外皮_性能基準)
                             ' Without the flag this field stays unset, and the print step skips it
                             ' as well.
-                            If isDuct仕様基準 Then
+                            If is外皮仕様基準 Then
                                 detailBase(DatumCount).基準1_外皮_仕様基準 = Me.GetReportCheckMark(one, DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.基準1_外皮_仕様基準)
                             End If
 
                             detailBase(DatumCount).基準1_外皮_断熱性能等_Web = Me.GetReportCheckMark(one, DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.基準1_外皮_断熱性能等_Web)
 
-                            Dim FlagsissetsumeiDantaikype As Boolean
+                            Dim anyWebEquipment As Boolean
 
                             ' One mark stands for all twelve Web equipment items: it is "■" if any
                             ' one of them is set.
-                            FlagsissetsumeiDantaikype = one.GetBoolValue(Belsara.DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.基準1_暖冷房_暖房方式_Web) _
+                            anyWebEquipment = one.GetBoolValue(Belsara.DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.基準1_暖冷房_暖房方式_Web) _
                                         OrElse one.GetBoolValue(Belsara.DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.基準1_暖冷房_冷房方式_Web) _
                                         OrElse one.GetBoolValue(Belsara.DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.基準1_換気_換気設備方式_Web) _
                                         OrElse one.GetBoolValue(Belsara.DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.基準1_換気_熱交換型換気設備_Web) _
@@ -455,7 +455,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                                         OrElse one.GetBoolValue(Belsara.DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.基準1_発電_太陽光発電の採用_Web) _
                                         OrElse one.GetBoolValue(Belsara.DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.基準1_発電_コージェネレーション_Web)
 
-                            detailBase(DatumCount).基準1_暖冷房_発電_Web = If(FlagsissetsumeiDantaikype, "■", "")
+                            detailBase(DatumCount).基準1_暖冷房_発電_Web = If(anyWebEquipment, "■", "")
 
                             '仕様基準
                             detailBase(DatumCount).適用する基準_仕様基準 = Me.GetReportCheckMark(one, DocumentObjects.DocumentUnitThermalPrimaryEnergyKeys.適用する基準_仕様基準)
@@ -631,7 +631,7 @@ Namespace Global.Belsara.PrintDocumentObjects
                     exSheet.SetValue(CellKeys.基準1_外皮_性能基準, 0, cellIndex, detail等級5以下(n).基準1_外皮_性能基準)
                 End If
 
-                If isDuct仕様基準 Then
+                If is外皮仕様基準 Then
                     If detail等級5以下(n).基準1_外皮_仕様基準 = "■" Then
                         exSheet.SetValue(CellKeys.基準1_外皮_仕様基準, 0, cellIndex, detail等級5以下(n).基準1_外皮_仕様基準)
                     End If
@@ -735,9 +735,9 @@ Namespace Global.Belsara.PrintDocumentObjects
         ''' cleared.
         ''' </summary>
         Private Sub clearSpecificationRow(ByVal exSheet As Belsara.VirtualExcel.ExcelSheet, ByVal clearList As SortedList(Of Integer, Integer))
-            For Each foo In clearList
-                Dim row As Integer = foo.Key
-                Dim col As Integer = foo.Value
+            For Each entry In clearList
+                Dim row As Integer = entry.Key
+                Dim col As Integer = entry.Value
                 exSheet.SetValueByAddress(row, col, "")
             Next
         End Sub
