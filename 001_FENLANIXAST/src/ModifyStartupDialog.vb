@@ -205,7 +205,7 @@ Public Class ModifyStartupDialog
         Else
             _allPanel.Enabled = False
             _partPanel.Enabled = True
-            ' The sheet stays disabled until a quantity is entered. 605 enables it again.
+            ' The sheet stays disabled until a quantity is entered. _inputQuantityButton_Click enables it again.
             _entrySheet.Enabled = False
         End If
     End Sub
@@ -362,9 +362,9 @@ Public Class ModifyStartupDialog
                 idx = 0
                 iCounter = 0
 
-                ' The branch number comes only from the start field. The end field is stored at
-                ' 806 but does not limit the loop, so numbers run consecutively in ToValidUnitsEx
-                ' order.
+                ' The branch number comes only from the start field. The end field is stored as
+                ' 交付番号下終了 but does not limit the loop, so numbers run consecutively in
+                ' ToValidUnitsEx order.
                 Integer.TryParse(_issueBranchFrom.Text, iCounter)
                 roomList = Root.ActiveDocument.BackupDiagramRoot.Rooms.ToValidUnitsEx()
 
@@ -440,7 +440,7 @@ Public Class ModifyStartupDialog
 
     Private Sub _issueNumber2_LostFocus(sender As Object, e As EventArgs) Handles _issueNumber2.LostFocus
         ' The field is normalised on leaving, for example "7" becomes "07". Non-numeric text is
-        ' cleared, so the empty check at 684 catches it.
+        ' cleared, so the empty check in _okButton_Click catches it.
         If _issueNumber2.Text = "" Then Exit Sub
         If Not IsNumeric(_issueNumber2.Text) Then
             _issueNumber2.Text = ""

@@ -479,9 +479,9 @@ Public Class UnitThermalEvaluationReport
             '住戸_温熱環境_一次エネルギー消費量…grade存在判断
             'oldmain_dat210:true :等級飛ばない…完全隠し、注釈ラベル表示、非表示
             Dim readingHide As Boolean = False
-            ' readingHide is True for grade 6 with key 210 true, and for grades 7 and 8; only then
-            ' are primary-energy inputs set up. Any other grade, including 0 when there is no
-            ' group, locks columns 9 to max.
+            ' readingHide is True for grade 6 with 適用する基準_仕様基準 false, and for grades 7 and 8;
+            ' only then are primary-energy inputs set up. Any other grade, including 0 when there
+            ' is no group, locks columns 一次エネ_表示 to max.
             If grade = 6 Then
                 Dim needWrite As Boolean = GetGroupBoolValue(grpThermal, DocumentUnitThermalPrimaryEnergyKeys.適用する基準_仕様基準, False)
                 If Not needWrite Then

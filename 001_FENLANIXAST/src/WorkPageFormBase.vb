@@ -3,7 +3,7 @@ Imports Belsara.DocumentObjects
 ''' <summary>
 ''' 作業ページの基底クラス。ページはコンテナの中に枠なしで表示され、WorkPageCollection が
 ''' 表示のたびに RefreshPage を、離れるときに StorePage と WorkPageClosing を呼びます。
-''' 第一版にフォームのないページは、このクラスの白紙のページとして開きます。
+''' フォームのないページは、このクラスの白紙のページとして開きます。
 ''' </summary>
 Public Class WorkPageFormBase
     Inherits WorkPage

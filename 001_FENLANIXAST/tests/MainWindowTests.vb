@@ -116,7 +116,7 @@ Public Class MainWindowTests
     End Function
 
     <Fact>
-    Public Sub J2_AFailedSaveAsKeepsThePathAndReadOnlyStateTheDocumentHad()
+    Public Sub AFailedSaveAsKeepsThePathAndReadOnlyStateTheDocumentHad()
         Dim holder As Document = New Documents(Nothing).Add(), locked As Document = New Documents(Nothing).Add()
         holder.FilePath = Path.Combine(Me._folder, "他で開いている." & Document.DefaultFileExtension)
         holder.Save()
@@ -135,7 +135,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J2_BrowsNewFromAnEvaluatedModifyFileKeepsTheDesignDataAndStartsAsANewProject()
+    Public Sub BrowsNewFromAnEvaluatedModifyFileKeepsTheDesignDataAndStartsAsANewProject()
         Dim source As Document = Me.OpenProject(Sub(d)
                                                     d.ConvertModifyDesignDocument()
                                                     d.ModifyRooms.Add().CurrentRoom = d.DwellingUnits(0)
@@ -166,7 +166,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J3_AnEarlierPeriodAsksAndThenClearsTheGradesItDoesNotAllow()
+    Public Sub AnEarlierPeriodAsksAndThenClearsTheGradesItDoesNotAllow()
         Dim doc As Document = Me.OpenProject(Sub(d)
                                                  Grade("8", d.DwellingUnits.ToArray())(d.UnitThermalPrimaryEnergy)
                                                  Grade("6", d.DwellingUnits.ToArray())(d.UnitThermalPrimaryEnergy)
@@ -186,7 +186,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J3_AnsweringNoKeepsTheGrades()
+    Public Sub AnsweringNoKeepsTheGrades()
         Dim doc As Document = Me.OpenProject(Sub(d) Grade("8", d.DwellingUnits.ToArray())(d.UnitThermalPrimaryEnergy))
         Click(Me._window, "_changeRequestTimeButton")
         Using Answer(Press("No"))
@@ -196,7 +196,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J3_MovingFrom2022To2023SelectsThermalItemsOnUnitsThatSelectOtherItems()
+    Public Sub MovingFrom2022To2023SelectsThermalItemsOnUnitsThatSelectOtherItems()
         Dim doc As Document = Me.OpenProject(Sub(d)
                                                  d.Properties.TimingOfApplication = TimingOfApplicationKeys.After220401
                                                  For Each states As EvaluationItemSelectedStateCollection In d.DwellingUnits.Select(Function(r) r.EvaluationItemSelectedStates).Concat({d.EvaluationItemSelectedStates})
@@ -218,12 +218,12 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J3_TheMaximum51GradeFollowsThePeriod()
+    Public Sub TheMaximum51GradeFollowsThePeriod()
         Assert.Equal({4, 5, 5, 7, 7}, {TimingOfApplicationKeys.After220220, TimingOfApplicationKeys.After220401, TimingOfApplicationKeys.After221001, TimingOfApplicationKeys.After230401, TimingOfApplicationKeys.After260401}.Select(AddressOf UnitThermal.GetMaxRank))
     End Sub
 
     <Fact>
-    Public Sub J4_SectionButtonsFollowTheSelectedItemsAndAreColouredByCompleteness()
+    Public Sub SectionButtonsFollowTheSelectedItemsAndAreColouredByCompleteness()
         Me.OpenProject(Sub(d)
                        End Sub)
         Assert.Equal("処理を選択してください。", Me._window.StatusLabel.Text)
@@ -235,7 +235,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J11_AnEvaluatedFileBecomesAModifyFileWithItsUnitsAndIssueNumbers()
+    Public Sub AnEvaluatedFileBecomesAModifyFileWithItsUnitsAndIssueNumbers()
         Dim evaluated As Document = Me.OpenProject(Sub(d) d.Properties.Evaluated = True)
         Dim evaluatedPath As String = evaluated.FilePath
         Using Answer(Press("Yes"),
@@ -260,7 +260,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J11_CancellingTheStartDialogReopensTheEvaluatedFile()
+    Public Sub CancellingTheStartDialogReopensTheEvaluatedFile()
         Dim evaluated As Document = Me.OpenProject(Sub(d) d.Properties.Evaluated = True)
         Using Answer(Press("Yes"), Dialog(Of ModifyStartupDialog)(Sub(f) Click(f, "_cancelButton")), Press("Yes"))
             Click(Me._window, "_modifyDesignButton")
@@ -271,7 +271,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J11_TheSelectedDisplayItemsEnableTheirSectionButtons()
+    Public Sub TheSelectedDisplayItemsEnableTheirSectionButtons()
         Dim doc As Document = Me.OpenProject(Sub(d)
                                                  d.ConvertModifyDesignDocument()
                                                  For Each room As DiagramRoom In d.DiagramRoot.Rooms.ToValidUnits()
@@ -298,7 +298,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J11_ImportingTheDesignDataKeepsAChangedRenewalEntryOnceWithAllItsLevels()
+    Public Sub ImportingTheDesignDataKeepsAChangedRenewalEntryOnceWithAllItsLevels()
         Dim design As Document = New Documents(Nothing).Add()
         design.UnitRenewal.SetValue(DocumentUnitRenewalKeys.設計内容数, "1")
         design.UnitRenewal.SetValue(design.UnitRenewal.GetDataKey(0, DocumentUnitRenewalKeys.住戸Key), "3,4")
@@ -330,7 +330,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J12_TheItemSelectionChangesWhichUnitButtonsAreEnabled()
+    Public Sub TheItemSelectionChangesWhichUnitButtonsAreEnabled()
         Dim doc As Document = Me.OpenProject(Sub(d)
                                              End Sub)
         Dim sound As Button = Member(Of Button)("_menuUnitSoundButton")
@@ -350,7 +350,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J13_RevisionHistoryListsTheHistory()
+    Public Sub RevisionHistoryListsTheHistory()
         Me.OpenProject(Sub(d)
                            Dim history As RevisionHistory = d.RevisionHistories.Add()
                            history.Type = RevisionHistoryTypeKeys.受付番号入力
@@ -367,7 +367,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J14_TheApplicationXmlHoldsTheDocumentsDataUnderTheToolsNames()
+    Public Sub TheApplicationXmlHoldsTheDocumentsDataUnderTheToolsNames()
         Dim doc As Document = Me.OpenProject(Sub(d)
                                                  d.ApplicationSummary.SetValue(DocumentApplicationSummaryKeys.設計者資格, "2")
                                                  d.ApplicationSummary.SetValue(DocumentApplicationSummaryKeys.建築主１会社名フリガナ + 3, "建築 一郎")
@@ -389,7 +389,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J14_AnEmptyValueIsWrittenAsAnEmptyElement()
+    Public Sub AnEmptyValueIsWrittenAsAnEmptyElement()
         Me.OpenProject(Sub(d)
                            d.Properties.ApplyDate = "2026/12/01"
                            d.ApplicationBuilding.SetValue(DocumentApplicationBuildingKeys.構造, "0")
@@ -406,7 +406,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub J14_WithoutTheApplyDateNoXmlIsWritten()
+    Public Sub WithoutTheApplyDateNoXmlIsWritten()
         Me.OpenProject(Sub(d) d.ApplicationBuilding.SetValue(DocumentApplicationBuildingKeys.構造, "0"))
         Dim fileName As String = Path.Combine(Me._folder, "申請.xml")
         Using Answer(Press("OK"), FileDialog(fileName))

@@ -5,7 +5,7 @@ Imports FENLANIX.AST
 Imports Belsara.DocumentObjects
 
 ''' <summary>
-''' J5（申請情報のコンテナと取り込み）と J6（変更の概要）を、メインウィンドウとコマンドを通して確かめます。
+''' 申請情報のコンテナと取り込み、変更の概要を、メインウィンドウとコマンドを通して確かめます。
 ''' メッセージボックスには利用者のように「はい」（OK）と答えます。
 ''' </summary>
 Public Class PageTests
@@ -79,7 +79,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J5_TheApplicationContainerReplacesTheMainMenuImportsAnErirctFileAndSavesOnReturn()
+    Public Sub TheApplicationContainerReplacesTheMainMenuImportsAnErirctFileAndSavesOnReturn()
         _root.ActiveDocument.FilePath = TempFile(Document.DefaultFileExtension)
         _root.Commands.Application_Summary.Click()
         Assert.Same(_window.WorkPagePane, Container().Parent)
@@ -104,7 +104,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J5_AnErirctFileWithoutTheBuildingLeavesTheApplicationDataAsItWas()
+    Public Sub AnErirctFileWithoutTheBuildingLeavesTheApplicationDataAsItWas()
         _root.Commands.Application_Summary.Click()
         _root.ActiveDocument.ApplicationSummary.SetValue(DocumentApplicationSummaryKeys.申請者氏名, "入力済み")
         Assert.False(ImportErirct(""))
@@ -112,13 +112,13 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J5_TheApplicationButtonOfAModifyFileOpensTheChangeOutline()
+    Public Sub TheApplicationButtonOfAModifyFileOpensTheChangeOutline()
         OpenChangeOutline()
         Assert.Same(_window.WorkPagePane, Container().Parent)
     End Sub
 
     <Fact>
-    Public Sub J6_SwitchingToAllUnitsAddsTheOtherUnitsAndARangeThatDoesNotMatchTheUnitCountKeepsThePage()
+    Public Sub SwitchingToAllUnitsAddsTheOtherUnitsAndARangeThatDoesNotMatchTheUnitCountKeepsThePage()
         OpenChangeOutline()
         Page()._changeModifyRangeButton.PerformClick()
         Assert.Equal(ModifyRoomRangeKeys.全住戸, CType(_root.ActiveDocument.ApplicationChangeOutline.GetIntValue(DocumentApplicationChangeOutlineKeys.住戸範囲区分), ModifyRoomRangeKeys))
@@ -141,7 +141,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub J6_TheCoverOutlineIsKeptThroughSaveAndReopen()
+    Public Sub TheCoverOutlineIsKeptThroughSaveAndReopen()
         OpenChangeOutline()
         Dim filePath As String = _root.ActiveDocument.FilePath
         Page()._outline(0, 1).Text = "外壁の仕上げを変更"

@@ -10,7 +10,7 @@ Public Class PrintTests
         Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
     End Function
 
-    ''' <summary>J15: 5-2 groups of regions 6,6,7,6,6,6 print as one page of five region-6 groups and a page for region 7.</summary>
+    ''' <summary>5-2 groups of regions 6,6,7,6,6,6 print as one page of five region-6 groups and a page for region 7.</summary>
     <Fact>
     Public Sub PrintWritesFiveGroupsToAPageByRegion()
         Dim root As New Root()
@@ -46,7 +46,7 @@ Public Class PrintTests
         Assert.Equal(1, root.TemporaryFiles.Count)
     End Sub
 
-    ''' <summary>J16: the export writes 申出書（別添） and a 委任状 per owner with an agent, with the address cut and wrapped by Shift_JIS bytes.</summary>
+    ''' <summary>The export writes 申出書（別添） and a 委任状 per owner with an agent, with the address cut and wrapped by Shift_JIS bytes.</summary>
     <Fact>
     Public Sub ExportWritesTheApplicationBook()
         Dim root As New Root()

@@ -4,12 +4,12 @@ Imports System.Windows.Forms
 Imports FENLANIX.AST
 
 ''' <summary>
-''' J1（起動と終了）と J2（物件ファイル）を、プログラムのクラスを通して確かめます。設定ファイルは一時フォルダに置きます。
+''' 起動と終了、物件ファイルを、プログラムのクラスを通して確かめます。設定ファイルは一時フォルダに置きます。
 ''' </summary>
 Public Class ProgramTests
 
     <Fact>
-    Public Sub J1_StartsWithANewDocumentAndKeepsTheWindowBoundsForTheNextStart()
+    Public Sub StartsWithANewDocumentAndKeepsTheWindowBoundsForTheNextStart()
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N")))
         Dim root As New Root()
         Dim window As New MainWindow(root, "")
@@ -38,7 +38,7 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
-    Public Sub J2_ASavedFileOpensAgainWithTheSameDataAndGoesToTheRecentFiles()
+    Public Sub ASavedFileOpensAgainWithTheSameDataAndGoesToTheRecentFiles()
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N")))
         Dim root As New Root()
         Dim window As New MainWindow(root, "")

@@ -4,7 +4,7 @@ Imports Belsara.FixedDataObjects
 Imports FENLANIX.AST
 
 ''' <summary>
-''' 住戸のページ: J7 (5-2 一次エネルギー消費量等級のグループ登録) と J8 (温熱環境 評価書の表示入力)。
+''' 住戸のページ: 5-2 一次エネルギー消費量等級のグループ登録と温熱環境 評価書の表示入力。
 ''' ページはフォームに載せて表示し、ダイアログとメッセージボックスにはタイマーでボタンを押して答えます。
 ''' </summary>
 Public Class UnitPageTests
@@ -81,7 +81,7 @@ Public Class UnitPageTests
     End Function
 
     <Fact>
-    Public Sub J7_RegistersTheCheckedUnitsAsAGroupAndShowsEachGroupAgain()
+    Public Sub RegistersTheCheckedUnitsAsAGroupAndShowsEachGroupAgain()
         Dim root As Root = NewRoot(TimingOfApplicationKeys.After251201)
         Dim page As UnitThermalPrimaryEnergy = Show(New UnitThermalPrimaryEnergy(root, WorkPageContainerKeys.住戸))
         Assert.Equal({"等級８", "等級７", "等級６", "等級５", "等級４", "等級１"}, Find(Of Belsara.UserControlObjects.GroupCheckBox)(page, "_rankGroupCheckBox").Items.Select(Function(c) c.Text))
@@ -104,7 +104,7 @@ Public Class UnitPageTests
     End Sub
 
     <Fact>
-    Public Sub J7_ARegionNotOfTheBuildingsPrefectureIsRegisteredOnlyWhenConfirmed()
+    Public Sub ARegionNotOfTheBuildingsPrefectureIsRegisteredOnlyWhenConfirmed()
         Dim root As Root = NewRoot(TimingOfApplicationKeys.After220401)
         Dim page As UnitThermalPrimaryEnergy = Show(New UnitThermalPrimaryEnergy(root, WorkPageContainerKeys.住戸))
         Assert.Equal({"等級６", "等級５", "等級４", "等級１"}, Find(Of Belsara.UserControlObjects.GroupCheckBox)(page, "_rankGroupCheckBox").Items.Select(Function(c) c.Text))
@@ -120,7 +120,7 @@ Public Class UnitPageTests
     End Sub
 
     <Fact>
-    Public Sub J7_ACredentialWithoutItsNumberIsNotRegistered()
+    Public Sub ACredentialWithoutItsNumberIsNotRegistered()
         Dim root As Root = NewRoot(TimingOfApplicationKeys.After251201)
         Dim page As UnitThermalPrimaryEnergy = Show(New UnitThermalPrimaryEnergy(root, WorkPageContainerKeys.住戸))
         Find(Of CheckBox)(page, "_credentialCheckBox").Checked = True
@@ -134,14 +134,18 @@ Public Class UnitPageTests
         Dim root As Root = NewRoot(TimingOfApplicationKeys.After251201)
         Dim group As Group = root.ActiveDocument.UnitThermalPrimaryEnergy.Groups.Add()
         group.UnitList.AddRange(root.ActiveDocument.DiagramRoot.Rooms.ToValidUnitsEx.Take(2))
-        For Each pair In {({1, "7"}), ({200, "True"}), ({201, "True"}), ({202, "80"})}
-            group.DataDictionary(CInt(pair(0))) = CStr(pair(1))
+        For Each entry In New Dictionary(Of DocumentUnitThermalPrimaryEnergyKeys, String) From {
+                {DocumentUnitThermalPrimaryEnergyKeys.等級, "7"},
+                {DocumentUnitThermalPrimaryEnergyKeys.適用する基準_性能基準, "True"},
+                {DocumentUnitThermalPrimaryEnergyKeys.適用する基準_一次エネルギー消費量_表示, "True"},
+                {DocumentUnitThermalPrimaryEnergyKeys.適用する基準_一次エネルギー消費量_値, "80"}}
+            group.DataDictionary(entry.Key) = entry.Value
         Next
         Return root
     End Function
 
     <Fact>
-    Public Sub J8_SavesTheRoomsStatesAndCancelRestoresThem()
+    Public Sub SavesTheRoomsStatesAndCancelRestoresThem()
         Dim root As Root = NewReportRoot()
         Dim page As UnitThermalEvaluationReport = Show(New UnitThermalEvaluationReport(root, WorkPageContainerKeys.住戸))
         Dim sheet As GrapeCity.Win.ElTabelleSheet.Sheet = Find(Of GrapeCity.Win.ElTabelleSheet.Sheet)(page, "_mainSheet")
@@ -159,7 +163,7 @@ Public Class UnitPageTests
     End Sub
 
     <Fact>
-    Public Sub J8_InAModifyConstructionFileTheLockedInsulationOfAnUnchangedUnitIsKept()
+    Public Sub InAModifyConstructionFileTheLockedInsulationOfAnUnchangedUnitIsKept()
         Dim root As Root = NewReportRoot()
         root.ActiveDocument.Properties.ProjectFileMode = ProjectFileModeKeys.変更建設
         Dim room As DiagramRoom = root.ActiveDocument.DiagramRoot.Rooms(1)
@@ -171,7 +175,7 @@ Public Class UnitPageTests
     End Sub
 
     <Fact>
-    Public Sub J8_WithAReceiptNumberSavesOnlyWithAModifyReason()
+    Public Sub WithAReceiptNumberSavesOnlyWithAModifyReason()
         Dim root As Root = NewReportRoot()
         root.ActiveDocument.Properties.ReceiptNumber = "R-1"
         Dim page As UnitThermalEvaluationReport = Show(New UnitThermalEvaluationReport(root, WorkPageContainerKeys.住戸))

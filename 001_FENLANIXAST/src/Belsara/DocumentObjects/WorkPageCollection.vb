@@ -39,7 +39,7 @@ Namespace Global.Belsara.DocumentObjects
         End Property
 
         ''' <summary>
-        ''' ページを作ります。第一版にフォームのないページは白紙のページです。
+        ''' ページを作ります。フォームのないページは白紙のページです。
         ''' </summary>
         Private Function CreatePage(ByVal key As WorkPageKeys, ByVal containerKey As WorkPageContainerKeys) As WorkPage
             Select Case key
