@@ -333,7 +333,7 @@ Public Class DiagramUnitTableDialog
 
         '長期項目の初期表示
         Dim isLongTerm As Boolean = Me._isLongTerm
-        ' A row gets editable long-term cells only when the document-level is光視7_1Selected is set and the
+        ' A row gets editable long-term cells only when the document-level flag is set and the
         ' room itself has 長期要否 selected.
         If isLongTerm AndAlso Not room.EvaluationItemSelectedStates(EvaluationItemTypeKeys.長期要否).Selected Then
             isLongTerm = False
@@ -445,7 +445,7 @@ Public Class DiagramUnitTableDialog
         room.UnitInfos(DiagramRoom.UnitInfoTypes.界壁_界床の有無_界床_下階) = Belsara.ElTabelle.ElTabelleTools.GetCellCheckBoxStatus(sheet(CInt(SheetCols.界壁_界床の有無_界床_下階), row))
 
         ' Long-term and maisonette cells are written back only for rows whose cells LoadItem
-        ' opened: the document-level is光視7_1Selected is set and the room itself has 長期要否 selected.
+        ' opened: the document-level flag is set and the room itself has 長期要否 selected.
         If Me._isLongTerm AndAlso room.EvaluationItemSelectedStates(EvaluationItemTypeKeys.長期要否).Selected Then    '所管行政庁に提出する場合で、長期使用構造等であることの確認の要否が選択されている場合のみ入力データを保存する
             room.LongTermArea = sheet(CInt(SheetCols.長期使用構造等面積), row).Text
             room.MaisonetteFloors(DiagramRoom.MaisonetteTypes.a) = sheet(CInt(SheetCols.メゾネット階1), row).Text
