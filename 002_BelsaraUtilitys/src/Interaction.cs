@@ -8,10 +8,10 @@ namespace Belsara.Utilitys
         /// <summary>
         /// 外部入力のフォームを表示します。
         /// </summary>
-        public static string InputBox(string promte, string title, string defaultResponse, int xPos, int yPos)
+        public static string InputBox(string prompt, string title, string defaultResponse, int xPos, int yPos)
         {
             InputBoxForm f = new InputBoxForm();
-            f.Prompt = promte;
+            f.Prompt = prompt;
             f.Text = title;
             f.Response = defaultResponse;
 
@@ -60,8 +60,7 @@ namespace Belsara.Utilitys
         public static int GetRuntimeBit()
         {
             // IntPtr is 4 bytes in a 32-bit process, 8 in 64-bit.
-            int intnat = System.Runtime.InteropServices.Marshal.SizeOf(typeof(System.IntPtr));
-            return intnat * 8;
+            return System.Runtime.InteropServices.Marshal.SizeOf(typeof(System.IntPtr)) * 8;
         }
 
 
